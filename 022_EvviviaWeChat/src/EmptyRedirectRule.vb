@@ -1,0 +1,29 @@
+Public Class EmptyRedirectRule
+    Inherits RedirectRuleBase
+
+    Public Sub New(s_messagetype As String, s_rulename As String)
+        MyBase.RuleValue = ""
+        MyBase.MessageType = s_messagetype
+        MyBase.RuleName = s_rulename
+        MyBase.RuleKey = "Empty-" + s_messagetype
+    End Sub
+
+    Public Overrides Function CheckRule(o_requestmessage As RequestMessageBase) As Boolean
+        If o_requestmessage.MsgType = MyBase.MessageType Then
+            ' For events, RuleName must equal the event name. The message content is not checked.
+            If o_requestmessage.MsgType = WeChatMessageType.event.ToString Then
+                Dim event_o_requestmessage As RequestMessageEventBase = o_requestmessage
+                If event_o_requestmessage IsNot Nothing Then
+                    If event_o_requestmessage.Event = Me.RuleName Then
+                        Return True
+                    End If
+                End If
+            Else
+                ' Any non-event message of the same type matches, so this rule catches everything
+                ' of that type.
+                Return True
+            End If
+        End If
+        Return False
+    End Function
+End Class

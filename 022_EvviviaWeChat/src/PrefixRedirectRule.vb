@@ -1,0 +1,55 @@
+Public Class PrefixRedirectRule
+    Inherits RedirectRuleBase
+
+    Private _prefixlist As List(Of String)
+
+    Public Sub New(s_messagetype As String, s_rulename As String)
+        MyBase.RuleValue = "pr"
+        MyBase.MessageType = s_messagetype
+        MyBase.RuleName = s_rulename
+        ' The key joins "pr-" with the message type, so all prefix rules for one message type
+        ' share one key.
+        MyBase.RuleKey = "pr-" + s_messagetype
+        _prefixlist = New List(Of String)
+    End Sub
+
+    Public Overrides Sub AddRule(s_rulevalue As String)
+        _prefixlist.Add(s_rulevalue)
+    End Sub
+
+    ''' <summary>
+    ''' 检查消息是否符合规则
+    ''' </summary>
+    Public Overrides Function CheckRule(o_requestmessage As RequestMessageBase) As Boolean
+        If o_requestmessage.MsgType = MyBase.MessageType Then
+            If o_requestmessage.MsgType = WeChatMessageType.event.ToString Then
+                ' Of all events, only menu clicks can match. Other event kinds return False.
+                If TypeOf o_requestmessage Is MPRequestEventClick Then
+                    Dim click_o_requestmessage As MPRequestEventClick = DirectCast(o_requestmessage, MPRequestEventClick)
+                    ' Here RuleName holds the event name, and the prefixes are tested against
+                    ' EventKey, not text.
+                    If click_o_requestmessage.Event = Me.RuleName Then
+                        For Each s As String In _prefixlist
+                            ' An empty prefix matches every key. StartsWith with one argument uses
+                            ' culture-sensitive comparison.
+                            If click_o_requestmessage.EventKey.StartsWith(s) Then
+                                Return True
+                            End If
+                        Next
+
+                    End If
+                End If
+
+            Else
+                For Each s As String In _prefixlist
+                    ' Non-event messages test their ToString text against each prefix. The first
+                    ' hit ends the search.
+                    If o_requestmessage.ToString.StartsWith(s) Then
+                        Return True
+                    End If
+                Next
+            End If
+        End If
+        Return False
+    End Function
+End Class

@@ -1,0 +1,11 @@
+''' <summary>
+''' Shared base for account wrappers. Derived constructors assign ID and Secrect; this class never
+''' sets them.
+''' </summary>
+Friend MustInherit Class WeChatApi
+  Implements IWeChatApi
+
+  Protected Property ID As String
+  Protected Property Secrect As String
+
+End Class

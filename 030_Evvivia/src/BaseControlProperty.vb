@@ -1,0 +1,4 @@
+Partial Public Class BaseControlProperty
+  Inherits PropertyBase
+
+End Class

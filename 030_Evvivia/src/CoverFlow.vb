@@ -1,0 +1,4 @@
+Partial Public Class CoverFlow
+  Inherits ControlOutlook
+
+End Class

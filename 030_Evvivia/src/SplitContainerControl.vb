@@ -1,0 +1,4 @@
+Partial Public Class SplitContainerControl
+  Inherits ContainerControl
+
+End Class
