@@ -1,0 +1,62 @@
+' Test helper: answers the modal dialogs that a job opens (MessageBox, MsgBox, a dialog form)
+' so that no run waits for a person, and keeps what each one said.
+Imports System.Windows.Forms
+
+Public Module Dialogs
+
+    ''' <summary>The message (or, for a form, the title) of each modal dialog answered so far.</summary>
+    Public ReadOnly Shown As New List(Of String)
+    Private ReadOnly Answers As New Queue(Of Object)
+    Private Poll As Timer
+
+    ''' <summary>
+    ''' Queues the answers to the next modal dialogs, in order: a button's text to click, or a
+    ''' Sub(Form) that works the dialog. A dialog with no answer queued gets its first button.
+    ''' </summary>
+    Public Sub Answer(ParamArray replies As Object())
+        For Each a As Object In replies
+            Answers.Enqueue(a)
+        Next
+        Watch()
+    End Sub
+
+    ''' <summary>Forgets the dialogs shown and the answers not used; keeps answering.</summary>
+    Public Sub Reset()
+        Shown.Clear()
+        Answers.Clear()
+        Watch()
+    End Sub
+
+    Private Sub Watch()
+        If Poll IsNot Nothing Then Return
+        Poll = New Timer With {.Interval = 30}
+        AddHandler Poll.Tick, AddressOf Tick
+        Poll.Start()
+    End Sub
+
+    Private Sub Tick(sender As Object, e As EventArgs)
+        Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+        If dialog Is Nothing Then Return
+        Poll.Stop()
+        Try
+            Dim text As Reflection.FieldInfo = dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            Shown.Add(If(text IsNot Nothing, CStr(text.GetValue(dialog)), dialog.Text))
+            Dim a As Object = If(Answers.Count > 0, Answers.Dequeue(), Nothing)
+            If TypeOf a Is Action(Of Form) Then
+                DirectCast(a, Action(Of Form))(dialog)
+            Else
+                Dim buttons As List(Of Button) = AllControls(dialog).OfType(Of Button)().ToList()
+                Dim b As Button = If(a Is Nothing, buttons.FirstOrDefault(), buttons.FirstOrDefault(Function(x) x.Text.Replace("&", "") = CStr(a)))
+                If b IsNot Nothing Then b.PerformClick() Else dialog.Close()
+            End If
+        Finally
+            Poll.Start()
+        End Try
+    End Sub
+
+    ''' <summary>Every control on a form, nested ones included.</summary>
+    Public Function AllControls(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+End Module
