@@ -299,7 +299,7 @@ Public Class ZipFile
         ' Worked example: for "C:\Data\Sub\a.txt" the parent is "C:\Data\Sub", which splits
         ' into 3 segments. A StartPathLevel of 1 gives a level count of 2, so the entry keeps
         ' the folders from "Data" down.
-        Dim PathLevel As Integer = My.Computer.FileSystem.GetParentPath(FileName).Split(New Char() {"\"c}).Length - StartPathLevel
+        Dim PathLevel As Integer = My.Computer.FileSystem.GetParentPath(FileName).Split(New Char() {"\"c, "/"c}).Length - StartPathLevel
         ' This overload takes the file name and a path-level count, unlike the overload that
         ' takes a second string as the entry's new name.
         Me.Entries.Add(FileName, PathLevel)

@@ -8,6 +8,7 @@ Public Module Dialogs
     Public ReadOnly Shown As New List(Of String)
     Private ReadOnly Answers As New Queue(Of Object)
     Private Poll As Timer
+    Private Answering As Boolean
 
     ''' <summary>
     ''' Queues the answers to the next modal dialogs, in order: a button's text to click, or a
@@ -24,6 +25,7 @@ Public Module Dialogs
     Public Sub Reset()
         Shown.Clear()
         Answers.Clear()
+        Answering = False
         Watch()
     End Sub
 
@@ -36,22 +38,23 @@ Public Module Dialogs
 
     Private Sub Tick(sender As Object, e As EventArgs)
         Dim dialog As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
-        If dialog Is Nothing Then Return
-        Poll.Stop()
-        Try
-            Dim text As Reflection.FieldInfo = dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-            Shown.Add(If(text IsNot Nothing, CStr(text.GetValue(dialog)), dialog.Text))
-            Dim a As Object = If(Answers.Count > 0, Answers.Dequeue(), Nothing)
-            If TypeOf a Is Action(Of Form) Then
-                DirectCast(a, Action(Of Form))(dialog)
-            Else
-                Dim buttons As List(Of Button) = AllControls(dialog).OfType(Of Button)().ToList()
-                Dim b As Button = If(a Is Nothing, buttons.FirstOrDefault(), buttons.FirstOrDefault(Function(x) x.Text.Replace("&", "") = CStr(a)))
-                If b IsNot Nothing Then b.PerformClick() Else dialog.Close()
-            End If
-        Finally
-            Poll.Start()
-        End Try
+        If dialog Is Nothing OrElse Answering Then Return
+        Answering = True
+        Dim text As Reflection.FieldInfo = dialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Shown.Add(If(text IsNot Nothing, CStr(text.GetValue(dialog)), dialog.Text))
+        Dim a As Object = If(Answers.Count > 0, Answers.Dequeue(), Nothing)
+        ' The answer runs after this tick, so a dialog that it opens is answered in turn.
+        dialog.BeginInvoke(New Action(
+            Sub()
+                Answering = False
+                If TypeOf a Is [Delegate] Then
+                    DirectCast(a, [Delegate]).DynamicInvoke(dialog)
+                Else
+                    Dim buttons As List(Of Button) = AllControls(dialog).OfType(Of Button)().ToList()
+                    Dim b As Button = If(a Is Nothing, buttons.FirstOrDefault(), buttons.FirstOrDefault(Function(x) x.Text.Replace("&", "") = CStr(a)))
+                    If b IsNot Nothing Then b.PerformClick() Else dialog.Close()
+                End If
+            End Sub))
     End Sub
 
     ''' <summary>Every control on a form, nested ones included.</summary>
