@@ -1,0 +1,51 @@
+' Stand-in for the host's table grid: a DataGridView over the Table whose edits go through the
+' Table's edit path, so a person's edit raises the table events.
+Partial Public Class Table
+    Private _Grid As DataGridView
+
+    Public ReadOnly Property Grid As DataGridView
+        Get
+            If _Grid Is Nothing Then
+                _Grid = New DataGridView With {.DataSource = View, .AllowUserToAddRows = False, .Dock = DockStyle.Fill}
+                AddHandler _Grid.DataBindingComplete, Sub()
+                                                          _Grid.Columns("_Identify").Visible = False
+                                                          _Grid.Columns("_SortKey").Visible = False
+                                                      End Sub
+                AddHandler _Grid.CellBeginEdit, Sub(s, e) e.Cancel = Not PrepareEdit(e.RowIndex, ColName(e.ColumnIndex))
+                AddHandler _Grid.EditingControlShowing, AddressOf ShowComboList
+                AddHandler _Grid.CellValidating, AddressOf CheckCell
+                AddHandler _Grid.RowHeaderMouseDoubleClick, Sub(s, e) DoubleClickRowHeader(e.RowIndex)
+                AddHandler _Grid.CurrentCellChanged, Sub() If _Grid.CurrentCell IsNot Nothing Then Position = _Grid.CurrentCell.RowIndex
+                AddHandler _Grid.UserDeletingRow, Sub(s, e)
+                                                      e.Cancel = True
+                                                      Rows(e.Row.Index).DataRow.Delete()
+                                                  End Sub
+                AddHandler _Grid.DataError, Sub(s, e) e.ThrowException = False
+            End If
+            Return _Grid
+        End Get
+    End Property
+
+    Private Function ColName(index As Integer) As String
+        Return _Grid.Columns(index).DataPropertyName
+    End Function
+
+    ''' <summary>The cell editor offers the column's ComboList as its drop-down list.</summary>
+    Private Sub ShowComboList(sender As Object, e As DataGridViewEditingControlShowingEventArgs)
+        Dim box As TextBox = TryCast(e.Control, TextBox)
+        If box Is Nothing Then Return
+        Dim list As String = Cols(ColName(_Grid.CurrentCell.ColumnIndex)).ComboList
+        box.AutoCompleteCustomSource.Clear()
+        box.AutoCompleteCustomSource.AddRange(list.Split("|"c))
+        box.AutoCompleteSource = AutoCompleteSource.CustomSource
+        box.AutoCompleteMode = If(list > "", AutoCompleteMode.SuggestAppend, AutoCompleteMode.None)
+    End Sub
+
+    ''' <summary>Edited text goes to ValidateEdit before the grid writes it (through DataTable.Bound).</summary>
+    Private Sub CheckCell(sender As Object, e As DataGridViewCellValidatingEventArgs)
+        Dim text As String = CStr(e.FormattedValue)
+        If _Grid.IsCurrentCellInEditMode AndAlso text <> CStr(_Grid(e.ColumnIndex, e.RowIndex).FormattedValue) Then
+            e.Cancel = Not ValidateEdit(e.RowIndex, ColName(e.ColumnIndex), text)
+        End If
+    End Sub
+End Class

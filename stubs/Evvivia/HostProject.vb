@@ -1,0 +1,116 @@
+' Stand-in for the host's project loader: opens apps/<Application>/Project.xml with its SQLite
+' database and parts, and calls the UserCode handlers the file binds.
+Imports System.IO
+Imports System.Reflection
+Imports System.Runtime.ExceptionServices
+Imports Mono.Data.Sqlite
+
+Partial Public NotInheritable Class HostProject
+    ''' <summary>The project file's root element.</summary>
+    Public Shared Property Xml As XElement
+    ''' <summary>The application's database (&lt;Project Name&gt;.db beside the project file).</summary>
+    Friend Shared Property Connection As SqliteConnection
+    ''' <summary>The start program's main window, closed by Syscmd.Project.Exit.</summary>
+    Public Shared Property MainWindow As System.Windows.Forms.Form
+    Private Shared ReadOnly Parts As New Dictionary(Of String, Type)(StringComparer.OrdinalIgnoreCase)
+
+    ''' <summary>Opens the project in folder: database, tables, forms, then the project events.</summary>
+    Public Shared Sub Open(folder As String)
+        Close()
+        ProjectPath = Path.GetFullPath(folder).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
+        Xml = XElement.Load(ProjectPath & "Project.xml")
+        Connection = New SqliteConnection("Data Source=" & ProjectPath & Xml.@Name & ".db")
+        Connection.Open()
+        DataTables = New NamedSet(Of DataTable)
+        Tables = New NamedSet(Of Table)
+        Forms = New NamedSet(Of WinForm.Form)
+        CurrentTable = Nothing
+        For Each x As XElement In Xml.Elements("Table")
+            Dim dt As New DataTable(x)
+            DataTables.Add(dt)
+            Tables.Add(New Table(dt))
+        Next
+        For Each x As XElement In Xml.Elements("Form")
+            Forms.Add(New WinForm.Form(x))
+        Next
+        MainTable = Tables(If(Xml.@MainTable, Tables(0).Name))
+        RaiseProjectEvent("AfterOpenProject", New ProjectEventArgs)
+    End Sub
+
+    ''' <summary>Closes the open project: saves its tables, closes its forms and the main window.</summary>
+    Public Shared Sub Close()
+        If Connection Is Nothing Then Return
+        For Each dt As DataTable In DataTables
+            dt.Save()
+        Next
+        For Each f As WinForm.Form In Forms
+            f.Close()
+        Next
+        Dim w As System.Windows.Forms.Form = MainWindow
+        MainWindow = Nothing
+        If w IsNot Nothing Then w.Close()
+        Connection.Dispose()
+        Connection = Nothing
+    End Sub
+
+    ''' <summary>A command on the database; values become @p0, @p1 ...</summary>
+    Public Shared Function Sql(text As String, ParamArray values() As Object) As SqliteCommand
+        Dim cmd As New SqliteCommand(text, Connection)
+        For i As Integer = 0 To values.Length - 1
+            cmd.Parameters.AddWithValue("@p" & i, values(i))
+        Next
+        Return cmd
+    End Function
+
+    ''' <summary>The UserCode module of a part, loaded by assembly name (e.g. 015_part).</summary>
+    Public Shared Function UserCode(part As String) As Type
+        If Not Parts.ContainsKey(part) Then Parts(part) = Assembly.Load(part).GetTypes().First(Function(t) t.Name = "UserCode")
+        Return Parts(part)
+    End Function
+
+    ''' <summary>The UserCode method a handler name stands for: "part.Method".</summary>
+    Public Shared Function Bind(handler As String) As MethodInfo
+        Dim i As Integer = handler.LastIndexOf("."c)
+        Return UserCode(handler.Substring(0, i)).GetMethod(handler.Substring(i + 1))
+    End Function
+
+    ''' <summary>Calls a handler (none: nothing happens); a handler that takes no argument gets none.</summary>
+    Public Shared Function Invoke(m As MethodInfo, ParamArray args() As Object) As Object
+        If m Is Nothing Then Return Nothing
+        Try
+            Return m.Invoke(Nothing, If(m.GetParameters().Length = 0, New Object() {}, args))
+        Catch ex As TargetInvocationException
+            ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
+            Return Nothing
+        End Try
+    End Function
+
+    ''' <summary>Raises a table event: the method of that name in the table's part, if it has one.</summary>
+    Public Shared Sub Raise(part As String, eventName As String, e As EventArgs)
+        If part > "" Then Invoke(UserCode(part).GetMethod(eventName), e)
+    End Sub
+
+    ''' <summary>Raises a project event: each &lt;Event Name Handler&gt; of the project of that name.</summary>
+    Public Shared Sub RaiseProjectEvent(eventName As String, e As EventArgs)
+        For Each x As XElement In Xml.Elements("Event").Where(Function(v) v.@Name = eventName)
+            Invoke(Bind(x.@Handler), e)
+        Next
+    End Sub
+
+    ''' <summary>Binds the &lt;Event Name Handler&gt; children of x to the events of a form or control.</summary>
+    Friend Shared Sub BindEvents(target As Object, x As XElement, e As EventArgs)
+        For Each v As XElement In x.Elements("Event")
+            Dim ei As EventInfo = target.GetType().GetEvent(v.@Name)
+            Dim fire As New Fire With {.Handler = Bind(v.@Handler), .Args = e}
+            ei.AddEventHandler(target, [Delegate].CreateDelegate(ei.EventHandlerType, fire, GetType(Fire).GetMethod("Run")))
+        Next
+    End Sub
+
+    Private Class Fire
+        Public Handler As MethodInfo
+        Public Args As EventArgs
+        Public Sub Run(sender As Object, e As EventArgs)
+            Invoke(Handler, Args)
+        End Sub
+    End Class
+End Class

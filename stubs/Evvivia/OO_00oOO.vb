@@ -1,0 +1,25 @@
+' Stand-in for the host's global module: the globals the parts use bare, as Evvivia.X or through
+' an Import alias. HostProject.Open fills them from the project file.
+Public Module OO_00oOO
+    Public Property DataTables As New NamedSet(Of DataTable)
+    Public Property Tables As New NamedSet(Of Table)
+    Public Property Forms As New NamedSet(Of WinForm.Form)
+    Public Property Functions As New FunctionSet
+    Public Property MainTable As Table
+    Private _CurrentTable As Table
+
+    ''' <summary>The table the person works in; the main table unless another was set.</summary>
+    Public Property CurrentTable As Table
+        Get
+            Return If(_CurrentTable, MainTable)
+        End Get
+        Set(value As Table)
+            _CurrentTable = value
+        End Set
+    End Property
+
+    ''' <summary>The project's folder, ending with a separator.</summary>
+    Public Property ProjectPath As String = ""
+    Public ReadOnly Property Output As New OutputWindow
+    Public ReadOnly Property Syscmd As New SyscmdSet
+End Module

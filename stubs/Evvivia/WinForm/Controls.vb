@@ -1,0 +1,52 @@
+' Stand-in for the host's form control wrappers: each holds the WinForms control it shows
+' (BaseControl), placed and bound from the project file's <Control Type Name Left Top Width Height Text>.
+Namespace WinForm
+    Partial Public Class Control
+        Public ReadOnly Property BaseControl As System.Windows.Forms.Control
+        Public Property Form As Form
+        Public Property Name As String
+
+        Protected Sub New(c As System.Windows.Forms.Control)
+            BaseControl = c
+        End Sub
+
+        Friend Sub Init(f As Form, x As XElement)
+            Form = f
+            Name = x.@Name
+            BaseControl.Name = Name
+            BaseControl.SetBounds(CInt(If(x.@Left, "0")), CInt(If(x.@Top, "0")), CInt(If(x.@Width, "100")), CInt(If(x.@Height, "23")))
+            If x.@Text IsNot Nothing Then BaseControl.Text = x.@Text
+            HostProject.BindEvents(BaseControl, x, New ControlEventArgs With {.Form = f, .Sender = Me})
+        End Sub
+
+        Public Property Text As String
+            Get
+                Return BaseControl.Text
+            End Get
+            Set(value As String)
+                BaseControl.Text = value
+            End Set
+        End Property
+    End Class
+
+    Partial Public Class TextBox
+        Inherits Control
+        Public Sub New()
+            MyBase.New(New System.Windows.Forms.TextBox)
+        End Sub
+    End Class
+
+    Partial Public Class Label
+        Inherits Control
+        Public Sub New()
+            MyBase.New(New System.Windows.Forms.Label)
+        End Sub
+    End Class
+
+    Partial Public Class Button
+        Inherits Control
+        Public Sub New()
+            MyBase.New(New System.Windows.Forms.Button)
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,58 @@
+' Stand-in for the host's forms: a real WinForms form built from the project file's
+' <Form Name Text Width Height> with its <Control> children and <Event Name Handler> bindings.
+Namespace WinForm
+    Partial Public Class Form
+        Public ReadOnly Property Name As String
+        Public ReadOnly Property Controls As New NamedSet(Of Control)
+        ''' <summary>The WinForms form while it is open.</summary>
+        Public Property BaseForm As System.Windows.Forms.Form
+        Private ReadOnly Xml As XElement
+
+        Friend Sub New(x As XElement)
+            Xml = x
+            Name = x.@Name
+        End Sub
+
+        Public ReadOnly Property Opened As Boolean
+            Get
+                Return BaseForm IsNot Nothing AndAlso Not BaseForm.IsDisposed AndAlso BaseForm.Visible
+            End Get
+        End Property
+
+        Public Property Text As String
+            Get
+                Return If(Opened, BaseForm.Text, If(Xml.@Text, Name))
+            End Get
+            Set(value As String)
+                Xml.@Text = value
+                If Opened Then BaseForm.Text = value
+            End Set
+        End Property
+
+        ''' <summary>Builds and shows the form; at (x, y) on the screen unless a coordinate is Integer.MaxValue.</summary>
+        Public Sub Open(Optional x As Integer = Integer.MaxValue, Optional y As Integer = Integer.MaxValue)
+            If Opened Then
+                BaseForm.Activate()
+                Return
+            End If
+            BaseForm = New System.Windows.Forms.Form With {.Text = Text, .ClientSize = New Drawing.Size(CInt(If(Xml.@Width, "400")), CInt(If(Xml.@Height, "300")))}
+            Controls.Clear()
+            For Each c As XElement In Xml.Elements("Control")
+                Dim w As Control = CType(Activator.CreateInstance(Type.GetType("Evvivia.WinForm." & c.@Type)), Control)
+                w.Init(Me, c)
+                BaseForm.Controls.Add(w.BaseControl)
+                Controls.Add(w)
+            Next
+            HostProject.BindEvents(BaseForm, Xml, New FormEventArgs With {.Form = Me})
+            If x <> Integer.MaxValue AndAlso y <> Integer.MaxValue Then
+                BaseForm.StartPosition = FormStartPosition.Manual
+                BaseForm.Location = New Drawing.Point(x, y)
+            End If
+            BaseForm.Show()
+        End Sub
+
+        Public Sub Close()
+            If Opened Then BaseForm.Close()
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,54 @@
+' The host stand-in's main window: the main table's grid with a table switcher, row commands and
+' the project's forms. Closing it ends with Syscmd.Project.Exit.
+Imports Evvivia
+
+Public Class MainWindow
+    Inherits Form
+    Private ReadOnly Switcher As New ToolStripComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList}
+    Private ReadOnly Body As New Panel With {.Dock = DockStyle.Fill}
+
+    Public Sub New()
+        Text = HostProject.Xml.@Name
+        Size = New Size(900, 600)
+        HostProject.MainWindow = Me
+        Dim bar As New ToolStrip
+        bar.Items.Add(Switcher)
+        For Each t As Table In Tables
+            Switcher.Items.Add(t.Name)
+        Next
+        AddHandler Switcher.SelectedIndexChanged, Sub() ShowTable(Tables(Switcher.Text))
+        bar.Items.Add("新增行", Nothing, Sub() MainTable.AddNew())
+        bar.Items.Add("删除行", Nothing, Sub() MainTable.Current?.DataRow.Delete())
+        bar.Items.Add("上移", Nothing, Sub() MoveCurrent(-1))
+        bar.Items.Add("下移", Nothing, Sub() MoveCurrent(1))
+        bar.Items.Add("保存", Nothing, Sub() MainTable.Save())
+        Dim menu As New ToolStripDropDownButton("窗口")
+        For Each f As WinForm.Form In Forms
+            menu.DropDownItems.Add(f.Name, Nothing, Sub() f.Open())
+        Next
+        bar.Items.Add(menu)
+        Controls.Add(Body)
+        Controls.Add(bar)
+        Switcher.SelectedItem = MainTable.Name
+    End Sub
+
+    Private Sub ShowTable(t As Table)
+        MainTable = t
+        Body.Controls.Clear()
+        Body.Controls.Add(t.Grid)
+    End Sub
+
+    ''' <summary>Moves the current row up (-1) or down (1), as dragging it does.</summary>
+    Private Sub MoveCurrent(by As Integer)
+        Dim t As Table = MainTable, n As Integer = t.Position + by
+        If n < 0 OrElse n >= t.View.Count Then Return
+        t.MoveRow(t.Position, n)
+        If t.Grid.CurrentCell IsNot Nothing Then t.Grid.CurrentCell = t.Grid(t.Grid.CurrentCell.ColumnIndex, n)
+    End Sub
+
+    Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
+        MyBase.OnFormClosed(e)
+        HostProject.MainWindow = Nothing
+        Syscmd.Project.Exit()
+    End Sub
+End Class
