@@ -26,22 +26,28 @@ Partial Public NotInheritable Class HostProject
         Forms = New NamedSet(Of WinForm.Form)
         CurrentTable = Nothing
         For Each x As XElement In Xml.Elements("Table")
+            Dim e As New BeforeLoadInnerTableEventArgs With {.DataTableName = x.@Name}
+            RaiseProjectEvent("BeforeLoadInnerTable", e)
             Dim dt As New DataTable(x)
+            dt.LoadFilter = e.Filter
+            If e.Filter > "" Then dt.Load() ' the handler's filter decides which rows the table holds
             DataTables.Add(dt)
             Tables.Add(New Table(dt))
         Next
         For Each x As XElement In Xml.Elements("Form")
             Forms.Add(New WinForm.Form(x))
         Next
-        MainTable = Tables(If(Xml.@MainTable, Tables(0).Name))
+        _MainTable = Tables(If(Xml.@MainTable, Tables(0).Name))
         RaiseProjectEvent("AfterOpenProject", New ProjectEventArgs)
     End Sub
 
-    ''' <summary>Closes the open project: saves its tables, closes its forms and the main window.</summary>
+    ''' <summary>Closes the open project: BeforeCloseProject, saves its tables (unless SkipSave), closes its forms and the main window.</summary>
     Public Shared Sub Close()
         If Connection Is Nothing Then Return
+        Dim e As New BeforeCloseProjectEventArgs
+        RaiseProjectEvent("BeforeCloseProject", e)
         For Each dt As DataTable In DataTables
-            dt.Save()
+            If Not e.SkipSave Then dt.Save()
         Next
         For Each f As WinForm.Form In Forms
             f.Close()

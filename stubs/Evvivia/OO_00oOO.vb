@@ -5,7 +5,22 @@ Public Module OO_00oOO
     Public Property Tables As New NamedSet(Of Table)
     Public Property Forms As New NamedSet(Of WinForm.Form)
     Public Property Functions As New FunctionSet
+    Friend _MainTable As Table
+    ''' <summary>Host setting: the grid marks modified cells (the stand-in keeps the flag only).</summary>
+    Public Property MarkModifedCell As Boolean = True
+
+    ''' <summary>The table the main window shows; switching it raises MainTableChanging, then MainTableChanged.</summary>
     Public Property MainTable As Table
+        Get
+            Return _MainTable
+        End Get
+        Set(value As Table)
+            If value Is _MainTable Then Return
+            HostProject.RaiseProjectEvent("MainTableChanging", New MaintableChangingEventArgs With {.OldTableName = _MainTable?.Name, .NewTableName = value?.Name})
+            _MainTable = value
+            HostProject.RaiseProjectEvent("MainTableChanged", EventArgs.Empty)
+        End Set
+    End Property
     Private _CurrentTable As Table
 
     ''' <summary>The table the person works in; the main table unless another was set.</summary>
