@@ -10,7 +10,8 @@ Partial Public Class DataTable
     ''' <summary>The WHERE of the rows Load brings in; empty loads all.</summary>
     Public Property LoadFilter As String = ""
 
-    Friend Sub New(x As XElement)
+    ''' <summary>The table of the project file's element x, loading the rows of loadFilter.</summary>
+    Friend Sub New(x As XElement, loadFilter As String)
         Name = x.@Name
         Part = x.@Part
         BaseTable.TableName = Name
@@ -36,6 +37,7 @@ Partial Public Class DataTable
             Next
             Save()
         End If
+        Me.LoadFilter = If(loadFilter, "")
         Load()
         AddHandler BaseTable.ColumnChanging, AddressOf Bound
     End Sub

@@ -28,9 +28,7 @@ Partial Public NotInheritable Class HostProject
         For Each x As XElement In Xml.Elements("Table")
             Dim e As New BeforeLoadInnerTableEventArgs With {.DataTableName = x.@Name}
             RaiseProjectEvent("BeforeLoadInnerTable", e)
-            Dim dt As New DataTable(x)
-            dt.LoadFilter = e.Filter
-            If e.Filter > "" Then dt.Load() ' the handler's filter decides which rows the table holds
+            Dim dt As New DataTable(x, e.Filter)
             DataTables.Add(dt)
             Tables.Add(New Table(dt))
         Next
