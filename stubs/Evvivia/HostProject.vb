@@ -97,12 +97,14 @@ Partial Public NotInheritable Class HostProject
         Next
     End Sub
 
-    ''' <summary>Binds the &lt;Event Name Handler&gt; children of x to the events of a form or control.</summary>
-    Friend Shared Sub BindEvents(target As Object, x As XElement, e As EventArgs)
+    ''' <summary>Binds the &lt;Event Name Handler&gt; children of x to the events of a form or control.
+    ''' An event the host's wrapper declares itself (TopicBar.PageSelected) is bound on the wrapper.</summary>
+    Friend Shared Sub BindEvents(target As Object, x As XElement, e As EventArgs, Optional host As Object = Nothing)
         For Each v As XElement In x.Elements("Event")
-            Dim ei As EventInfo = target.GetType().GetEvent(v.@Name)
+            Dim src As Object = If(host?.GetType().GetEvent(v.@Name) IsNot Nothing, host, target)
+            Dim ei As EventInfo = src.GetType().GetEvent(v.@Name)
             Dim fire As New Fire With {.Handler = Bind(v.@Handler), .Args = e}
-            ei.AddEventHandler(target, [Delegate].CreateDelegate(ei.EventHandlerType, fire, GetType(Fire).GetMethod("Run")))
+            ei.AddEventHandler(src, [Delegate].CreateDelegate(ei.EventHandlerType, fire, GetType(Fire).GetMethod("Run")))
         Next
     End Sub
 
@@ -110,7 +112,7 @@ Partial Public NotInheritable Class HostProject
         Public Handler As MethodInfo
         Public Args As EventArgs
         Public Sub Run(sender As Object, e As EventArgs)
-            Invoke(Handler, Args)
+            Invoke(Handler, If(TypeOf e Is FormEventArgs, e, Args)) ' args the host raises (TopicPageEventArgs) go as they are
         End Sub
     End Class
 End Class

@@ -22,4 +22,5 @@ Public Module OO_00oOO
     Public Property ProjectPath As String = ""
     Public ReadOnly Property Output As New OutputWindow
     Public ReadOnly Property Syscmd As New SyscmdSet
+    Public ReadOnly Property FileSys As New FileSysHelper
 End Module

@@ -16,7 +16,7 @@ Namespace WinForm
             BaseControl.Name = Name
             BaseControl.SetBounds(CInt(If(x.@Left, "0")), CInt(If(x.@Top, "0")), CInt(If(x.@Width, "100")), CInt(If(x.@Height, "23")))
             If x.@Text IsNot Nothing Then BaseControl.Text = x.@Text
-            HostProject.BindEvents(BaseControl, x, New ControlEventArgs With {.Form = f, .Sender = Me})
+            HostProject.BindEvents(BaseControl, x, New ControlEventArgs With {.Form = f, .Sender = Me}, Me)
         End Sub
 
         Public Property Text As String

@@ -35,7 +35,7 @@ Namespace WinForm
                 BaseForm.Activate()
                 Return
             End If
-            BaseForm = New System.Windows.Forms.Form With {.Text = Text, .ClientSize = New Drawing.Size(CInt(If(Xml.@Width, "400")), CInt(If(Xml.@Height, "300")))}
+            BaseForm = New HostForm With {.Text = Text, .ClientSize = New Drawing.Size(CInt(If(Xml.@Width, "400")), CInt(If(Xml.@Height, "300")))}
             Controls.Clear()
             For Each c As XElement In Xml.Elements("Control")
                 Dim w As Control = CType(Activator.CreateInstance(Type.GetType("Evvivia.WinForm." & c.@Type)), Control)
