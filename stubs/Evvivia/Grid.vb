@@ -1,12 +1,12 @@
 ' Stand-in for the host's table grid: a DataGridView over the Table whose edits go through the
 ' Table's edit path, so a person's edit raises the table events.
 Partial Public Class Table
-    Private _Grid As DataGridView
+    Private _Grid As C1.Win.C1FlexGrid.C1FlexGrid
 
-    Public ReadOnly Property Grid As DataGridView
+    Public ReadOnly Property Grid As C1.Win.C1FlexGrid.C1FlexGrid
         Get
             If _Grid Is Nothing Then
-                _Grid = New DataGridView With {.DataSource = View, .AllowUserToAddRows = False, .Dock = DockStyle.Fill}
+                _Grid = New C1.Win.C1FlexGrid.C1FlexGrid With {.DataSource = View, .AllowUserToAddRows = False, .Dock = DockStyle.Fill}
                 AddHandler _Grid.DataBindingComplete, Sub()
                                                           _Grid.Columns("_Identify").Visible = False
                                                           _Grid.Columns("_SortKey").Visible = False
@@ -21,6 +21,10 @@ Partial Public Class Table
                                                       Rows(e.Row.Index).DataRow.Delete()
                                                   End Sub
                 AddHandler _Grid.DataError, Sub(s, e) e.ThrowException = False
+                AddHandler _Grid.CellPainting, AddressOf PaintCell
+                AddHandler _Grid.DataBindingComplete, AddressOf MarkNodes
+                ' Bound from the start, also when not on a form.
+                _Grid.BindingContext = New BindingContext
             End If
             Return _Grid
         End Get

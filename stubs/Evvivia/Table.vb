@@ -22,9 +22,9 @@ Partial Public Class Table
         Next
     End Sub
 
-    Public ReadOnly Property Rows As List(Of Row)
+    Public ReadOnly Property Rows As RowCollection
         Get
-            Return View.Cast(Of Data.DataRowView)().Select(Function(v) New Row With {.Table = Me, .DataRow = New DataRow(DataTable, v.Row)}).ToList()
+            Return New RowCollection(Me, View.Cast(Of Data.DataRowView)().Select(Function(v) New Row With {.Table = Me, .DataRow = New DataRow(DataTable, v.Row)}))
         End Get
     End Property
 

@@ -1,5 +1,5 @@
-' The host stand-in's main window: the main table's grid with a table switcher, row commands and
-' the project's forms. Closing it ends with Syscmd.Project.Exit.
+' The host stand-in's main window: the main table's grid with a table switcher, row commands, the
+' project's forms and its named functions. Closing it ends with Syscmd.Project.Exit.
 Imports Evvivia
 
 Public Class MainWindow
@@ -27,6 +27,11 @@ Public Class MainWindow
             menu.DropDownItems.Add(f.Name, Nothing, Sub() f.Open())
         Next
         bar.Items.Add(menu)
+        Dim fns As New ToolStripDropDownButton("函数")
+        For Each x As XElement In HostProject.Xml.Elements("Function")
+            fns.DropDownItems.Add(x.@Name, Nothing, Sub() Functions.Execute(x.@Name))
+        Next
+        bar.Items.Add(fns)
         Controls.Add(Body)
         Controls.Add(bar)
         Switcher.SelectedItem = MainTable.Name
