@@ -53,6 +53,8 @@ Public Class MainWindow
 
     Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
         MyBase.OnFormClosed(e)
+        ' Closed by the person: the project closes too (Project.Exit closes this window itself).
+        If HostProject.MainWindow IsNot Me Then Return
         HostProject.MainWindow = Nothing
         Syscmd.Project.Exit()
     End Sub

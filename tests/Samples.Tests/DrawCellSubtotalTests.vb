@@ -6,25 +6,13 @@ Imports Evvivia
 Imports Xunit
 
 Public Class DrawCellSubtotalTests
-    Implements IDisposable
+    Inherits SamplesProject
 
-    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
     Private ReadOnly Holder As New Form With {.Width = 400, .Height = 150}
 
-    Public Sub New()
-        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not Directory.Exists(Path.Combine(dir, "apps"))
-            dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar))
-        End While
-        Directory.CreateDirectory(Folder)
-        File.Copy(Path.Combine(dir, "apps", "Samples", "Project.xml"), Path.Combine(Folder, "Project.xml"))
-        HostProject.Open(Folder)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         Holder.Dispose()
-        Syscmd.Project.Exit()
-        Directory.Delete(Folder, True)
+        MyBase.Dispose()
     End Sub
 
     ''' <summary>Shows a table's grid on a form, as the main window does.</summary>

@@ -4,24 +4,7 @@ Imports Evvivia
 Imports Xunit
 
 Public Class ProjectEventsTests
-    Implements IDisposable
-
-    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
-
-    Public Sub New()
-        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not Directory.Exists(Path.Combine(dir, "apps"))
-            dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar))
-        End While
-        Directory.CreateDirectory(Folder)
-        File.Copy(Path.Combine(dir, "apps", "Samples", "Project.xml"), Path.Combine(Folder, "Project.xml"))
-        HostProject.Open(Folder)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Syscmd.Project.Exit()
-        Directory.Delete(Folder, True)
-    End Sub
+    Inherits SamplesProject
 
     <Fact>
     Public Sub Dynamic_table_opens_empty_nothing_is_saved_and_main_table_switches_run_the_handlers()

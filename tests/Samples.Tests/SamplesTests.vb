@@ -1,29 +1,10 @@
 ' The Samples application's jobs, through its project file as the start program opens it.
-Imports System.IO
+Imports System.Windows.Forms
 Imports Evvivia
 Imports Xunit
 
 Public Class SamplesTests
-    Implements IDisposable
-
-    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
-
-    Public Sub New()
-        ' A copy of the application, so its database is made outside the repo.
-        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not Directory.Exists(Path.Combine(dir, "apps"))
-            dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar))
-        End While
-        Directory.CreateDirectory(Folder)
-        File.Copy(Path.Combine(dir, "apps", "Samples", "Project.xml"), Path.Combine(Folder, "Project.xml"))
-        HostProject.Open(Folder)
-        Dialogs.Reset()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Syscmd.Project.Exit()
-        Directory.Delete(Folder, True)
-    End Sub
+    Inherits SamplesProject
 
     ''' <summary>Adds a row and sets its cells (column, value, column, value ...) as a person types them.</summary>
     Private Shared Function Add(table As String, ParamArray cells() As Object) As DataRow
@@ -113,4 +94,17 @@ Public Class SamplesTests
             "分布_100分以上", "分布_110分以上", "分布_120分以上", "分布_130分以上", "优秀率", "及格率"}
         Assert.Equal("142,58,103.75,1,0,0,0,1,0,0,1,1,0.25,0.75", String.Join(",", cols.Select(Function(c) CStr(r(c)))))
     End Sub
+    <Fact>
+    Public Sub Start_window_switches_tables_and_closing_it_closes_the_project()
+        Dim w As New EvviviaHost.MainWindow()
+        w.Show()
+        Assert.Contains(MainTable.Grid, Dialogs.AllControls(w))
+        CType(Dialogs.AllControls(w).OfType(Of ToolStrip)().First().Items(0), ToolStripComboBox).SelectedItem = "客户"
+        Assert.Equal("客户", MainTable.Name)
+        Assert.Contains(Tables("客户").Grid, Dialogs.AllControls(w))
+        Forms("返回").Open()
+        w.Close()
+        Assert.False(Forms("返回").Opened)
+    End Sub
+
 End Class

@@ -5,26 +5,7 @@ Imports Evvivia
 Imports Xunit
 
 Public Class TopicBarHelpTests
-    Implements IDisposable
-
-    Private ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
-
-    Public Sub New()
-        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not Directory.Exists(Path.Combine(dir, "apps"))
-            dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar))
-        End While
-        Directory.CreateDirectory(Folder)
-        For Each f As String In {"Project.xml", "Help.htm"}
-            File.Copy(Path.Combine(dir, "apps", "Samples", f), Path.Combine(Folder, f))
-        Next
-        HostProject.Open(Folder)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Syscmd.Project.Exit()
-        Directory.Delete(Folder, True)
-    End Sub
+    Inherits SamplesProject
 
     <Fact>
     Public Sub Topic_bar_keeps_only_the_last_selected_page_open()
