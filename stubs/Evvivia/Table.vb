@@ -80,13 +80,6 @@ Partial Public Class Table
         Return Not e.Cancel
     End Function
 
-    ''' <summary>A person's edit of a cell: PrepareEdit, ValidateEdit, then the value is written.</summary>
-    Public Function Edit(row As Integer, col As String, text As String) As Boolean
-        If Not PrepareEdit(row, col) OrElse Not ValidateEdit(row, col, text) Then Return False
-        Rows(row)(col) = text
-        Return True
-    End Function
-
     ''' <summary>Moves a row (renumbering _SortKey of the rows between), then raises AfterMoveRow.</summary>
     Public Sub MoveRow(oldIndex As Integer, newIndex As Integer)
         Dim rows As List(Of Row) = Me.Rows

@@ -8,21 +8,6 @@ Imports Xunit
 Public Class DrawCellSubtotalTests
     Inherits SamplesProject
 
-    Private ReadOnly Holder As New Form With {.Width = 400, .Height = 150}
-
-    Public Overrides Sub Dispose()
-        Holder.Dispose()
-        MyBase.Dispose()
-    End Sub
-
-    ''' <summary>Shows a table's grid on a form, as the main window does.</summary>
-    Private Function Shown(table As String) As DataGridView
-        Holder.Controls.Add(Tables(table).Grid)
-        Holder.Show()
-        Application.DoEvents()
-        Return Tables(table).Grid
-    End Function
-
     <Fact>
     Public Sub Progress_cells_paint_a_bar_and_text()
         Tables("项目进度").AddNew()

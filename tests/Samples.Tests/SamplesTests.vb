@@ -51,7 +51,7 @@ Public Class SamplesTests
         Assert.Equal(head & "01", r("客户ID"))
         Assert.Equal(head & "02", t.AddNew()("客户ID"))
         r("客户名称") = "甲"
-        Assert.True(t.Edit(0, "联系电话", "0755-12345678"))
+        Assert.True(Type("客户", 0, "联系电话", "0755-12345678"))
         Assert.Equal("0755-12345678", r("联系电话"))
         r("折扣") = 0.9
         Assert.Equal(1.0, r("折扣"))
@@ -64,10 +64,11 @@ Public Class SamplesTests
         Dim t As Table = Tables("客户")
         t.AddNew()("客户名称") = "甲"
         Dim r As Row = t.AddNew()
-        Assert.False(t.Edit(1, "联系电话", "12345"))
-        Assert.False(t.Edit(1, "联系电话", ""))
+        Assert.False(Type("客户", 1, "联系电话", "12345"))
+        Assert.True(Type("客户", 1, "联系电话", "13800001111"))
+        Assert.False(Type("客户", 1, "联系电话", ""))
         r("客户名称") = "甲"
-        Assert.Equal("", r("联系电话"))
+        Assert.Equal("13800001111", r("联系电话"))
         Assert.Equal("", r("客户名称"))
         Assert.Equal({"号码有误", "号码有误", "此客户已经存在!"}, Dialogs.Shown)
     End Sub
@@ -77,7 +78,7 @@ Public Class SamplesTests
         Dim t As Table = Tables("通讯地址")
         Dim r As Row = t.AddNew()
         r("省") = "广东"
-        Assert.True(t.Edit(0, "县市", "深圳"))
+        Assert.True(Type("通讯地址", 0, "县市", "深圳"))
         Assert.Equal("广州|深圳", t.Cols("县市").ComboList)
         Assert.Equal("0755,518000", r("区号") & "," & r("邮编"))
         r("省") = "湖南"
