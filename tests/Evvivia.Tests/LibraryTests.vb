@@ -16,11 +16,11 @@ Public Class LibraryTests
         Return dir
     End Function
 
-    ''' <summary>A dialog answer that does work, then clicks a button once the answer has returned.</summary>
+    ''' <summary>A dialog answer that does work, then clicks a button.</summary>
     Private Shared Function Work(act As Action(Of Form), button As String) As Action(Of Form)
         Return Sub(f As Form)
                    act(f)
-                   f.BeginInvoke(New Action(AddressOf CType(f.Controls(button), Button).PerformClick))
+                   CType(f.Controls(button), Button).PerformClick()
                End Sub
     End Function
 

@@ -1,6 +1,5 @@
 ' The Samples application's progress cells (012) and order subtotals (013).
 Imports System.Drawing
-Imports System.IO
 Imports System.Windows.Forms
 Imports Evvivia
 Imports Xunit

@@ -1,5 +1,4 @@
 ' 017's project events, raised by the host stand-in as it opens, switches and closes the Samples project.
-Imports System.IO
 Imports Evvivia
 Imports Xunit
 
