@@ -5,7 +5,11 @@ Imports Evvivia
 Imports Xunit
 
 Public Class DrawCellSubtotalTests
-    Inherits SamplesProject
+    Inherits AppProject
+
+    Public Sub New()
+        MyBase.New("Samples")
+    End Sub
 
     <Fact>
     Public Sub Progress_cells_paint_a_bar_and_text()

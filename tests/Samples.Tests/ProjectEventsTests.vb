@@ -3,7 +3,11 @@ Imports Evvivia
 Imports Xunit
 
 Public Class ProjectEventsTests
-    Inherits SamplesProject
+    Inherits AppProject
+
+    Public Sub New()
+        MyBase.New("Samples")
+    End Sub
 
     <Fact>
     Public Sub Dynamic_table_opens_empty_nothing_is_saved_and_main_table_switches_run_the_handlers()

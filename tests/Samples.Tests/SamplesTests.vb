@@ -4,7 +4,11 @@ Imports Evvivia
 Imports Xunit
 
 Public Class SamplesTests
-    Inherits SamplesProject
+    Inherits AppProject
+
+    Public Sub New()
+        MyBase.New("Samples")
+    End Sub
 
     ''' <summary>Adds a row and sets its cells (column, value, column, value ...) as a person types them.</summary>
     Private Shared Function Add(table As String, ParamArray cells() As Object) As DataRow

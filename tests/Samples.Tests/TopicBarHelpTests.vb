@@ -5,7 +5,11 @@ Imports Evvivia
 Imports Xunit
 
 Public Class TopicBarHelpTests
-    Inherits SamplesProject
+    Inherits AppProject
+
+    Public Sub New()
+        MyBase.New("Samples")
+    End Sub
 
     <Fact>
     Public Sub Topic_bar_keeps_only_the_last_selected_page_open()

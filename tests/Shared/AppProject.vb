@@ -1,26 +1,30 @@
-' Test base: each test opens its own copy of apps/Samples (so the database is made outside the
+' Test base: each test opens its own copy of an application under apps/ (so the database is made outside the
 ' repo) through the host stand-in, as the start program does, and closes it afterwards.
 Imports System.IO
 Imports System.Windows.Forms
 Imports Evvivia
 
-Public MustInherit Class SamplesProject
+Public MustInherit Class AppProject
     Implements IDisposable
 
     Protected ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
     Private ReadOnly Holder As New Form With {.Width = 400, .Height = 150}
 
-    Protected Sub New()
+    ''' <summary>Opens a copy of apps/&lt;application&gt;, its subfolders (Attachments ...) included.</summary>
+    Protected Sub New(application As String)
         Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
         While Not Directory.Exists(Path.Combine(dir, "apps"))
             dir = Path.GetDirectoryName(dir.TrimEnd(Path.DirectorySeparatorChar))
         End While
         Directory.CreateDirectory(Folder)
-        For Each f As String In Directory.GetFiles(Path.Combine(dir, "apps", "Samples")).Where(Function(x) Not x.EndsWith(".db"))
-            File.Copy(f, Path.Combine(Folder, Path.GetFileName(f)))
+        Dim app As String = Path.Combine(dir, "apps", application)
+        For Each f As String In Directory.GetFiles(app, "*", SearchOption.AllDirectories).Where(Function(x) Not x.EndsWith(".db"))
+            Dim copy As String = Path.Combine(Folder, f.Substring(app.Length + 1))
+            Directory.CreateDirectory(Path.GetDirectoryName(copy))
+            File.Copy(f, copy)
         Next
-        HostProject.Open(Folder)
         Dialogs.Reset()
+        HostProject.Open(Folder)
     End Sub
 
     ''' <summary>Shows a table's grid on a form, as the main window does.</summary>
