@@ -14,7 +14,13 @@ Partial Public Class Table
                 AddHandler _Grid.CellBeginEdit, Sub(s, e) e.Cancel = Not PrepareEdit(e.RowIndex, ColName(e.ColumnIndex))
                 AddHandler _Grid.EditingControlShowing, AddressOf ShowComboList
                 AddHandler _Grid.CellValidating, AddressOf CheckCell
-                AddHandler _Grid.RowHeaderMouseDoubleClick, Sub(s, e) DoubleClickRowHeader(e.RowIndex)
+                ' Mono reports a double-click on a row header as the grid's MouseDoubleClick only.
+                AddHandler _Grid.MouseDoubleClick, Sub(s, e)
+                                                       Dim hit As DataGridView.HitTestInfo = _Grid.HitTest(e.X, e.Y)
+                                                       If hit.Type = DataGridViewHitTestType.RowHeader Then DoubleClickRowHeader(hit.RowIndex)
+                                                   End Sub
+                ' An edit in progress is cancelled when a row goes, so that it lands in no other row.
+                AddHandler DataTable.BaseTable.RowDeleting, Sub() _Grid.CancelEdit()
                 AddHandler _Grid.CurrentCellChanged, Sub() If _Grid.CurrentCell IsNot Nothing Then Position = _Grid.CurrentCell.RowIndex
                 AddHandler _Grid.UserDeletingRow, Sub(s, e)
                                                       e.Cancel = True

@@ -36,6 +36,23 @@ Public Class SamplesTests
     End Sub
 
     <Fact>
+    Public Sub Deleting_a_row_while_a_cell_is_edited_leaves_the_other_rows_as_they_are()
+        For Each v As Integer In {50, 120, 30}
+            Add("流水账", "支出", v)
+        Next
+        Dim w As New EvviviaHost.MainWindow()
+        w.Show()
+        Dim g As DataGridView = MainTable.Grid
+        g.CurrentCell = g("支出", 1)
+        g.BeginEdit(True)
+        Dialogs.AllControls(w).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "删除行").PerformClick()
+        g.CurrentCell = g("收入", 0)
+        Tables("流水账").Save()
+        Assert.Equal("50,30", Column("流水账", "支出"))
+        w.Close()
+    End Sub
+
+    <Fact>
     Public Sub Stock_balances_per_product()
         Add("出入库", "产品", "A", "入库", 10)
         Add("出入库", "产品", "B", "入库", 7)
@@ -59,7 +76,7 @@ Public Class SamplesTests
         Assert.Equal("0755-12345678", r("联系电话"))
         r("折扣") = 0.9
         Assert.Equal(1.0, r("折扣"))
-        t.DoubleClickRowHeader(0)
+        DoubleClickRowHeader(Shown("客户"), 0)
         Assert.True(Forms("修改客户").Opened)
     End Sub
 

@@ -46,6 +46,17 @@ Public MustInherit Class AppProject
         Return False
     End Function
 
+    ''' <summary>Double-clicks a row's header in a grid: the mouse messages the display sends, to the grid itself.</summary>
+    Protected Shared Sub DoubleClickRowHeader(g As DataGridView, row As Integer)
+        Dim r As Drawing.Rectangle = g.GetRowDisplayRectangle(row, False)
+        Dim at As IntPtr = CType((r.Top + r.Height \ 2) << 16 Or (g.RowHeadersWidth \ 2), IntPtr)
+        Dim wndProc As Reflection.MethodInfo = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each msg As Integer In {&H201, &H202, &H203, &H202} ' button down, up, double-click, up
+            wndProc.Invoke(g, {Message.Create(g.Handle, msg, CType(If(msg = &H202, 0, 1), IntPtr), at)})
+        Next
+        Application.DoEvents()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Holder.Dispose()
         Syscmd.Project.Exit()
