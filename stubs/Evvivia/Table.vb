@@ -80,8 +80,14 @@ Partial Public Class Table
         Return Not e.Cancel
     End Function
 
-    ''' <summary>Moves a row (renumbering _SortKey of the rows between), then raises AfterMoveRow.</summary>
+    ''' <summary>Moves a row, then raises AfterMoveRow.</summary>
     Public Sub MoveRow(oldIndex As Integer, newIndex As Integer)
+        Reorder(oldIndex, newIndex)
+        HostProject.Raise(DataTable.Part, "AfterMoveRow", New MoveRowEventArgs With {.Table = Me, .OldIndex = oldIndex, .NewIndex = newIndex})
+    End Sub
+
+    ''' <summary>Moves a row, renumbering _SortKey of the rows between, and makes it the current one.</summary>
+    Friend Sub Reorder(oldIndex As Integer, newIndex As Integer)
         Dim rows As List(Of Row) = Me.Rows
         Dim keys As List(Of Object) = rows.Select(Function(r) r("_SortKey")).ToList()
         Dim moved As Row = rows(oldIndex)
@@ -91,7 +97,6 @@ Partial Public Class Table
             rows(i).DataRow.BaseRow("_SortKey") = keys(i)
         Next
         Position = newIndex
-        HostProject.Raise(DataTable.Part, "AfterMoveRow", New MoveRowEventArgs With {.Table = Me, .OldIndex = oldIndex, .NewIndex = newIndex})
     End Sub
 
     ''' <summary>A double click on a row's header.</summary>

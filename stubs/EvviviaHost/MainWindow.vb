@@ -19,8 +19,8 @@ Public Class MainWindow
         AddHandler Switcher.SelectedIndexChanged, Sub() ShowTable(Tables(Switcher.Text))
         bar.Items.Add("新增行", Nothing, Sub() MainTable.AddNew())
         bar.Items.Add("删除行", Nothing, Sub() MainTable.Current?.DataRow.Delete())
-        bar.Items.Add("上移", Nothing, Sub() MoveCurrent(-1))
-        bar.Items.Add("下移", Nothing, Sub() MoveCurrent(1))
+        bar.Items.Add("上移", Nothing, Sub() Syscmd.Row.MoveUp())
+        bar.Items.Add("下移", Nothing, Sub() Syscmd.Row.MoveDown())
         bar.Items.Add("保存", Nothing, Sub() MainTable.Save())
         Dim menu As New ToolStripDropDownButton("窗口")
         For Each f As WinForm.Form In Forms
@@ -41,14 +41,6 @@ Public Class MainWindow
         MainTable = t
         Body.Controls.Clear()
         Body.Controls.Add(t.Grid)
-    End Sub
-
-    ''' <summary>Moves the current row up (-1) or down (1), as dragging it does.</summary>
-    Private Sub MoveCurrent(by As Integer)
-        Dim t As Table = MainTable, n As Integer = t.Position + by
-        If n < 0 OrElse n >= t.View.Count Then Return
-        t.MoveRow(t.Position, n)
-        If t.Grid.CurrentCell IsNot Nothing Then t.Grid.CurrentCell = t.Grid(t.Grid.CurrentCell.ColumnIndex, n)
     End Sub
 
     Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
