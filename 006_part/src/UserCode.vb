@@ -35,7 +35,7 @@ Public Module UserCode
         End If
 
         '非管理员用户则隐藏"配置栏按钮"组和"表标题"
-        If OO_00oOO.User.Type <> UserTypeEnum.Administrators Then
+        If OO_00oOO.User.Type <> UserTypeEnum.Administrator Then
             OO_00oOO.ConfigBar.Items("BTc").Visible = False
             OO_00oOO.TableCaptionVisible = False
         End If

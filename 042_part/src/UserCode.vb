@@ -246,7 +246,7 @@ Public Sub ASwBLzUwvE7DX4uJH(ByVal e As Evvivia.ControlEventArgs)
 
         Dim c As Integer = foldername.Length
 
-        Dim a As Integer = foldername.LastIndexOf("\")  '查找最后一个"\"的位置
+        Dim a As Integer = foldername.LastIndexOfAny({"\"c, "/"c})  '查找最后一个"\"或"/"的位置
 
         ' For "D:\a\proj" the length is 9 and the last "\" is at 4, so Right takes 9-4-1 = 4
         ' characters, "proj".

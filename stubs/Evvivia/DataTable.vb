@@ -21,7 +21,7 @@ Partial Public Class DataTable
         For Each c As XElement In x.Elements("Column")
             Dim t As String = If(c.@Type, "String")
             BaseTable.Columns.Add(c.@Name, Type.GetType("System." & If(t = "Integer", "Int32", If(t = "Date", "DateTime", t))))
-            DataCols.Add(New DataCol(Me, c.@Name))
+            DataCols.Add(New DataCol(Me, c.@Name) With {.Attach = c.@Button = "File"})
             ddl &= ", [" & c.@Name & "] " & If(t = "String", "TEXT", t)
         Next
         If CLng(HostProject.Sql("SELECT count(*) FROM sqlite_master WHERE type = 'table' AND name = @p0", Name).ExecuteScalar()) = 0 Then
@@ -121,9 +121,14 @@ Partial Public Class DataTable
         Return If(IsDBNull(v), Nothing, v)
     End Function
 
-    ''' <summary>The distinct non-empty values of col in the rows that match filter, as "a|b|c".</summary>
+    ''' <summary>GetValues as "a|b|c".</summary>
     Public Function GetComboListString(col As String, Optional filter As String = "", Optional sort As String = "") As String
-        Return String.Join("|", Me.Select(filter, sort).Select(Function(r) CStr(r(col))).Where(Function(s) s > "").Distinct())
+        Return String.Join("|", GetValues(col, filter, sort))
+    End Function
+
+    ''' <summary>The distinct non-empty values of col in the rows that match filter.</summary>
+    Public Function GetValues(col As String, Optional filter As String = "", Optional sort As String = "") As List(Of String)
+        Return Me.Select(filter, sort).Select(Function(r) CStr(r(col))).Where(Function(s) s > "").Distinct().ToList()
     End Function
 
     Public ReadOnly Property DataRows As List(Of DataRow)

@@ -6,7 +6,9 @@ Partial Public Class Table
     Public ReadOnly Property Grid As C1.Win.C1FlexGrid.C1FlexGrid
         Get
             If _Grid Is Nothing Then
-                _Grid = New C1.Win.C1FlexGrid.C1FlexGrid With {.DataSource = View, .AllowUserToAddRows = False, .Dock = DockStyle.Fill}
+                _Grid = New C1.Win.C1FlexGrid.C1FlexGrid With {.AllowUserToAddRows = False, .Dock = DockStyle.Fill}
+                AddButtonColumns()
+                _Grid.DataSource = View
                 AddHandler _Grid.DataBindingComplete, Sub()
                                                           _Grid.Columns("_Identify").Visible = False
                                                           _Grid.Columns("_SortKey").Visible = False
@@ -29,6 +31,7 @@ Partial Public Class Table
                 AddHandler _Grid.DataError, Sub(s, e) e.ThrowException = False
                 AddHandler _Grid.CellPainting, AddressOf PaintCell
                 AddHandler _Grid.DataBindingComplete, AddressOf MarkNodes
+                AddHandler _Grid.DataBindingComplete, Sub() MarkLevels()
                 ' Bound from the start, also when not on a form.
                 _Grid.BindingContext = New BindingContext
             End If

@@ -25,6 +25,9 @@ Partial Public NotInheritable Class HostProject
         Tables = New NamedSet(Of Table)
         Forms = New NamedSet(Of WinForm.Form)
         CurrentTable = Nothing
+        ApplicationTitle = Xml.@Name
+        TableCaptionVisible = True
+        ConfigBar.Load(Xml)
         For Each x As XElement In Xml.Elements("Table")
             Dim e As New BeforeLoadInnerTableEventArgs With {.DataTableName = x.@Name}
             RaiseProjectEvent("BeforeLoadInnerTable", e)
@@ -56,6 +59,13 @@ Partial Public NotInheritable Class HostProject
         Connection.Dispose()
         Connection = Nothing
     End Sub
+
+    ''' <summary>A project is open (a project event may have closed it again).</summary>
+    Public Shared ReadOnly Property IsOpen As Boolean
+        Get
+            Return Connection IsNot Nothing
+        End Get
+    End Property
 
     ''' <summary>A command on the database; values become @p0, @p1 ...</summary>
     Public Shared Function Sql(text As String, ParamArray values() As Object) As SqliteCommand

@@ -38,4 +38,32 @@ Public Module OO_00oOO
     Public ReadOnly Property Output As New OutputWindow
     Public ReadOnly Property Syscmd As New SyscmdSet
     Public ReadOnly Property FileSys As New FileSysHelper
+    Public ReadOnly Property ProjectConfig As New ProjectConfigSet
+    Public Property User As New UserInfo
+    Public ReadOnly Property ConfigBar As New ConfigBarSet
+    ''' <summary>The main window shows the table's caption above its grid.</summary>
+    Public Property TableCaptionVisible As Boolean = True
+    Private _ApplicationTitle As String
+
+    ''' <summary>The main window's title (at first the project's name).</summary>
+    Public Property ApplicationTitle As String
+        Get
+            Return _ApplicationTitle
+        End Get
+        Set(value As String)
+            _ApplicationTitle = value
+            If HostProject.MainWindow IsNot Nothing Then HostProject.MainWindow.Text = value
+        End Set
+    End Property
+
+    ''' <summary>This machine's id: 16 hex digits of the MD5 of /etc/machine-id (else of the machine's name).</summary>
+    Public ReadOnly Property ComputerId As String
+        Get
+            Dim f As String = "/etc/machine-id"
+            Dim id As String = If(IO.File.Exists(f), IO.File.ReadAllText(f).Trim(), Environment.MachineName)
+            Using md5 As Security.Cryptography.MD5 = Security.Cryptography.MD5.Create()
+                Return BitConverter.ToString(md5.ComputeHash(Text.Encoding.UTF8.GetBytes(id))).Replace("-", "").Substring(0, 16)
+            End Using
+        End Get
+    End Property
 End Module

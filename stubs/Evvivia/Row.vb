@@ -11,6 +11,11 @@ Partial Public Class Row
             DataRow(col) = value
         End Set
     End Property
+
+    ''' <summary>The row's index among the Table's rows.</summary>
+    Public Function Index() As Integer
+        Return Table.Rows.FindIndex(Function(r) r.DataRow.BaseRow Is DataRow.BaseRow)
+    End Function
 End Class
 
 Partial Public Class Col

@@ -19,6 +19,10 @@ End Class
 
 ''' <summary>Row commands on the current table's current row.</summary>
 Partial Public Class SyscmdRow
+    Public Sub Delete()
+        CurrentTable.Current?.DataRow.Delete()
+    End Sub
+
     ''' <summary>Adds a row in place of the current one, which moves down.</summary>
     Public Sub Insert()
         Dim t As Table = CurrentTable, at As Integer = t.Position
@@ -43,6 +47,10 @@ Partial Public Class SyscmdRow
 End Class
 
 Partial Public Class SyscmdFilter
+    Public Sub UnFilter()
+        CurrentTable.Filter = ""
+    End Sub
+
     Public Sub Advanced()
         Output.Show("Syscmd.Filter.Advanced")
     End Sub

@@ -6,9 +6,11 @@ Public Class MainWindow
     Inherits Form
     Private ReadOnly Switcher As New ToolStripComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList}
     Private ReadOnly Body As New Panel With {.Dock = DockStyle.Fill}
+    ''' <summary>The main table's caption, shown while TableCaptionVisible.</summary>
+    Private ReadOnly Caption As New Label With {.Dock = DockStyle.Top, .Height = 20}
 
     Public Sub New()
-        Text = HostProject.Xml.@Name
+        Text = ApplicationTitle
         Size = New Size(900, 600)
         HostProject.MainWindow = Me
         Dim bar As New ToolStrip
@@ -18,7 +20,7 @@ Public Class MainWindow
         Next
         AddHandler Switcher.SelectedIndexChanged, Sub() ShowTable(Tables(Switcher.Text))
         bar.Items.Add("新增行", Nothing, Sub() MainTable.AddNew())
-        bar.Items.Add("删除行", Nothing, Sub() MainTable.Current?.DataRow.Delete())
+        bar.Items.Add("删除行", Nothing, Sub() Syscmd.Row.Delete())
         bar.Items.Add("上移", Nothing, Sub() Syscmd.Row.MoveUp())
         bar.Items.Add("下移", Nothing, Sub() Syscmd.Row.MoveDown())
         bar.Items.Add("保存", Nothing, Sub() MainTable.Save())
@@ -32,13 +34,19 @@ Public Class MainWindow
             fns.DropDownItems.Add(x.@Name, Nothing, Sub() Functions.Execute(x.@Name))
         Next
         bar.Items.Add(fns)
+        For Each i As ToolStripItem In ConfigBar.Items.ToList()
+            bar.Items.Add(i)
+        Next
         Controls.Add(Body)
+        Controls.Add(Caption)
         Controls.Add(bar)
         Switcher.SelectedItem = MainTable.Name
     End Sub
 
     Private Sub ShowTable(t As Table)
         MainTable = t
+        Caption.Text = t.Name
+        Caption.Visible = TableCaptionVisible
         Body.Controls.Clear()
         Body.Controls.Add(t.Grid)
     End Sub

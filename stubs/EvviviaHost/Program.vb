@@ -4,6 +4,6 @@ Module Program
     Sub Main(args As String())
         Application.EnableVisualStyles()
         Evvivia.HostProject.Open(If(args.Length > 0, args(0), "."))
-        Application.Run(New MainWindow)
+        If Evvivia.HostProject.IsOpen Then Application.Run(New MainWindow)
     End Sub
 End Module

@@ -8,7 +8,7 @@ Public MustInherit Class AppProject
     Implements IDisposable
 
     Protected ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
-    Private ReadOnly Holder As New Form With {.Width = 400, .Height = 150}
+    Private ReadOnly Holder As New Form With {.Width = 1000, .Height = 300}
 
     ''' <summary>Opens a copy of apps/&lt;application&gt;, its subfolders (Attachments ...) included.</summary>
     Protected Sub New(application As String)
@@ -18,7 +18,7 @@ Public MustInherit Class AppProject
         End While
         Directory.CreateDirectory(Folder)
         Dim app As String = Path.Combine(dir, "apps", application)
-        For Each f As String In Directory.GetFiles(app, "*", SearchOption.AllDirectories).Where(Function(x) Not x.EndsWith(".db"))
+        For Each f As String In Directory.GetFiles(app, "*", SearchOption.AllDirectories).Where(Function(x) Not x.EndsWith(".db") AndAlso Not x.EndsWith(".cfg"))
             Dim copy As String = Path.Combine(Folder, f.Substring(app.Length + 1))
             Directory.CreateDirectory(Path.GetDirectoryName(copy))
             File.Copy(f, copy)
@@ -46,15 +46,24 @@ Public MustInherit Class AppProject
         Return False
     End Function
 
-    ''' <summary>Double-clicks a row's header in a grid: the mouse messages the display sends, to the grid itself.</summary>
-    Protected Shared Sub DoubleClickRowHeader(g As DataGridView, row As Integer)
-        Dim r As Drawing.Rectangle = g.GetRowDisplayRectangle(row, False)
-        Dim at As IntPtr = CType((r.Top + r.Height \ 2) << 16 Or (g.RowHeadersWidth \ 2), IntPtr)
+    ''' <summary>Clicks a point of a control (twice: a double-click) with the mouse messages the display sends, to the control itself.</summary>
+    Protected Shared Sub Click(c As Control, p As Drawing.Point, Optional twice As Boolean = False)
+        Dim at As IntPtr = CType(p.Y << 16 Or p.X, IntPtr)
         Dim wndProc As Reflection.MethodInfo = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        For Each msg As Integer In {&H201, &H202, &H203, &H202} ' button down, up, double-click, up
-            wndProc.Invoke(g, {Message.Create(g.Handle, msg, CType(If(msg = &H202, 0, 1), IntPtr), at)})
+        For Each msg As Integer In If(twice, {&H201, &H202, &H203, &H202}, {&H201, &H202}) ' button down, up (double-click, up)
+            wndProc.Invoke(c, {Message.Create(c.Handle, msg, CType(If(msg = &H202, 0, 1), IntPtr), at)})
         Next
         Application.DoEvents()
+    End Sub
+
+    Protected Shared Sub DoubleClickRowHeader(g As DataGridView, row As Integer)
+        Dim r As Drawing.Rectangle = g.GetRowDisplayRectangle(row, False)
+        Click(g, New Drawing.Point(g.RowHeadersWidth \ 2, r.Top + r.Height \ 2), True)
+    End Sub
+
+    Protected Shared Sub ClickCell(g As DataGridView, col As String, row As Integer)
+        Dim r As Drawing.Rectangle = g.GetCellDisplayRectangle(g.Columns(col).Index, row, False)
+        Click(g, New Drawing.Point(r.Left + r.Width \ 2, r.Top + r.Height \ 2))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

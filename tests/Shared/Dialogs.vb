@@ -57,6 +57,31 @@ Public Module Dialogs
             End Sub))
     End Sub
 
+    ''' <summary>An answer to a folder dialog: opens the folders of path one by one from the file system's root, selects the last and clicks OK.</summary>
+    Public Function PickFolder(path As String) As Action(Of Form)
+        Return Sub(dialog As Form)
+                   Dim tree As TreeView = AllControls(dialog).OfType(Of TreeView)().First()
+                   tree.Nodes(0).Expand()
+                   Dim computer As TreeNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "My Computer")
+                   computer.Expand()
+                   Dim node As TreeNode = computer.Nodes(0)
+                   For Each name As String In path.Split({"/"c}, StringSplitOptions.RemoveEmptyEntries)
+                       node.Expand()
+                       node = node.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = name)
+                   Next
+                   tree.SelectedNode = node
+                   AllControls(dialog).OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+               End Sub
+    End Function
+
+    ''' <summary>An answer to a file dialog: types the file's path and clicks Open.</summary>
+    Public Function PickFile(file As String) As Action(Of Form)
+        Return Sub(dialog As Form)
+                   AllControls(dialog).OfType(Of ComboBox)().ElementAt(1).Text = file
+                   AllControls(dialog).OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+               End Sub
+    End Function
+
     ''' <summary>Every control on a form, nested ones included.</summary>
     Public Function AllControls(parent As Control) As IEnumerable(Of Control)
         Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))

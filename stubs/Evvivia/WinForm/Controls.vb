@@ -16,6 +16,7 @@ Namespace WinForm
             BaseControl.Name = Name
             BaseControl.SetBounds(CInt(If(x.@Left, "0")), CInt(If(x.@Top, "0")), CInt(If(x.@Width, "100")), CInt(If(x.@Height, "23")))
             If x.@Text IsNot Nothing Then BaseControl.Text = x.@Text
+            If TypeOf Me Is ComboBox Then CType(Me, ComboBox).ComboList = x.@ComboList
             HostProject.BindEvents(BaseControl, x, New ControlEventArgs With {.Form = f, .Sender = Me}, Me)
         End Sub
 
@@ -25,6 +26,25 @@ Namespace WinForm
             End Get
             Set(value As String)
                 BaseControl.Text = value
+            End Set
+        End Property
+
+        ''' <summary>The control's value: its text ("" when set to Nothing).</summary>
+        Public Property Value As Object
+            Get
+                Return BaseControl.Text
+            End Get
+            Set(value As Object)
+                BaseControl.Text = CStr(value)
+            End Set
+        End Property
+
+        Public Property Visible As Boolean
+            Get
+                Return BaseControl.Visible
+            End Get
+            Set(value As Boolean)
+                BaseControl.Visible = value
             End Set
         End Property
     End Class
@@ -48,5 +68,25 @@ Namespace WinForm
         Public Sub New()
             MyBase.New(New System.Windows.Forms.Button)
         End Sub
+    End Class
+
+    Partial Public Class ComboBox
+        Inherits Control
+        Public Sub New()
+            MyBase.New(New System.Windows.Forms.ComboBox)
+        End Sub
+
+        ''' <summary>The values offered in the drop-down list, "a|b|c".</summary>
+        Public Property ComboList As String
+            Get
+                Return String.Join("|", CType(BaseControl, System.Windows.Forms.ComboBox).Items.Cast(Of Object)())
+            End Get
+            Set(value As String)
+                With CType(BaseControl, System.Windows.Forms.ComboBox).Items
+                    .Clear()
+                    If value > "" Then .AddRange(value.Split("|"c))
+                End With
+            End Set
+        End Property
     End Class
 End Namespace

@@ -6,7 +6,7 @@ Namespace WinForm
         Public ReadOnly Property Controls As New NamedSet(Of Control)
         ''' <summary>The WinForms form while it is open.</summary>
         Public Property BaseForm As System.Windows.Forms.Form
-        Private ReadOnly Xml As XElement
+        Friend ReadOnly Xml As XElement
 
         Friend Sub New(x As XElement)
             Xml = x

@@ -1,0 +1,20 @@
+' Stand-in for the host's crypto helper module (O0__0_O0): DES in CBC mode, its key and IV the
+' first 8 bytes of the MD5 of each key string; the cipher text is Base64.
+Imports System.Security.Cryptography
+Imports System.Text
+
+Public Module O0__0_O0
+    ''' <summary>The text that EncryptText(text, key, iv) made; "" when it cannot be decrypted with these keys.</summary>
+    Public Function DecryptText(text As String, key As String, iv As String) As String
+        Try
+            Using des As New DESCryptoServiceProvider, md5 As MD5 = MD5.Create()
+                Dim data As Byte() = Convert.FromBase64String(text)
+                Using t As ICryptoTransform = des.CreateDecryptor(md5.ComputeHash(Encoding.UTF8.GetBytes(key)).Take(8).ToArray(), md5.ComputeHash(Encoding.UTF8.GetBytes(iv)).Take(8).ToArray())
+                    Return Encoding.UTF8.GetString(t.TransformFinalBlock(data, 0, data.Length))
+                End Using
+            End Using
+        Catch ex As Exception When TypeOf ex Is FormatException OrElse TypeOf ex Is CryptographicException
+            Return ""
+        End Try
+    End Function
+End Module
