@@ -36,6 +36,9 @@ Partial Public NotInheritable Class HostProject
             Forms.Add(New WinForm.Form(x))
         Next
         _MainTable = Tables(If(Xml.@MainTable, Tables(0).Name))
+        RibbonTabs = New RibbonTabSet
+        ContextMenus = New ContextMenuSet
+        RibbonMenu.Load(Xml)
         RaiseProjectEvent("AfterOpenProject", New ProjectEventArgs)
     End Sub
 

@@ -38,4 +38,6 @@ Public Module OO_00oOO
     Public ReadOnly Property Output As New OutputWindow
     Public ReadOnly Property Syscmd As New SyscmdSet
     Public ReadOnly Property FileSys As New FileSysHelper
+    Public Property RibbonTabs As New RibbonTabSet
+    Public Property ContextMenus As New ContextMenuSet
 End Module

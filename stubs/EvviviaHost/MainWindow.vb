@@ -1,5 +1,5 @@
-' The host stand-in's main window: the main table's grid with a table switcher, row commands, the
-' project's forms and its named functions. Closing it ends with Syscmd.Project.Exit.
+' The host stand-in's main window: the ribbon, the main table's grid with a table switcher, row
+' commands, the project's forms and its named functions. Closing it ends with Syscmd.Project.Exit.
 Imports Evvivia
 
 Public Class MainWindow
@@ -34,6 +34,7 @@ Public Class MainWindow
         bar.Items.Add(fns)
         Controls.Add(Body)
         Controls.Add(bar)
+        Controls.Add(RibbonTabs.View)
         Switcher.SelectedItem = MainTable.Name
     End Sub
 

@@ -1,0 +1,438 @@
+' Stand-in for the host's ribbon and context menus (RibbonMenu's item types, the global RibbonTabs
+' and ContextMenus): plain items declared by a project file's <RibbonTab> and <ContextMenu>
+' elements, each shown as a ToolStrip item whose click, check and drop-down call the handlers
+' ("part.Method") bound to the item's events.
+Imports System.Reflection
+
+Partial Public Class RibbonMenu
+
+    ''' <summary>What raises events: a name, and the handlers bound to its events by the project file.</summary>
+    Public MustInherit Class Element
+        Public ReadOnly Property Name As String
+        Friend ReadOnly Handlers As New Dictionary(Of String, MethodInfo)(StringComparer.OrdinalIgnoreCase)
+
+        Protected Sub New(name As String)
+            Me.Name = name
+        End Sub
+
+        ''' <summary>Calls the handler bound to eventName, if any, with this element's event args.</summary>
+        Friend Sub Raise(eventName As String)
+            Dim m As MethodInfo = Nothing
+            If Handlers.TryGetValue(eventName, m) Then HostProject.Invoke(m, Args())
+        End Sub
+
+        ''' <summary>The type of event args its handlers get (set by each item type).</summary>
+        Protected ArgsType As Type = GetType(RibbonEventArgs)
+
+        Private Function Args() As RibbonEventArgs
+            Dim e As RibbonEventArgs = CType(Activator.CreateInstance(ArgsType), RibbonEventArgs)
+            e.Sender = Me
+            Return e
+        End Function
+    End Class
+
+    ''' <summary>A ribbon or menu item, shown as a ToolStrip item; a click raises Click.</summary>
+    Public MustInherit Class Item
+        Inherits Element
+        Friend ReadOnly View As ToolStripItem
+
+        Protected Sub New(name As String, Optional view As ToolStripItem = Nothing)
+            MyBase.New(name)
+            Me.View = If(view, New ToolStripMenuItem(name))
+            AddHandler Me.View.Click, Sub() Raise("Click")
+        End Sub
+
+        Public Property Text As String
+            Get
+                Return View.Text
+            End Get
+            Set(value As String)
+                View.Text = value
+            End Set
+        End Property
+
+        Public Property Visible As Boolean
+            Get
+                Return View.Available
+            End Get
+            Set(value As Boolean)
+                View.Available = value
+            End Set
+        End Property
+
+        Public Property Enabled As Boolean
+            Get
+                Return View.Enabled
+            End Get
+            Set(value As Boolean)
+                View.Enabled = value
+            End Set
+        End Property
+
+        ''' <summary>Makes a click flip the item's tick, whose change raises changed.</summary>
+        Protected Sub Checkable(changed As String)
+            DirectCast(View, ToolStripMenuItem).CheckOnClick = True
+            AddHandler DirectCast(View, ToolStripMenuItem).CheckedChanged, Sub() Raise(changed)
+        End Sub
+
+        Protected Property Ticked As Boolean
+            Get
+                Return DirectCast(View, ToolStripMenuItem).Checked
+            End Get
+            Set(value As Boolean)
+                DirectCast(View, ToolStripMenuItem).Checked = value
+            End Set
+        End Property
+
+        ''' <summary>Items of a drop-down: shown in the view's drop-down, which raises opening (then shows them) as it opens.</summary>
+        Protected Function DropDown(opening As String) As ItemSet
+            Dim v As ToolStripMenuItem = DirectCast(View, ToolStripMenuItem)
+            Dim items As ItemSet = Nothing
+            items = New ItemSet(Sub() items.Show(v.DropDownItems))
+            AddHandler v.DropDownOpening, Sub()
+                                              Raise(opening)
+                                              items.Show(v.DropDownItems)
+                                          End Sub
+            Return items
+        End Function
+    End Class
+
+    Public Class Button
+        Inherits Item
+
+        Public Sub New(name As String)
+            MyBase.New(name)
+            ArgsType = GetType(RibbonButtonEventArgs)
+        End Sub
+
+        Public Sub PerformClick()
+            View.PerformClick()
+        End Sub
+    End Class
+
+    ''' <summary>A button that stays pressed: a click flips Pressed; a change of Pressed raises PressedChanged.</summary>
+    Public Class ToggleButton
+        Inherits Item
+
+        Public Sub New(name As String)
+            MyBase.New(name)
+            ArgsType = GetType(RibbonToggleButtonEventArgs)
+            Checkable("PressedChanged")
+        End Sub
+
+        Public Property Pressed As Boolean
+            Get
+                Return Ticked
+            End Get
+            Set(value As Boolean)
+                Ticked = value
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>A check box: a click flips Checked; a change of Checked raises CheckedChanged.</summary>
+    Public Class CheckBox
+        Inherits Item
+
+        Public Sub New(name As String)
+            MyBase.New(name)
+            ArgsType = GetType(RibbonCheckBoxEventArgs)
+            Checkable("CheckedChanged")
+        End Sub
+
+        Public Property Checked As Boolean
+            Get
+                Return Ticked
+            End Get
+            Set(value As Boolean)
+                Ticked = value
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>A button with a drop-down of items; MouseEnter is raised as the drop-down opens.</summary>
+    Public Class MenuButton
+        Inherits Button
+        Public ReadOnly Property Items As ItemSet
+
+        Public Sub New(name As String)
+            MyBase.New(name)
+            ArgsType = GetType(RibbonMenuButtonEventArgs)
+            Items = DropDown("MouseEnter")
+        End Sub
+    End Class
+
+    ''' <summary>A button with a drop-down: a click on it raises Click, its drop-down holds Items.</summary>
+    Public Class SplitButton
+        Inherits MenuButton
+
+        Public Sub New(name As String)
+            MyBase.New(name)
+            ArgsType = GetType(RibbonSplitButtonEventArgs)
+        End Sub
+    End Class
+
+    ''' <summary>A drop-down list of items; DropDown is raised as it opens.</summary>
+    Public Class ComboBox
+        Inherits Item
+        Public ReadOnly Property Items As ItemSet
+
+        Public Sub New(name As String)
+            MyBase.New(name)
+            Items = DropDown("DropDown")
+        End Sub
+    End Class
+
+    Public Class Separator
+        Inherits Item
+
+        Public Sub New(name As String)
+            MyBase.New(name, New ToolStripSeparator)
+        End Sub
+    End Class
+
+    ''' <summary>A context menu's command; Delimiter puts a line before it.</summary>
+    Public Class ContextCommand
+        Inherits Item
+        Public Property Delimiter As Boolean
+
+        Public Sub New(name As String)
+            MyBase.New(name)
+            ArgsType = GetType(ContextCommandEventArgs)
+        End Sub
+    End Class
+
+    ''' <summary>A context menu's submenu; Popup is raised as it opens.</summary>
+    Public Class ContextCommandMenu
+        Inherits ContextCommand
+        Public ReadOnly Property Items As ItemSet
+
+        Public Sub New(name As String)
+            MyBase.New(name)
+            ArgsType = GetType(ContextCommandMenuEventArgs)
+            Items = DropDown("Popup")
+        End Sub
+    End Class
+
+    ''' <summary>A group of a tab: a label and its items on the tab's strip, then a line.</summary>
+    Public Class Group
+        Inherits Element
+        Public ReadOnly Property Items As ItemSet
+        Friend ReadOnly Label As New ToolStripLabel
+        Private ReadOnly Tab As Tab
+        Private _Visible As Boolean = True
+
+        Friend Sub New(name As String, tab As Tab)
+            MyBase.New(name)
+            Me.Tab = tab
+            Items = New ItemSet(AddressOf tab.Show)
+        End Sub
+
+        Public Property Text As String
+            Get
+                Return Label.Text
+            End Get
+            Set(value As String)
+                Label.Text = value
+            End Set
+        End Property
+
+        Public Property Visible As Boolean
+            Get
+                Return _Visible
+            End Get
+            Set(value As Boolean)
+                _Visible = value
+                Tab.Show()
+            End Set
+        End Property
+
+        Default Public ReadOnly Property Item(name As String) As Object
+            Get
+                Return Items(name)
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>A ribbon tab: a tab page with one strip holding its visible groups.</summary>
+    Public Class Tab
+        Inherits Element
+        Public ReadOnly Property Groups As New NamedSet(Of Group)
+        Friend ReadOnly View As New TabPage With {.Tag = Me}
+        Private ReadOnly Strip As New ToolStrip With {.Dock = DockStyle.Fill, .GripStyle = ToolStripGripStyle.Hidden}
+
+        Friend Sub New(name As String)
+            MyBase.New(name)
+            View.Text = name
+            View.Controls.Add(Strip)
+        End Sub
+
+        Public Property Text As String
+            Get
+                Return View.Text
+            End Get
+            Set(value As String)
+                View.Text = value
+            End Set
+        End Property
+
+        Default Public ReadOnly Property Item(name As String) As Group
+            Get
+                Return Groups(name)
+            End Get
+        End Property
+
+        ''' <summary>Puts its visible groups on the strip (once the tab is on the ribbon).</summary>
+        Friend Sub Show()
+            If Not RibbonTabs.Contains(Me) Then Return
+            Strip.Items.Clear()
+            For Each g As Group In Groups.Where(Function(x) x.Visible)
+                Strip.Items.Add(g.Label)
+                Strip.Items.AddRange(g.Items.Views())
+                Strip.Items.Add(New ToolStripSeparator)
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>A context menu, shown by a right click; Popup is raised as it opens.</summary>
+    Public Class ContextMenu
+        Inherits Element
+        Public ReadOnly Property Items As New ItemSet(Sub() Return)
+        Friend ReadOnly View As New ContextMenuStrip
+
+        Friend Sub New(name As String)
+            MyBase.New(name)
+            ArgsType = GetType(ContextMenuEventArgs)
+            AddHandler View.Opening, Sub()
+                                         Raise("Popup")
+                                         Items.Show(View.Items)
+                                     End Sub
+        End Sub
+    End Class
+
+    ''' <summary>The items of a group, drop-down or menu, by name; a change shows them anew.</summary>
+    Public Class ItemSet
+        Inherits NamedSet(Of Object)
+        Private ReadOnly Changed As Action
+
+        Friend Sub New(changed As Action)
+            Me.Changed = changed
+        End Sub
+
+        Protected Overrides Sub InsertItem(index As Integer, item As Object)
+            MyBase.InsertItem(index, item)
+            Changed()
+        End Sub
+
+        Protected Overrides Sub RemoveItem(index As Integer)
+            MyBase.RemoveItem(index)
+            Changed()
+        End Sub
+
+        Protected Overrides Sub ClearItems()
+            MyBase.ClearItems()
+            Changed()
+        End Sub
+
+        ''' <summary>Adds a context command, with or without a line before it.</summary>
+        Public Overloads Sub Add(item As ContextCommand, delimiter As Boolean)
+            item.Delimiter = delimiter
+            Add(item)
+        End Sub
+
+        ''' <summary>The items' views, a line before each command with Delimiter.</summary>
+        Friend Function Views() As ToolStripItem()
+            Dim list As New List(Of ToolStripItem)
+            For Each i As Item In Me
+                If TypeOf i Is ContextCommand AndAlso DirectCast(i, ContextCommand).Delimiter Then list.Add(New ToolStripSeparator With {.Available = i.Visible})
+                list.Add(i.View)
+            Next
+            Return list.ToArray()
+        End Function
+
+        ''' <summary>Puts the items' views into a strip or drop-down (an item shared by two menus moves to the one opening).</summary>
+        Friend Sub Show(target As ToolStripItemCollection)
+            target.Clear()
+            target.AddRange(Views())
+        End Sub
+    End Class
+
+    ''' <summary>Adds the ribbon tabs and context menus that a project file (or the system menu) declares:
+    ''' &lt;RibbonTab Name Text&gt;&lt;Group Name Text&gt;&lt;Button Name Text Click="part.Method"/&gt;... and
+    ''' &lt;ContextMenu Name Popup&gt;&lt;ContextCommand Name Text Click/&gt;...; an element's other attributes bind its events.</summary>
+    Friend Shared Sub Load(x As XElement)
+        For Each t As XElement In x.Elements("RibbonTab")
+            Dim tab As Tab = If(RibbonTabs.Contains(t.@Name), RibbonTabs(t.@Name), New Tab(t.@Name))
+            Bind(tab, t)
+            For Each g As XElement In t.Elements("Group")
+                Dim grp As New Group(g.@Name, tab)
+                Bind(grp, g)
+                tab.Groups.Add(grp)
+                AddItems(grp.Items, g)
+            Next
+            If Not RibbonTabs.Contains(tab) Then RibbonTabs.Add(tab)
+            tab.Show()
+        Next
+        For Each c As XElement In x.Elements("ContextMenu")
+            Dim menu As New ContextMenu(c.@Name)
+            Bind(menu, c)
+            AddItems(menu.Items, c)
+            ContextMenus.Items.Add(menu)
+        Next
+    End Sub
+
+    ''' <summary>Adds an item of each child element (its type named by the element), with its own items.</summary>
+    Friend Shared Sub AddItems(items As ItemSet, x As XElement)
+        For Each e As XElement In x.Elements()
+            Dim i As Item = CType(Activator.CreateInstance(GetType(RibbonMenu).GetNestedType(e.Name.LocalName), e.@Name), Item)
+            Bind(i, e)
+            If e.HasElements Then AddItems(CType(CallByName(i, "Items", CallType.Get), ItemSet), e)
+            items.Add(i)
+        Next
+    End Sub
+
+    ''' <summary>Text, Pressed and Checked set the element; every other attribute but Name binds the event it names to a handler.</summary>
+    Private Shared Sub Bind(target As Element, x As XElement)
+        For Each a As XAttribute In x.Attributes()
+            Select Case a.Name.LocalName
+                Case "Name"
+                Case "Text", "Pressed", "Checked"
+                    CallByName(target, a.Name.LocalName, CallType.Let, a.Value)
+                Case Else
+                    target.Handlers(a.Name.LocalName) = HostProject.Bind(a.Value)
+            End Select
+        Next
+    End Sub
+End Class
+
+''' <summary>The ribbon's tabs by name (the global RibbonTabs), shown as a tab control.</summary>
+Partial Public Class RibbonTabSet
+    Inherits NamedSet(Of RibbonMenu.Tab)
+    Public ReadOnly Property View As New TabControl With {.Dock = DockStyle.Top, .Height = 60}
+
+    Protected Overrides Sub InsertItem(index As Integer, item As RibbonMenu.Tab)
+        MyBase.InsertItem(index, item)
+        View.TabPages.Add(item.View)
+    End Sub
+
+    ''' <summary>The tab shown; Nothing when there is none.</summary>
+    Public Property SelectedTab As RibbonMenu.Tab
+        Get
+            Return CType(View.SelectedTab?.Tag, RibbonMenu.Tab)
+        End Get
+        Set(value As RibbonMenu.Tab)
+            View.SelectedTab = value.View
+        End Set
+    End Property
+End Class
+
+''' <summary>The context menus by name (the global ContextMenus).</summary>
+Partial Public Class ContextMenuSet
+    Public ReadOnly Property Items As New NamedSet(Of RibbonMenu.ContextMenu)
+
+    Default Public ReadOnly Property Item(name As String) As RibbonMenu.ContextMenu
+        Get
+            Return Items(name)
+        End Get
+    End Property
+End Class
