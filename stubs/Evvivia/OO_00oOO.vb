@@ -66,4 +66,6 @@ Public Module OO_00oOO
             End Using
         End Get
     End Property
+    Public Property RibbonTabs As New RibbonTabSet
+    Public Property ContextMenus As New ContextMenuSet
 End Module
