@@ -122,6 +122,31 @@ Public Class DocumentsTests
     End Sub
 
     <Fact>
+    Public Sub Ribbon_opens_and_forgets_the_path_saves_all_and_exports()
+        Dim w As New EvviviaHost.MainWindow()
+        w.Show()
+        Dim ribbon As Func(Of String, ToolStripItem) = Function(text) Dialogs.AllControls(w).OfType(Of ToolStrip)().SelectMany(Function(s) s.Items.Cast(Of ToolStripItem)()).First(Function(i) i.Text = text)
+        Forms("路径").Close()
+        ribbon("存储路径").PerformClick()
+        Assert.True(Forms("路径").Opened)
+        Store()
+        ribbon("清除路径").PerformClick()
+        Assert.Equal("", ProjectConfig.GetConfigValue("mypath", "wu"))
+        Tables("资料").AddNew()("编号") = "9"
+        Tables("备忘录").AddNew()("备忘事项") = "会议"
+        ribbon("全部保存").PerformClick()
+        Dim out As New StringWriter
+        Console.SetOut(out)
+        ribbon("导出到Excel").PerformClick()
+        Console.SetOut(New StreamWriter(Console.OpenStandardOutput()) With {.AutoFlush = True})
+        Assert.Equal("Syscmd.Project.ExportToExcel", out.ToString().Trim())
+        DataTables("资料").Load()
+        DataTables("备忘录").Load()
+        Assert.Equal("9|会议", DataTables("资料").DataRows(0)("编号") & "|" & DataTables("备忘录").DataRows(0)("备忘事项"))
+        w.Close()
+    End Sub
+
+    <Fact>
     Public Sub Entries_are_numbered_under_their_catalogue_and_shown_as_a_tree()
         Dim g As DataGridView = Shown("资料")
         Press("主窗口", "增加内容")
