@@ -28,6 +28,7 @@ Partial Public NotInheritable Class HostProject
         ApplicationTitle = Xml.@Name
         TableCaptionVisible = True
         ConfigBar.Load(Xml)
+        Connections.Load(Xml)
         For Each x As XElement In Xml.Elements("Table")
             Dim e As New BeforeLoadInnerTableEventArgs With {.DataTableName = x.@Name}
             RaiseProjectEvent("BeforeLoadInnerTable", e)

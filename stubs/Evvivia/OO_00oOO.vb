@@ -39,6 +39,7 @@ Public Module OO_00oOO
     Public ReadOnly Property Syscmd As New SyscmdSet
     Public ReadOnly Property FileSys As New FileSysHelper
     Public ReadOnly Property ProjectConfig As New ProjectConfigSet
+    Public ReadOnly Property Connections As New ConnectionSet
     Public Property User As New UserInfo
     Public ReadOnly Property ConfigBar As New ConfigBarSet
     ''' <summary>The main window shows the table's caption above its grid.</summary>
