@@ -83,8 +83,12 @@ Partial Public Class DataTable
 
     ''' <summary>Writes the added, changed and deleted rows back; a new row gets its _Identify.</summary>
     Public Sub Save()
+        SaveRows(BaseTable.Rows.Cast(Of System.Data.DataRow)().ToList())
+    End Sub
+
+    Friend Sub SaveRows(rows As IEnumerable(Of System.Data.DataRow))
         Dim cols As List(Of String) = BaseTable.Columns.Cast(Of Data.DataColumn)().Skip(1).Select(Function(c) "[" & c.ColumnName & "]").ToList()
-        For Each dr As System.Data.DataRow In BaseTable.Rows.Cast(Of System.Data.DataRow)().ToList()
+        For Each dr As System.Data.DataRow In rows
             If dr.RowState = Data.DataRowState.Deleted Then
                 HostProject.Sql("DELETE FROM [" & Name & "] WHERE _Identify = @p0", dr("_Identify", Data.DataRowVersion.Original)).ExecuteNonQuery()
             ElseIf dr.RowState <> Data.DataRowState.Unchanged Then
