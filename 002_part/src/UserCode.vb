@@ -86,7 +86,7 @@ Public Module UserCode
 
         End If
         Select Case e.DataCol.Name
-            Case "单价", "数量"
+            Case "采购单价", "数量"
                 e.DataRow("金额") = e.DataRow("采购单价") * e.DataRow("数量")
         End Select
 

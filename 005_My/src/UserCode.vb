@@ -17,9 +17,10 @@ Public Module UserCode
             Dim str As String = FileSys.ReadAllText(Excelfile, System.Text.Encoding.Default)
 
 
-            ' Line breaks become record separators, and one wide character becomes a comma so the
-            ' size split below finds it.
-            str = str.Replace(vbLf, "").Replace(vbCr, ";").Replace(Chr(-23636), ",")
+            ' Line breaks become record separators, and the full-width comma becomes a comma so the
+            ' size split below finds it. ChrW(&HFF0C) is that comma on every machine; Chr(-23636)
+            ' named it by its GBK code and failed where the ANSI code page is not 936.
+            str = str.Replace(vbLf, "").Replace(vbCr, ";").Replace(ChrW(&HFF0C), ",")
 
 
             Dim A() As String = str.Split(";")

@@ -6,7 +6,8 @@ Imports System.IO
 
 Partial Public Class Table
     Private Sub AddButtonColumns()
-        For Each c As XElement In HostProject.Xml.Elements("Table").First(Function(x) x.@Name = Name).Elements("Column").Where(Function(x) x.@Button IsNot Nothing)
+        ' A related table has its child table's columns; a table the project file does not declare has none.
+        For Each c As XElement In HostProject.Xml.Elements("Table").Where(Function(x) x.@Name = DataTable.Name).Elements("Column").Where(Function(x) x.@Button IsNot Nothing)
             _Grid.Columns.Add(New DataGridViewButtonColumn With {.Name = c.@Name, .DataPropertyName = c.@Name, .HeaderText = c.@Name})
         Next
         AddHandler _Grid.CellContentClick, Sub(s, e) If e.RowIndex >= 0 AndAlso TypeOf _Grid.Columns(e.ColumnIndex) Is DataGridViewButtonColumn Then ClickCellButton(e.RowIndex, ColName(e.ColumnIndex))

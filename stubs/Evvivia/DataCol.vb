@@ -11,7 +11,12 @@ Partial Public Class DataCol
     ''' <summary>Raises DataColChanged for this column on each row that matches filter, in row order.</summary>
     Public Sub RaiseDataColChanged(Optional filter As String = "")
         For Each r As DataRow In DataTable.Select(filter)
-            HostProject.Raise(DataTable.Part, "DataColChanged", New DataColEventArgs With {.DataTable = DataTable, .DataRow = r, .DataCol = Me, .OldValue = r(Name), .NewValue = r(Name)})
+            RaiseDataColChanged(r)
         Next
+    End Sub
+
+    ''' <summary>Raises DataColChanged for this column on one row.</summary>
+    Public Sub RaiseDataColChanged(r As DataRow)
+        HostProject.Raise(DataTable.Part, "DataColChanged", New DataColEventArgs With {.DataTable = DataTable, .DataRow = r, .DataCol = Me, .OldValue = r(Name), .NewValue = r(Name)})
     End Sub
 End Class

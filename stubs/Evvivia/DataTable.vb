@@ -69,15 +69,20 @@ Partial Public Class DataTable
     Public Sub Load()
         BaseTable.Clear()
         Using r As Data.IDataReader = HostProject.Sql("SELECT * FROM [" & Name & "]" & If(LoadFilter > "", " WHERE " & LoadFilter, "") & " ORDER BY _SortKey").ExecuteReader()
-            While r.Read()
-                Dim dr As System.Data.DataRow = BaseTable.NewRow()
-                For i As Integer = 0 To r.FieldCount - 1
-                    Dim c As Data.DataColumn = BaseTable.Columns(r.GetName(i))
-                    If c IsNot Nothing AndAlso Not r.IsDBNull(i) Then dr(c) = Convert.ChangeType(r.GetValue(i), c.DataType)
-                Next
-                BaseTable.Rows.Add(dr)
-            End While
+            ReadRows(r)
         End Using
+    End Sub
+
+    ''' <summary>Adds the rows a reader reads as loaded (unchanged) rows.</summary>
+    Friend Sub ReadRows(r As Data.IDataReader)
+        While r.Read()
+            Dim dr As System.Data.DataRow = BaseTable.NewRow()
+            For i As Integer = 0 To r.FieldCount - 1
+                Dim c As Data.DataColumn = BaseTable.Columns(r.GetName(i))
+                If c IsNot Nothing AndAlso Not r.IsDBNull(i) Then dr(c) = Convert.ChangeType(r.GetValue(i), c.DataType)
+            Next
+            BaseTable.Rows.Add(dr)
+        End While
         BaseTable.AcceptChanges()
     End Sub
 
@@ -143,13 +148,22 @@ Partial Public Class DataTable
 
     ''' <summary>Adds a row as the last one: DataRowAdding (may cancel), then DataRowAdded.</summary>
     Public Function AddNew() As DataRow
-        Dim e As New DataRowEventArgs With {.DataTable = Me}
+        Return AddRow(Nothing)
+    End Function
+
+    ''' <summary>
+    ''' Adds a row as the last one: the new row has the values init writes (a related table's key)
+    ''' before DataRowAdding, which sees the row and may cancel; then it joins the table and
+    ''' DataRowAdded is raised. Its _Identify stays empty until it is saved.
+    ''' </summary>
+    Friend Function AddRow(init As Action(Of System.Data.DataRow)) As DataRow
+        Dim dr As System.Data.DataRow = BaseTable.NewRow()
+        init?.Invoke(dr)
+        Dim e As New DataRowEventArgs With {.DataTable = Me, .DataRow = New DataRow(Me, dr)}
         HostProject.Raise(Part, "DataRowAdding", e)
         If e.Cancel Then Return Nothing
-        Dim dr As System.Data.DataRow = BaseTable.NewRow()
         dr("_SortKey") = CInt(Compute("Max(_SortKey)")) + 1
         BaseTable.Rows.Add(dr)
-        e.DataRow = New DataRow(Me, dr)
         HostProject.Raise(Part, "DataRowAdded", e)
         Return e.DataRow
     End Function

@@ -4,10 +4,17 @@ Imports System.Drawing
 Partial Public Class Table
     Private Sub PaintCell(sender As Object, e As DataGridViewCellPaintingEventArgs)
         If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse _Grid.DataSource IsNot View OrElse Not Cols.Contains(ColName(e.ColumnIndex)) Then Return
-        Dim a As New DrawCellEventArgs(e) With {.Table = Me, .Col = Cols(ColName(e.ColumnIndex)), .Row = New Row With {.Table = Me, .DataRow = New DataRow(DataTable, View(e.RowIndex).Row)}, .Text = CStr(e.FormattedValue)}
+        ' A check box cell of a null value has no text (its formatted value is DBNull).
+        Dim shown As String = If(IsDBNull(e.FormattedValue), "", CStr(e.FormattedValue))
+        Dim a As New DrawCellEventArgs(e) With {.Table = Me, .Col = Cols(ColName(e.ColumnIndex)), .Row = New Row With {.Table = Me, .DataRow = New DataRow(DataTable, View(e.RowIndex).Row)}, .Text = shown}
         HostProject.Raise(DataTable.Part, "DrawCell", a)
         ' The cell's Tag keeps the text it shows.
         _Grid(e.ColumnIndex, e.RowIndex).Tag = a.Text
+        ' A handler that only set Text or Style (drew nothing itself) gets the cell drawn with them.
+        If Not e.Handled AndAlso (a.Style > "" OrElse a.Text <> shown) Then
+            a.StartDraw()
+            a.EndDraw()
+        End If
     End Sub
 End Class
 
@@ -33,15 +40,28 @@ Partial Public Class DrawCellEventArgs
         X = e.CellBounds.X : Y = e.CellBounds.Y : Width = e.CellBounds.Width : Height = e.CellBounds.Height
     End Sub
 
+    ''' <summary>Paints the cell's background (the Style's BackColor where it has one) and border.</summary>
     Public Sub StartDraw()
         P.Paint(P.ClipBounds, DataGridViewPaintParts.Background Or DataGridViewPaintParts.Border)
+        Dim s As XElement = StyleOf()
+        If s?.@BackColor IsNot Nothing Then
+            Using b As New SolidBrush(ColorTranslator.FromHtml(s.@BackColor))
+                Graphics.FillRectangle(b, X, Y, Width - 1, Height - 1)
+            End Using
+        End If
         P.Handled = True
     End Sub
 
     Public Sub EndDraw()
-        Dim s As XElement = HostProject.Xml.Elements("Table").First(Function(x) x.@Name = Table.Name).Elements("Style").FirstOrDefault(Function(x) x.@Name = Style)
-        TextRenderer.DrawText(Graphics, Text, P.CellStyle.Font, P.CellBounds, If(s Is Nothing, P.CellStyle.ForeColor, ColorTranslator.FromHtml(s.@ForeColor)), TextFormatFlags.VerticalCenter)
+        Dim s As XElement = StyleOf()
+        TextRenderer.DrawText(Graphics, Text, P.CellStyle.Font, P.CellBounds, If(s?.@ForeColor Is Nothing, P.CellStyle.ForeColor, ColorTranslator.FromHtml(s.@ForeColor)), TextFormatFlags.VerticalCenter)
     End Sub
+
+    ''' <summary>The table's &lt;Style&gt; named Style, or Nothing.</summary>
+    Private Function StyleOf() As XElement
+        If Style = "" Then Return Nothing
+        Return HostProject.Xml.Elements("Table").First(Function(x) x.@Name = Table.DataTable.Name).Elements("Style").FirstOrDefault(Function(x) x.@Name = Style)
+    End Function
 End Class
 
 Partial Public Class Row

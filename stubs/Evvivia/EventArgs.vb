@@ -60,3 +60,16 @@ Partial Public Class ProjectEventArgs
     Inherits EventArgs
     Public Property Cancel As Boolean
 End Class
+
+''' <summary>A table's event: AfterLoadTableSetting, ...</summary>
+Partial Public Class TableEventArgs
+    Inherits EventArgs
+    Public Property Table As Table
+End Class
+
+''' <summary>A right click on a table's grid: the handler names the context menu to show.</summary>
+Partial Public Class BeforeShowContextMenuEventArgs
+    Inherits EventArgs
+    Public Property Table As Table
+    Public Property ContextMenu As RibbonMenu.ContextMenu
+End Class

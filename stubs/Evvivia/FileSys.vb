@@ -4,6 +4,15 @@ Partial Public Class FileSysHelper
         Return IO.File.Exists(file)
     End Function
 
+    Public Function ReadAllText(file As String, encoding As Text.Encoding) As String
+        Return IO.File.ReadAllText(file, encoding)
+    End Function
+
+    ''' <summary>Deletes a file; the stand-in has no recycle bin, so it is deleted for good.</summary>
+    Public Sub DeleteFile(file As String, Optional showUI As FileIO.UIOption = FileIO.UIOption.OnlyErrorDialogs, Optional recycle As FileIO.RecycleOption = FileIO.RecycleOption.DeletePermanently)
+        IO.File.Delete(file)
+    End Sub
+
     Public Sub CreateDirectory(dir As String)
         IO.Directory.CreateDirectory(dir)
     End Sub

@@ -20,7 +20,11 @@ Partial Public Class Table
                 AddHandler _Grid.MouseDoubleClick, Sub(s, e)
                                                        Dim hit As DataGridView.HitTestInfo = _Grid.HitTest(e.X, e.Y)
                                                        If hit.Type = DataGridViewHitTestType.RowHeader Then DoubleClickRowHeader(hit.RowIndex)
+                                                       If hit.Type = DataGridViewHitTestType.Cell Then DoubleClickCell(hit.RowIndex, ColName(hit.ColumnIndex))
                                                    End Sub
+                AddHandler _Grid.MouseDown, Sub(s, e) If e.Button = MouseButtons.Right Then ShowContextMenu(_Grid.HitTest(e.X, e.Y))
+                AddHandler _Grid.Enter, Sub() CurrentTable = Me
+                AddHandler _Grid.DataBindingComplete, Sub() StretchLastCol()
                 ' An edit in progress is cancelled when a row goes, so that it lands in no other row.
                 AddHandler DataTable.BaseTable.RowDeleting, Sub() _Grid.CancelEdit()
                 AddHandler _Grid.CurrentCellChanged, Sub() If _Grid.CurrentCell IsNot Nothing Then Position = _Grid.CurrentCell.RowIndex

@@ -21,7 +21,7 @@ Partial Public NotInheritable Class HostProject
         Xml = XElement.Load(ProjectPath & "Project.xml")
         Connection = New SqliteConnection("Data Source=" & ProjectPath & Xml.@Name & ".db")
         Connection.Open()
-        DataTables = New NamedSet(Of DataTable)
+        DataTables = New DataTableSet
         Tables = New NamedSet(Of Table)
         Forms = New NamedSet(Of WinForm.Form)
         CurrentTable = Nothing
@@ -36,6 +36,10 @@ Partial Public NotInheritable Class HostProject
             DataTables.Add(dt)
             Tables.Add(New Table(dt))
         Next
+        Table.LoadRelations(Xml)
+        For Each t As Table In Tables.ToList()
+            Raise(t.DataTable.Part, "AfterLoadTableSetting", New TableEventArgs With {.Table = t})
+        Next
         For Each x As XElement In Xml.Elements("Form")
             Forms.Add(New WinForm.Form(x))
         Next
@@ -44,11 +48,13 @@ Partial Public NotInheritable Class HostProject
         ContextMenus = New ContextMenuSet
         RibbonMenu.Load(Xml)
         RaiseProjectEvent("AfterOpenProject", New ProjectEventArgs)
+        If IsOpen Then StartTimers()
     End Sub
 
     ''' <summary>Closes the open project: BeforeCloseProject, saves its tables (unless SkipSave), closes its forms and the main window.</summary>
     Public Shared Sub Close()
         If Connection Is Nothing Then Return
+        StopTimers()
         Dim e As New BeforeCloseProjectEventArgs
         RaiseProjectEvent("BeforeCloseProject", e)
         For Each dt As DataTable In DataTables

@@ -1,7 +1,7 @@
 ' Stand-in for the host's global module: the globals the parts use bare, as Evvivia.X or through
 ' an Import alias. HostProject.Open fills them from the project file.
 Public Module OO_00oOO
-    Public Property DataTables As New NamedSet(Of DataTable)
+    Public Property DataTables As New DataTableSet
     Public Property Tables As New NamedSet(Of Table)
     Public Property Forms As New NamedSet(Of WinForm.Form)
     Public Property Functions As New FunctionSet
@@ -19,17 +19,21 @@ Public Module OO_00oOO
             HostProject.RaiseProjectEvent("MainTableChanging", New MaintableChangingEventArgs With {.OldTableName = _MainTable?.Name, .NewTableName = value?.Name})
             _MainTable = value
             HostProject.RaiseProjectEvent("MainTableChanged", EventArgs.Empty)
+            CurrentTable = value
         End Set
     End Property
     Private _CurrentTable As Table
 
-    ''' <summary>The table the person works in; the main table unless another was set.</summary>
+    ''' <summary>The table the person works in (the grid last entered); the main table unless another was set.
+    ''' A change to another table raises CurrentTableChanged.</summary>
     Public Property CurrentTable As Table
         Get
             Return If(_CurrentTable, MainTable)
         End Get
         Set(value As Table)
+            If value Is _CurrentTable Then Return
             _CurrentTable = value
+            If value IsNot Nothing Then HostProject.RaiseProjectEvent("CurrentTableChanged", EventArgs.Empty)
         End Set
     End Property
 
@@ -67,6 +71,10 @@ Public Module OO_00oOO
             End Using
         End Get
     End Property
+    ''' <summary>The date the project was published: the project file's PublishDate (yyyy-MM-dd).</summary>
+    Public Function PublishDate() As Date
+        Return Date.ParseExact(HostProject.Xml.@PublishDate, "yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture)
+    End Function
     Public Property RibbonTabs As New RibbonTabSet
     Public Property ContextMenus As New ContextMenuSet
 End Module

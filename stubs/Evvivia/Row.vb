@@ -16,6 +16,11 @@ Partial Public Class Row
     Public Function Index() As Integer
         Return Table.Rows.FindIndex(Function(r) r.DataRow.BaseRow Is DataRow.BaseRow)
     End Function
+
+    ''' <summary>Writes the row back to its table.</summary>
+    Public Sub Save()
+        DataRow.Save()
+    End Sub
 End Class
 
 Partial Public Class Col

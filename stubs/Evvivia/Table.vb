@@ -10,11 +10,23 @@ Partial Public Class Table
     ''' <summary>The rows shown, in Sort order (default: _SortKey), within Filter.</summary>
     Public ReadOnly Property View As System.Data.DataView
     Public ReadOnly Property Cols As New NamedSet(Of Col)
-    ''' <summary>The index of the current row.</summary>
-    Public Property Position As Integer
+    Private _Position As Integer
 
-    Friend Sub New(dt As DataTable)
-        Name = dt.Name
+    ''' <summary>The index of the current row; the related tables below it show its child rows.</summary>
+    Public Property Position As Integer
+        Get
+            Return _Position
+        End Get
+        Set(value As Integer)
+            _Position = value
+            For Each c As Table In Children
+                c.Follow()
+            Next
+        End Set
+    End Property
+
+    Friend Sub New(dt As DataTable, Optional tableName As String = Nothing)
+        Name = If(tableName, dt.Name)
         DataTable = dt
         View = New System.Data.DataView(dt.BaseTable, "", "_SortKey", Data.DataViewRowState.CurrentRows)
         For Each c As DataCol In dt.DataCols
@@ -34,14 +46,23 @@ Partial Public Class Table
         End Get
     End Property
 
+    Private _Filter As String = ""
+
+    ''' <summary>The rows shown (a related table: of those of the parent's current row).</summary>
     Public Property Filter As String
         Get
-            Return View.RowFilter
+            Return _Filter
         End Get
         Set(value As String)
-            View.RowFilter = value
+            _Filter = If(value, "")
+            ApplyFilter()
         End Set
     End Property
+
+    Private Sub ApplyFilter()
+        Dim parts As String() = {RelationFilter, _Filter}.Where(Function(f) f > "").ToArray()
+        View.RowFilter = If(parts.Length > 1, "(" & String.Join(") AND (", parts) & ")", String.Join("", parts))
+    End Sub
 
     Public Property Sort As String
         Get
@@ -54,7 +75,7 @@ Partial Public Class Table
 
     ''' <summary>Adds a row at the end and makes it the current one.</summary>
     Public Function AddNew() As Row
-        Dim r As DataRow = DataTable.AddNew()
+        Dim r As DataRow = If(Relation Is Nothing, DataTable.AddNew(), DataTable.AddRow(AddressOf Relation.SetKey))
         If r Is Nothing Then Return Nothing
         Position = Rows.FindIndex(Function(x) x.DataRow.BaseRow Is r.BaseRow)
         Return Current

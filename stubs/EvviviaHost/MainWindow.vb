@@ -1,5 +1,7 @@
-' The host stand-in's main window: the ribbon, the main table's grid with a table switcher, row
-' commands, the project's forms and its named functions. Closing it ends with Syscmd.Project.Exit.
+' The host stand-in's main window: the ribbon, the main table's grid with a table switcher and its
+' related tables below, row commands (新增行 adds to the grid last entered, 保存 saves the main
+' table and its related tables), the project's forms and its named functions. Closing it ends with
+' Syscmd.Project.Exit.
 Imports Evvivia
 
 Public Class MainWindow
@@ -15,15 +17,20 @@ Public Class MainWindow
         HostProject.MainWindow = Me
         Dim bar As New ToolStrip
         bar.Items.Add(Switcher)
-        For Each t As Table In Tables
+        ' A related table ("Parent.Child") shows below its parent.
+        For Each t As Table In Tables.Where(Function(v) Not v.Name.Contains("."))
             Switcher.Items.Add(t.Name)
         Next
         AddHandler Switcher.SelectedIndexChanged, Sub() ShowTable(Tables(Switcher.Text))
-        bar.Items.Add("新增行", Nothing, Sub() MainTable.AddNew())
+        bar.Items.Add("新增行", Nothing, Sub() CurrentTable.AddNew())
         bar.Items.Add("删除行", Nothing, Sub() Syscmd.Row.Delete())
         bar.Items.Add("上移", Nothing, Sub() Syscmd.Row.MoveUp())
         bar.Items.Add("下移", Nothing, Sub() Syscmd.Row.MoveDown())
-        bar.Items.Add("保存", Nothing, Sub() MainTable.Save())
+        bar.Items.Add("保存", Nothing, Sub()
+                                         For Each t As Table In Tables.Where(Function(v) v Is MainTable OrElse v.Name.StartsWith(MainTable.Name & "."))
+                                             t.Save()
+                                         Next
+                                     End Sub)
         Dim menu As New ToolStripDropDownButton("窗口")
         For Each f As WinForm.Form In Forms
             menu.DropDownItems.Add(f.Name, Nothing, Sub() f.Open())
@@ -49,7 +56,21 @@ Public Class MainWindow
         Caption.Text = t.Name
         Caption.Visible = TableCaptionVisible
         Body.Controls.Clear()
-        Body.Controls.Add(t.Grid)
+        Dim related As List(Of Table) = Tables.Where(Function(v) v.Name.StartsWith(t.Name & ".")).ToList()
+        If related.Count = 0 Then
+            Body.Controls.Add(t.Grid)
+            Return
+        End If
+        Dim split As New SplitContainer With {.Dock = DockStyle.Fill, .Orientation = Orientation.Horizontal}
+        split.Panel1.Controls.Add(t.Grid)
+        Dim tabs As New TabControl With {.Dock = DockStyle.Fill}
+        For Each r As Table In related
+            Dim page As New TabPage(r.DataTable.Name)
+            page.Controls.Add(r.Grid)
+            tabs.TabPages.Add(page)
+        Next
+        split.Panel2.Controls.Add(tabs)
+        Body.Controls.Add(split)
     End Sub
 
     Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)

@@ -51,6 +51,11 @@ Namespace WinForm
             BaseForm.Show()
         End Sub
 
+        ''' <summary>Opens the form, as Open does.</summary>
+        Public Sub Show(Optional x As Integer = Integer.MaxValue, Optional y As Integer = Integer.MaxValue)
+            Open(x, y)
+        End Sub
+
         Public Sub Close()
             If Opened Then BaseForm.Close()
         End Sub
