@@ -392,6 +392,9 @@ Public Sub AQN7AyvuIqjWNuxsA(ByVal e As Evvivia.ControlEventArgs)
             ' Only user nodes open the edit form; group nodes at level 0 are ignored.
             If tv.SelectedNode.Level > 0 Then
                 OO_00oOO.Forms("更改用户").Open(Int32.MaxValue, Int32.MaxValue)
+                ' The save reads the old name from the title and the old group from TextBox1.
+                OO_00oOO.Forms("更改用户").Text = "更改用户-" & tv.SelectedNode.Text
+                OO_00oOO.Forms("更改用户").Controls("TextBox1").Text = tv.SelectedNode.ParentNode.Text
             End If
 End Sub
 Public Sub AjgPrsQUpp9pKxkR8(ByVal e As Evvivia.ControlEventArgs)

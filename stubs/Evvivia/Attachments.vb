@@ -6,7 +6,7 @@ Imports System.IO
 
 Partial Public Class Table
     Private Sub AddButtonColumns()
-        For Each c As XElement In HostProject.Xml.Elements("Table").First(Function(x) x.@Name = Name).Elements("Column").Where(Function(x) x.@Button IsNot Nothing)
+        For Each c As XElement In HostProject.Xml.Elements("Table").First(Function(x) x.@Name = DataTable.Name).Elements("Column").Where(Function(x) x.@Button IsNot Nothing)
             _Grid.Columns.Add(New DataGridViewButtonColumn With {.Name = c.@Name, .DataPropertyName = c.@Name, .HeaderText = c.@Name})
         Next
         AddHandler _Grid.CellContentClick, Sub(s, e) If e.RowIndex >= 0 AndAlso TypeOf _Grid.Columns(e.ColumnIndex) Is DataGridViewButtonColumn Then ClickCellButton(e.RowIndex, ColName(e.ColumnIndex))
@@ -70,7 +70,7 @@ Namespace WinForm
             BaseControl.Controls.Add(List)
             BaseControl.Controls.Add(New ToolStrip(New ToolStripItem() {AddFileCommand, AddFolderCommand, ManagerCommand}))
             AddHandler AddFileCommand.Click, Sub()
-                                                 Dim t As Table = Tables(Field(0))
+                                                 Dim t As Evvivia.Table = Tables(Field(0))
                                                  If t.Current Is Nothing Then Return
                                                  t.DataTable.DataCols(Field(1)).AttachFiles(t.Current.DataRow)
                                                  ShowFiles()

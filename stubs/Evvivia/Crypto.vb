@@ -4,6 +4,16 @@ Imports System.Security.Cryptography
 Imports System.Text
 
 Public Module O0__0_O0
+    ''' <summary>The text encrypted with the keys, as Base64.</summary>
+    Public Function EncryptText(text As String, key As String, iv As String) As String
+        Using des As New DESCryptoServiceProvider, md5 As MD5 = MD5.Create()
+            Dim data As Byte() = Encoding.UTF8.GetBytes(text)
+            Using t As ICryptoTransform = des.CreateEncryptor(md5.ComputeHash(Encoding.UTF8.GetBytes(key)).Take(8).ToArray(), md5.ComputeHash(Encoding.UTF8.GetBytes(iv)).Take(8).ToArray())
+                Return Convert.ToBase64String(t.TransformFinalBlock(data, 0, data.Length))
+            End Using
+        End Using
+    End Function
+
     ''' <summary>The text that EncryptText(text, key, iv) made; "" when it cannot be decrypted with these keys.</summary>
     Public Function DecryptText(text As String, key As String, iv As String) As String
         Try

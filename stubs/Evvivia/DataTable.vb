@@ -110,7 +110,7 @@ Partial Public Class DataTable
 
     ''' <summary>The loaded rows that match filter, in sort order (default: _SortKey).</summary>
     Public Function [Select](filter As String, Optional sort As String = "") As List(Of DataRow)
-        Return BaseTable.Select(filter, If(sort > "", sort, "_SortKey")).Select(Function(r) New DataRow(Me, r)).ToList()
+        Return BaseTable.Select(filter, If(sort > "" OrElse Not BaseTable.Columns.Contains("_SortKey"), sort, "_SortKey")).Select(Function(r) New DataRow(Me, r)).ToList()
     End Function
 
     ''' <summary>The index-th loaded row that matches filter in sort order, or Nothing.</summary>

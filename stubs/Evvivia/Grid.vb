@@ -8,6 +8,7 @@ Partial Public Class Table
             If _Grid Is Nothing Then
                 _Grid = New C1.Win.C1FlexGrid.C1FlexGrid With {.AllowUserToAddRows = False, .Dock = DockStyle.Fill}
                 AddButtonColumns()
+                AddCheckColumn()
                 _Grid.DataSource = View
                 AddHandler _Grid.DataBindingComplete, Sub()
                                                           _Grid.Columns("_Identify").Visible = False

@@ -36,6 +36,7 @@ Partial Public NotInheritable Class HostProject
             DataTables.Add(dt)
             Tables.Add(New Table(dt))
         Next
+        AddRelations()
         For Each x As XElement In Xml.Elements("Form")
             Forms.Add(New WinForm.Form(x))
         Next

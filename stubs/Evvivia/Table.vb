@@ -10,8 +10,22 @@ Partial Public Class Table
     ''' <summary>The rows shown, in Sort order (default: _SortKey), within Filter.</summary>
     Public ReadOnly Property View As System.Data.DataView
     Public ReadOnly Property Cols As New NamedSet(Of Col)
-    ''' <summary>The index of the current row.</summary>
+    Private _Position As Integer
+
+    ''' <summary>The index of the current row; a related table follows it (Relations.vb).</summary>
     Public Property Position As Integer
+        Get
+            Return _Position
+        End Get
+        Set(value As Integer)
+            _Position = value
+            PositionChanged()
+        End Set
+    End Property
+    Partial Private Sub PositionChanged()
+    End Sub
+    Partial Private Sub Added(r As DataRow)
+    End Sub
 
     Friend Sub New(dt As DataTable)
         Name = dt.Name
@@ -56,6 +70,7 @@ Partial Public Class Table
     Public Function AddNew() As Row
         Dim r As DataRow = DataTable.AddNew()
         If r Is Nothing Then Return Nothing
+        Added(r)
         Position = Rows.FindIndex(Function(x) x.DataRow.BaseRow Is r.BaseRow)
         Return Current
     End Function

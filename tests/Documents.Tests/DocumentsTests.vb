@@ -11,12 +11,6 @@ Public Class DocumentsTests
         MyBase.New("Documents")
     End Sub
 
-    ''' <summary>Clicks a button of an open form.</summary>
-    Private Shared Sub Press(form As String, button As String)
-        CType(Forms(form).Controls(button).BaseControl, Button).PerformClick()
-        Application.DoEvents()
-    End Sub
-
     Private Shared Sub Reopen(folder As String)
         Syscmd.Project.Exit()
         HostProject.Open(folder)

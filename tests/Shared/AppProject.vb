@@ -56,6 +56,12 @@ Public MustInherit Class AppProject
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Clicks a button of an open form.</summary>
+    Protected Shared Sub Press(form As String, button As String)
+        CType(Forms(form).Controls(button).BaseControl, Button).PerformClick()
+        Application.DoEvents()
+    End Sub
+
     Protected Shared Sub DoubleClickRowHeader(g As DataGridView, row As Integer)
         Dim r As Drawing.Rectangle = g.GetRowDisplayRectangle(row, False)
         Click(g, New Drawing.Point(g.RowHeadersWidth \ 2, r.Top + r.Height \ 2), True)

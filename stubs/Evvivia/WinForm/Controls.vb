@@ -17,6 +17,7 @@ Namespace WinForm
             BaseControl.SetBounds(CInt(If(x.@Left, "0")), CInt(If(x.@Top, "0")), CInt(If(x.@Width, "100")), CInt(If(x.@Height, "23")))
             If x.@Text IsNot Nothing Then BaseControl.Text = x.@Text
             If TypeOf Me Is ComboBox Then CType(Me, ComboBox).ComboList = x.@ComboList
+            Configure(x)
             HostProject.BindEvents(BaseControl, x, New ControlEventArgs With {.Form = f, .Sender = Me}, Me)
         End Sub
 

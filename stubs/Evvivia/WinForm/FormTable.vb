@@ -1,0 +1,44 @@
+' Stand-in for the host's form controls that the Alliance forms hold: the table control (a grid
+' on the form: <Control Type="Table" Table="T"/> shows the project's Table T, DataTable="T" the
+' form's own Table "<Form>_<Name>" over T), the date picker (its value the date, read as
+' yyyy-MM-dd) and a combo box's items.
+Namespace WinForm
+    Partial Public Class Table
+        Inherits Control
+
+        Public Sub New()
+            MyBase.New(New System.Windows.Forms.Panel)
+        End Sub
+
+        Protected Overrides Sub Configure(x As XElement)
+            Dim name As String = If(x.@Table, Form.Name & "_" & Me.Name)
+            If Not Tables.Contains(name) Then Tables.Add(New Evvivia.Table(DataTables(x.@DataTable), name))
+            BaseControl.Controls.Add(Tables(name).Grid)
+        End Sub
+    End Class
+
+    Partial Public Class DateTimePicker
+        Inherits Control
+
+        Public Sub New()
+            MyBase.New(New System.Windows.Forms.DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "yyyy-MM-dd"})
+        End Sub
+    End Class
+
+    Partial Public Class ComboBox
+        Public ReadOnly Property Items As System.Windows.Forms.ComboBox.ObjectCollection
+            Get
+                Return CType(BaseControl, System.Windows.Forms.ComboBox).Items
+            End Get
+        End Property
+
+        Public Property SelectedIndex As Integer
+            Get
+                Return CType(BaseControl, System.Windows.Forms.ComboBox).SelectedIndex
+            End Get
+            Set(value As Integer)
+                CType(BaseControl, System.Windows.Forms.ComboBox).SelectedIndex = value
+            End Set
+        End Property
+    End Class
+End Namespace
