@@ -78,7 +78,7 @@ Namespace WinForm
         End Sub
 
         ''' <summary>The values offered in the drop-down list, "a|b|c".</summary>
-        Public Property ComboList As String
+        Public Shadows Property ComboList As String
             Get
                 Return String.Join("|", CType(BaseControl, System.Windows.Forms.ComboBox).Items.Cast(Of Object)())
             End Get
