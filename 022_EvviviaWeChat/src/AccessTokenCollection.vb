@@ -69,7 +69,7 @@ Friend NotInheritable Class AccessTokenCollection
     End Sub
 
     ''' <summary>
-    ''' Unlike the AccessTokenItem setter, this always builds a new key and does not look for a
+    ''' Unlike the (id, secret) Item setter, this always builds a new key and does not look for a
     ''' stored key with the same ID and Secret.
     ''' </summary>
     Public Sub Add(ByVal s_id As String, ByVal s_secret As String, ByVal value As AccessToken)
@@ -93,7 +93,7 @@ Friend NotInheritable Class AccessTokenCollection
     ''' The getter throws KeyNotFoundException when no stored key has this ID and Secret. In
     ''' that case the setter adds a new entry instead.
     ''' </summary>
-    Public Property AccessTokenItem(ByVal s_id As String, ByVal s_secret As String) As AccessToken
+    Public Default Property Item(ByVal s_id As String, ByVal s_secret As String) As AccessToken
         Get
             Return Me._servers(CheckKey(s_id, s_secret))
         End Get

@@ -75,7 +75,7 @@ Public Class ConvertHelper
     ''' <param name="row">DataRow</param>
     ''' <param name="entity">实体类</param>
     ''' <remarks></remarks>
-    Public Shared Sub FromDataRow(row As DataRow, ByRef entity As EntityBase)
+    Public Shared Sub FromDataRow(row As System.Data.DataRow, ByRef entity As EntityBase)
 
         Dim pis As Reflection.PropertyInfo() = entity.[GetType]().GetProperties()
         For Each pi As Reflection.PropertyInfo In pis
@@ -93,7 +93,7 @@ Public Class ConvertHelper
     ''' <param name="entity">实体类</param>
     ''' <param name="row">DataRow</param>
     ''' <remarks></remarks>
-    Public Shared Sub ToDataRow(entity As EntityBase, ByRef row As DataRow)
+    Public Shared Sub ToDataRow(entity As EntityBase, ByRef row As System.Data.DataRow)
 
 
         Dim pis As Reflection.PropertyInfo() = entity.[GetType]().GetProperties()

@@ -7,7 +7,7 @@ Public Class MPRequestText
 
 #Region "XML字段"
 
-    Public Property Content() As String
+    Public Property Content() As String Implements IRequestTextContext.Content
 
 #End Region
 

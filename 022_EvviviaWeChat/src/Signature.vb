@@ -9,7 +9,7 @@ Public Class Signature
         arr(0) = token
         arr(1) = timeStamp
         arr(2) = nonce
-        Array.Sort(arr)
+        Array.Sort(arr, StringComparer.Ordinal)
         Dim tmpStr As String = String.Join("", arr)
         tmpStr = FormsAuthentication.HashPasswordForStoringInConfigFile(tmpStr, "SHA1")
         tmpStr = tmpStr.ToLower()

@@ -8,4 +8,6 @@ Friend MustInherit Class WeChatApi
   Protected Property ID As String
   Protected Property Secrect As String
 
+  Protected MustOverride ReadOnly Property Type As ApiType Implements IWeChatApi.Type
+
 End Class
