@@ -38,33 +38,27 @@ Friend Class MPWeChatSendMessageApi
         Return ConvertHelper.FromJson(Of MPUploadToAllVideoResult)(RequestUtility.HttpPost(url, s_param)).media_id
     End Function
 
+    ''' <summary>
+    ''' 视频消息（MPSendVideo、MPSendVideoByTag、MPSendVideoByUserList）转为群发视频消息的JSON
+    ''' </summary>
+    Private Shared Function MpVideoJson(ByVal s_access_token As String, ByVal o_video As Object) As String
+        Dim mp = o_video.ToMpVideo()
+        mp.mpvideo.media_id = UploadVideo(s_access_token, o_video.video)
+        Return mp.ToJson()
+    End Function
+
     Public Function SendMessageToAllOrGroup(s_access_token As String, s_messagejson As String, e_type As SendMode, b_isvideo As Boolean) As MPSendToAllResult
-        If b_isvideo Then
-            Dim v = ConvertHelper.FromJson(Of MPSendVideoByTag)(s_messagejson)
-            Dim mp = v.ToMpVideo()
-            mp.mpvideo.media_id = UploadVideo(s_access_token, v.video)
-            s_messagejson = mp.ToJson()
-        End If
+        If b_isvideo Then s_messagejson = MpVideoJson(s_access_token, ConvertHelper.FromJson(Of MPSendVideoByTag)(s_messagejson))
         Return Post(Of MPSendToAllResult)("message/mass/sendall", s_access_token, s_messagejson)
     End Function
 
     Public Function SendMessageToIDList(s_access_token As String, s_messagejson As String, b_isvideo As Boolean) As MPSendToAllResult
-        If b_isvideo Then
-            Dim v = ConvertHelper.FromJson(Of MPSendVideoByUserList)(s_messagejson)
-            Dim mp = v.ToMpVideo()
-            mp.mpvideo.media_id = UploadVideo(s_access_token, v.video)
-            s_messagejson = mp.ToJson()
-        End If
+        If b_isvideo Then s_messagejson = MpVideoJson(s_access_token, ConvertHelper.FromJson(Of MPSendVideoByUserList)(s_messagejson))
         Return Post(Of MPSendToAllResult)("message/mass/send", s_access_token, s_messagejson)
     End Function
 
     Public Function PreviewToAllMessage(s_access_token As String, s_messagejson As String, b_isvideo As Boolean) As MPSendToAllResult
-        If b_isvideo Then
-            Dim v = ConvertHelper.FromJson(Of MPSendVideo)(s_messagejson)
-            Dim mp = v.ToMpVideo()
-            mp.mpvideo.media_id = UploadVideo(s_access_token, v.video)
-            s_messagejson = mp.ToJson()
-        End If
+        If b_isvideo Then s_messagejson = MpVideoJson(s_access_token, ConvertHelper.FromJson(Of MPSendVideo)(s_messagejson))
         Return Post(Of MPSendToAllResult)("message/mass/preview", s_access_token, s_messagejson)
     End Function
 
