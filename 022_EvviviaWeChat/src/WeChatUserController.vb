@@ -169,6 +169,8 @@ Public Class MPWeChatUserController
                 restult__.data.openid.AddRange(tempResult__.data.openid)
                 tempResult__ = api__.GetUserList(accessToken__, tempResult__.next_openid) '继续获取下一个1万 直到剩下的不到一万
             End While
+            ' The last, shorter page ends the loop and is added here.
+            If tempResult__.Success AndAlso tempResult__.count > 0 Then restult__.data.openid.AddRange(tempResult__.data.openid)
             ' next_openid is taken from the last page fetched, so a caller can resume from there.
             restult__.next_openid = tempResult__.next_openid  '最后返回下一页的起始OPENID
             ' count becomes the number of openids collected, not the server's per-page figure.
@@ -201,6 +203,8 @@ Public Class MPWeChatUserController
                 result__.data.openid.AddRange(tempResult__.data.openid)
                 tempResult__ = CType(api__.GetTagUserList(s_accessToken, i_tagid, tempResult__.next_openid), MPGetTagUserListResult) '继续获取下一个1万 直到剩下的不到一万
             End While
+            ' The last, shorter page ends the loop and is added here.
+            If tempResult__.Success AndAlso tempResult__.count > 0 Then result__.data.openid.AddRange(tempResult__.data.openid)
             ' The resume point and total count are overwritten only when b_isAll is set and the
             ' first page succeeded.
             result__.next_openid = tempResult__.next_openid
@@ -355,6 +359,8 @@ Public Class MPWeChatUserController
                 restult__.data.openid.AddRange(tempResult__.data.openid)
                 tempResult__ = api__.GetBlacklist(accessToken__, tempResult__.next_openid) '继续获取下一个1万 直到剩下的不到一万
             End While
+            ' The last, shorter page ends the loop and is added here.
+            If tempResult__.Success AndAlso tempResult__.count > 0 Then restult__.data.openid.AddRange(tempResult__.data.openid)
             ' The resume point comes from the last page fetched.
             restult__.next_openid = tempResult__.next_openid
             restult__.count = restult__.data.openid.Count

@@ -91,6 +91,7 @@ Partial Public Class ApiServer
             Case "cgi-bin/tags/getidlist"
                 Return Ok(New JObject(New JProperty("tagid_list", Follower(CStr(body("openid")))("tagid_list"))))
             Case "cgi-bin/tags/members/batchblacklist", "cgi-bin/tags/members/batchunblacklist"
+                If body("openid_list").Count() > 20 Then Return Fail(40032, "invalid openid_list size")
                 For Each o In body("openid_list")
                     Follower(CStr(o))("blacklisted") = api.EndsWith("batchblacklist")
                 Next

@@ -1,0 +1,48 @@
+' Job 1, tokens kept in the application's database (the token mode a host sets): one row per
+' account holds the token and ticket until three minutes before they expire.
+Imports Evvivia
+Imports Evvivia.WeChat
+Imports WeChatServer
+Imports Xunit
+
+Public Class TokenDatabaseTests
+    Inherits AppProject
+
+    Public Sub New()
+        MyBase.New("WeChat")
+    End Sub
+
+    <Fact>
+    Public Sub TokenAndTicketAreKeptInTheTokenTable()
+        Using server As New ApiServer(52081)
+            server.Accounts("wxdb") = "secretdb"
+            Dim info = New WeChatPublicNoInfo With {.DeveloperID = "wxdb", .DeveloperSecret = "secretdb"}
+            SharedValues.AccessTokenGetMode = AccessTokenGetModeEnum.通过Evvivia数据库获取
+            SharedValues.AccessTokenGetConnectionName = "WeChat"
+            SharedValues.AccessTokenGetTableName = "{WeChatToken}"
+            Try
+                Dim common = WeChatControllerManager.GetController(Of WeChatCommonController)(ApiType.MP, ControllerTypeEnum.Common, info)
+                Assert.True(common.GetCallbackIP().Success)
+                Dim ticket = WeChatAccessTokenController.GetJsApiTicket(ApiType.MP, "wxdb", "secretdb").ticket
+                Assert.True(common.GetCallbackIP().Success)
+                Assert.Equal(1, server.TokenRequests)
+
+                Dim t As DataTable = DataTables("WeChatToken")
+                t.Load()
+                Dim row As DataRow = t.DataRows.Single()
+                Assert.True(server.Tokens.ContainsKey(CStr(row("access_token"))))
+                Assert.Equal(ticket, row("ticket"))
+
+                ' An expired row is fetched anew and rewritten in place.
+                row("ExpireTime") = Date.Now.AddMinutes(-1)
+                t.Save()
+                Assert.True(common.GetCallbackIP().Success)
+                Assert.Equal(2, server.TokenRequests)
+                t.Load()
+                Assert.True(CDate(t.DataRows.Single()("ExpireTime")) > Date.Now.AddHours(1))
+            Finally
+                SharedValues.AccessTokenGetMode = AccessTokenGetModeEnum.服务自己获取
+            End Try
+        End Using
+    End Sub
+End Class
