@@ -9,6 +9,6 @@ Public Class MPSendToAllResult
 
     Public Property msg_data_id As Long
 
-    Public Property msg_status As Long
+    Public Property msg_status As String
 
 End Class

@@ -482,8 +482,8 @@ Friend Class QYWeChatUserApi
     ''' <returns></returns>
     Public Function UserIDConvertToOpenID(ByVal s_access_token As String, ByVal s_userid As String, ByVal i_agentid As Integer) As GetConvertToOpenIDResult
         Dim url As String = String.Format("https://qyapi.weixin.qq.com/cgi-bin/user/convert_to_openid?access_token={0}", s_access_token)
-        ' The body holds userid, plus the agent id under the key cagentid.
-        Dim s_param As String = ConvertHelper.ToJson(New With {.userid = s_userid, .cagentid = i_agentid}, False)
+        ' The body holds userid and agentid.
+        Dim s_param As String = ConvertHelper.ToJson(New With {.userid = s_userid, .agentid = i_agentid}, False)
         Return ConvertHelper.FromJson(Of GetConvertToOpenIDResult)(RequestUtility.HttpPost(url, s_param, 10000, "nothing"))
     End Function
 

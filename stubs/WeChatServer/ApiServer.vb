@@ -183,6 +183,13 @@ Partial Public Class ApiServer
         Return id
     End Function
 
+    ''' <summary>Removes the items of a JSON array that read as value.</summary>
+    Private Shared Sub Drop(list As JArray, value As String)
+        For Each x In list.Where(Function(t) CStr(t) = value).ToList()
+            x.Remove()
+        Next
+    End Sub
+
     Private Function Page(list As IEnumerable(Of String), after As String, size As Integer) As JObject
         Dim all = list.ToList()
         Dim start As Integer = If(String.IsNullOrEmpty(after), 0, all.IndexOf(after) + 1)

@@ -104,7 +104,7 @@ Partial Public Class ApiServer
                     ElseIf api.EndsWith("addtagusers") AndAlso Not l.Values(Of String).Contains(CStr(u)) Then
                         l.Add(u)
                     ElseIf api.EndsWith("deltagusers") Then
-                        l.Remove(l.FirstOrDefault(Function(x) CStr(x) = CStr(u)))
+                        Drop(l, CStr(u))
                     End If
                 Next
                 Return Ok(If(invalid.Count > 0, New JObject(New JProperty("invalidlist", String.Join("|", invalid))), Nothing))
@@ -173,7 +173,7 @@ Partial Public Class ApiServer
                     users.Add(u)
                 Next
                 For Each u In If(body("del_user_list"), New JArray)
-                    users.Remove(users.FirstOrDefault(Function(x) CStr(x) = CStr(u)))
+                    Drop(users, CStr(u))
                 Next
                 Return Ok()
             Case "cgi-bin/chat/quit"
@@ -181,7 +181,7 @@ Partial Public Class ApiServer
                 If c Is Nothing Then Return Fail(86003, "chat not found")
                 If CStr(body("op_user")) = CStr(c("owner")) Then Return Fail(86221, "owner may not quit")
                 Dim users = DirectCast(c("userlist"), JArray)
-                users.Remove(users.FirstOrDefault(Function(x) CStr(x) = CStr(body("op_user"))))
+                Drop(users, CStr(body("op_user")))
                 Return Ok()
             Case "cgi-bin/chat/setmute"
                 Dim invalid As New JArray

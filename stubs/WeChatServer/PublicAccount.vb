@@ -80,7 +80,7 @@ Partial Public Class ApiServer
                     Dim tag = CInt(body("tagid"))
                     Dim has = l.Values(Of Integer).Contains(tag)
                     If api.EndsWith("batchtagging") AndAlso Not has Then l.Add(tag)
-                    If api.EndsWith("batchuntagging") AndAlso has Then l.Remove(l.First(Function(x) CInt(x) = tag))
+                    If api.EndsWith("batchuntagging") AndAlso has Then Drop(l, CStr(tag))
                 Next
                 Return Ok()
             Case "cgi-bin/user/tag/get"
