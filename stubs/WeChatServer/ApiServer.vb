@@ -85,11 +85,9 @@ Partial Public Class ApiServer
         Return New JObject(New JProperty("errcode", code), New JProperty("errmsg", msg))
     End Function
 
+    ''' <summary>A success: the data as it is, or {"errcode":0,"errmsg":"ok"} when there is none.</summary>
     Private Shared Function Ok(Optional o As JObject = Nothing) As JObject
-        o = If(o, New JObject)
-        o("errcode") = 0
-        o("errmsg") = "ok"
-        Return o
+        Return If(o, New JObject(New JProperty("errcode", 0), New JProperty("errmsg", "ok")))
     End Function
 
     Private Function Issue(prefix As String) As JObject
@@ -147,6 +145,11 @@ Partial Public Class ApiServer
                 o("openid") = Codes(q("refresh_token"))
                 Return o
         End Select
+        ' Files come from their own host (an uploaded image's url, a video's down_url) without a token.
+        If api.StartsWith("file/") Then
+            Dim id = api.Substring(5)
+            Return If(Media.ContainsKey(id), Media(id), Fail(40007, "invalid media_id"))
+        End If
         If api = "cgi-bin/showqrcode" Then
             Return If(Media.ContainsKey(q("ticket")), Media(q("ticket")), Fail(40007, "invalid ticket"))
         End If
@@ -181,6 +184,11 @@ Partial Public Class ApiServer
         Dim id As String = NewId("MEDIA")
         Media(id) = Tuple.Create(upload.Item1, upload.Item2, If(info, New JObject(New JProperty("type", type))))
         Return id
+    End Function
+
+    ''' <summary>Where a stored file is downloaded from.</summary>
+    Private Shared Function FileUrl(id As String) As String
+        Return "http://mmbiz.qpic.cn/file/" & id
     End Function
 
     ''' <summary>Removes the items of a JSON array that read as value.</summary>

@@ -131,7 +131,13 @@ Partial Public Class ApiServer
                 Return If(Jobs.ContainsKey(q("jobid")), Ok(New JObject(Jobs(q("jobid")))), Fail(40021, "invalid jobid"))
 
             ' Messages, menus, media, customer service
-            Case "cgi-bin/message/send", "cgi-bin/kf/send"
+            Case "cgi-bin/kf/send"
+                If CStr(body("sender")("type")) <> "kf" OrElse Not KfAccounts.Any(Function(k) CStr(k("kf_account")) = CStr(body("sender")("id"))) Then Return Fail(95000, "invalid kf sender")
+                If Member(CStr(body("receiver")("id"))) Is Nothing Then Return Fail(60111, "userid not found")
+                body("api") = api
+                Sent.Add(body)
+                Return Ok()
+            Case "cgi-bin/message/send"
                 Dim bad = If(CStr(body("touser")), "").Split({"|"c}, StringSplitOptions.RemoveEmptyEntries).Where(Function(u) u <> "@all" AndAlso Member(u) Is Nothing).ToList()
                 body("api") = api
                 Sent.Add(body)
@@ -146,7 +152,7 @@ Partial Public Class ApiServer
                 Return Ok()
             Case "cgi-bin/media/upload", "cgi-bin/media/uploadimg"
                 Dim id = Store(upload, q("type"), Nothing)
-                Return If(id Is Nothing, Fail(41005, "media data missing"), Ok(New JObject(New JProperty("type", q("type")), New JProperty("media_id", id), New JProperty("url", "http://127.0.0.1/" & id))))
+                Return If(id Is Nothing, Fail(41005, "media data missing"), Ok(New JObject(New JProperty("type", q("type")), New JProperty("media_id", id), New JProperty("url", FileUrl(id)))))
             Case "cgi-bin/media/get"
                 Return If(Media.ContainsKey(q("media_id")), Media(q("media_id")), Fail(40007, "invalid media_id"))
             Case "cgi-bin/kf/list"

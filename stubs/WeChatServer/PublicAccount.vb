@@ -130,24 +130,41 @@ Partial Public Class ApiServer
             Case "cgi-bin/media/upload", "cgi-bin/media/uploadimg", "cgi-bin/material/add_material"
                 Dim id = Store(upload, q("type"), If(body Is Nothing, Nothing, New JObject(New JProperty("type", q("type")), New JProperty("title", body("title")), New JProperty("description", body("introduction")))))
                 If id Is Nothing Then Return Fail(41005, "media data missing")
-                Return Ok(New JObject(New JProperty("type", q("type")), New JProperty("media_id", id), New JProperty("url", "http://127.0.0.1/" & id)))
+                If api.StartsWith("cgi-bin/material") Then Media(id).Item3("permanent") = True
+                Return Ok(New JObject(New JProperty("type", q("type")), New JProperty("media_id", id), New JProperty("url", FileUrl(id))))
             Case "cgi-bin/media/get"
-                Return If(Media.ContainsKey(q("media_id")), Media(q("media_id")), Fail(40007, "invalid media_id"))
+                If Not Media.ContainsKey(q("media_id")) Then Return Fail(40007, "invalid media_id")
+                ' A video is fetched from the address given.
+                If CStr(Media(q("media_id")).Item3("type")) = "video" Then Return Ok(New JObject(New JProperty("video_url", FileUrl(q("media_id")))))
+                Return Media(q("media_id"))
             Case "cgi-bin/material/add_news"
                 Dim id = NewId("NEWS")
-                Media(id) = Tuple.Create("news", New Byte() {}, New JObject(New JProperty("type", "news"), New JProperty("news_item", body("articles"))))
+                Media(id) = Tuple.Create("news", New Byte() {}, New JObject(New JProperty("type", "news"), New JProperty("permanent", True), New JProperty("news_item", body("articles"))))
                 Return Ok(New JObject(New JProperty("media_id", id)))
             Case "cgi-bin/material/get_material"
                 Dim id = CStr(body("media_id"))
                 If Not Media.ContainsKey(id) Then Return Fail(40007, "invalid media_id")
                 Dim info = Media(id).Item3
                 If CStr(info("type")) = "news" Then Return Ok(New JObject(New JProperty("news_item", info("news_item"))))
-                If CStr(info("type")) = "video" Then Return Ok(New JObject(New JProperty("title", info("title")), New JProperty("description", info("description")), New JProperty("down_url", "http://127.0.0.1/material/" & id)))
+                If CStr(info("type")) = "video" Then Return Ok(New JObject(New JProperty("title", info("title")), New JProperty("description", info("description")), New JProperty("down_url", FileUrl(id))))
                 Return Media(id)
+            Case "cgi-bin/material/update_news"
+                Dim id = CStr(body("media_id"))
+                If Not Media.ContainsKey(id) OrElse CStr(Media(id).Item3("type")) <> "news" Then Return Fail(40007, "invalid media_id")
+                Dim items = DirectCast(Media(id).Item3("news_item"), JArray)
+                If CInt(body("index")) >= items.Count Then Return Fail(40114, "invalid index")
+                items(CInt(body("index"))) = body("articles")
+                Return Ok()
+            Case "cgi-bin/material/batchget_material"
+                Dim all = Media.Where(Function(m) CStr(m.Value.Item3("type")) = CStr(body("type")) AndAlso m.Value.Item3("permanent") IsNot Nothing).ToList()
+                Dim part = all.Skip(CInt(body("offset"))).Take(Math.Min(CInt(body("count")), 20)).Select(Function(m) If(CStr(body("type")) = "news",
+                    New JObject(New JProperty("media_id", m.Key), New JProperty("content", New JObject(New JProperty("news_item", m.Value.Item3("news_item"))))),
+                    New JObject(New JProperty("media_id", m.Key), New JProperty("name", m.Value.Item1), New JProperty("url", FileUrl(m.Key))))).ToList()
+                Return Ok(New JObject(New JProperty("total_count", all.Count), New JProperty("item_count", part.Count), New JProperty("item", New JArray(part))))
             Case "cgi-bin/material/del_material"
                 Return If(Media.Remove(CStr(body("media_id"))), Ok(), Fail(40007, "invalid media_id"))
             Case "cgi-bin/material/get_materialcount"
-                Dim count = Function(t As String) Media.Values.Where(Function(m) CStr(m.Item3("type")) = t).Count()
+                Dim count = Function(t As String) Media.Values.Where(Function(m) CStr(m.Item3("type")) = t AndAlso m.Item3("permanent") IsNot Nothing).Count()
                 Return Ok(New JObject(New JProperty("voice_count", count("voice")), New JProperty("video_count", count("video")), New JProperty("image_count", count("image")), New JProperty("news_count", count("news"))))
 
             ' Customer service
