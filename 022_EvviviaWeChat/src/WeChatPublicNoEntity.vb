@@ -64,8 +64,9 @@ Public Class WeChatPublicNoEntity
 
     ''' <summary>
     ''' This is an alias for QySecrets. Both names get and set the one list kept in the base
-    ''' class.
+    ''' class; the JSON holds the list once, under QySecrets.
     ''' </summary>
+    <Newtonsoft.Json.JsonIgnore>
     Public Property PublicNoSecret As List(Of WeChatPublicNoSecret)
         Get
             Return MyBase.QySecrets
