@@ -2,7 +2,7 @@
 ' enterprise qyapi.weixin.qq.com): an HttpListener on 127.0.0.1 that answers the endpoints 022
 ' calls from the state it keeps (accounts, tokens issued with expiry, followers, tags, blacklist,
 ' departments, members, menus, media, sent messages, customer-service accounts and sessions,
-' group chats, agents). A request comes as http://127.0.0.1:<port>/<host>/<path>?<query>.
+' group chats, agents, templates). A request comes as http://127.0.0.1:<port>/<host>/<path>?<query>.
 ' Errors use WeChat's codes: 40001 bad credential, 40014 bad or expired token, 40029 bad code,
 ' 40007 bad media id, 46003 no menu, 61501 date range too long, 44002 empty body, 40003 bad user.
 Imports System.Net
@@ -37,6 +37,8 @@ Partial Public Class ApiServer
     Public ReadOnly KfSessions As New List(Of JObject)
     Public ReadOnly Chats As New List(Of JObject)
     Public ReadOnly Agents As New List(Of JObject)
+    Public ReadOnly Templates As New List(Of JObject)
+    Private Industry As JObject
     Private NextId As Integer = 100
 
     Public Sub New(port As Integer)

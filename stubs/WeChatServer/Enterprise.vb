@@ -55,6 +55,11 @@ Partial Public Class ApiServer
                 Dim o = Ok(New JObject(New JProperty("openid", "o" & CStr(m("userid")))))
                 If body("agentid") IsNot Nothing Then o("appid") = "wx" & CStr(body("agentid"))
                 Return o
+            Case "cgi-bin/invite/send"
+                Dim m = Member(CStr(body("userid")))
+                If m Is Nothing Then Return Fail(60111, "userid not found")
+                m("invited") = True
+                Return Ok(New JObject(New JProperty("errcode", 0), New JProperty("type", 2)))
             Case "cgi-bin/user/delete"
                 Return If(Members.RemoveAll(Function(x) CStr(x("userid")) = q("userid")) > 0, Ok(), Fail(60111, "userid not found"))
             Case "cgi-bin/user/batchdelete"

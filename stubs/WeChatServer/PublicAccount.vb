@@ -126,6 +126,23 @@ Partial Public Class ApiServer
                 Media(id) = Media(CStr(body("media_id")))
                 Return Ok(New JObject(New JProperty("type", "video"), New JProperty("media_id", id)))
 
+            ' Template messages: the industry and the templates taken from the library
+            Case "cgi-bin/template/api_set_industry"
+                Industry = body
+                Return Ok()
+            Case "cgi-bin/template/get_industry"
+                If Industry Is Nothing Then Return Fail(40102, "industry not set")
+                Return New JObject(New JProperty("primary_industry", New JObject(New JProperty("first_class", Industry("industry_id1")))), New JProperty("secondary_industry", New JObject(New JProperty("first_class", Industry("industry_id2")))))
+            Case "cgi-bin/template/api_add_template"
+                If Industry Is Nothing Then Return Fail(40102, "industry not set")
+                Dim id = NewId("TPL")
+                Templates.Add(New JObject(New JProperty("template_id", id), New JProperty("title", body("template_id_short"))))
+                Return Ok(New JObject(New JProperty("errcode", 0), New JProperty("template_id", id)))
+            Case "cgi-bin/template/get_all_private_template"
+                Return New JObject(New JProperty("template_list", New JArray(Templates)))
+            Case "cgi-bin/template/del_private_template"
+                Return If(Templates.RemoveAll(Function(t) CStr(t("template_id")) = CStr(body("template_id"))) > 0, Ok(), Fail(40037, "invalid template_id"))
+
             ' Media and material
             Case "cgi-bin/media/upload", "cgi-bin/media/uploadimg", "cgi-bin/material/add_material"
                 Dim id = Store(upload, q("type"), If(body Is Nothing, Nothing, New JObject(New JProperty("type", q("type")), New JProperty("title", body("title")), New JProperty("description", body("introduction")))))
@@ -176,6 +193,15 @@ Partial Public Class ApiServer
                 Dim k = KfAccounts.FirstOrDefault(Function(x) CStr(x("kf_account")) = CStr(body("kf_account")))
                 If k Is Nothing Then Return Fail(65401, "invalid kf account")
                 k("kf_nick") = body("nickname")
+                Return Ok()
+            Case "customservice/kfaccount/uploadheadimg", "customservice/kfaccount/inviteworker"
+                Dim k = KfAccounts.FirstOrDefault(Function(x) CStr(x("kf_account")) = If(q("kf_account"), CStr(body?("kf_account"))))
+                If k Is Nothing Then Return Fail(65401, "invalid kf account")
+                If upload IsNot Nothing Then k("kf_headimgurl") = FileUrl(Store(upload, "image", Nothing))
+                If body IsNot Nothing Then
+                    k("invite_wx") = body("invite_wx")
+                    k("invite_status") = "waiting"
+                End If
                 Return Ok()
             Case "customservice/kfaccount/del"
                 Return If(KfAccounts.RemoveAll(Function(x) CStr(x("kf_account")) = q("kf_account")) > 0, Ok(), Fail(65401, "invalid kf account"))
