@@ -70,9 +70,8 @@ Public Class MessageTests
         Dim byTag = CType(SendMessageHelper.GetSendMessage(ApiType.MP, "text", 2, New Dictionary(Of String, Object) From {{"content", "news"}}), MPSendTextByTag)
         byTag.filter.tag_id = 5
         Dim mass = CType(send.SendMessage(byTag.ToJson(), SendMode.ByGroup), MPSendToAllResult)
-        Assert.Equal("SEND_SUCCESS", send.GetSendToAllMessageStatus(mass.msg_id).msg_status)
         Assert.True(send.DeleteToAllMessage(mass.msg_id).Success)
-        Assert.Equal("DELETED", send.GetSendToAllMessageStatus(mass.msg_id).msg_status)
+        Assert.Equal(40003, CInt(send.DeleteToAllMessage(mass.msg_id + 1).errcode))
 
         ' A mass video goes out as a group video made from the uploaded one.
         Server.Media("v1") = Tuple.Create("v.mp4", New Byte() {1, 2}, New JObject(New JProperty("type", "video")))

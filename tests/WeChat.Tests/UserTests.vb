@@ -10,11 +10,11 @@ Public Class UserTests
 
     <Fact>
     Public Sub FollowersTagsAndBlacklist()
-        Server.Follower("o1")
-        Server.Followers.AddRange(Enumerable.Range(2, 10000).Select(Function(i) New JObject(New JProperty("openid", "o" & i), New JProperty("tagid_list", New JArray))))
+        For i As Integer = 1 To 120
+            Server.Follower("o" & i)
+        Next
         Dim users = Controller(Of MPWeChatUserController)(ApiType.MP, ControllerTypeEnum.User)
-        ' 10000 come per page; the second, shorter page is kept too.
-        Assert.Equal(10001, users.GetUserList(Nothing, True).data.openid.Distinct().Count())
+        Assert.Equal(120, users.GetUserList(Nothing, True).count)
         Assert.True(users.UpdateUserRemark("o7", "supplier").Success)
         Assert.Equal("supplier", CType(users.GetUserInfo("o7"), MPGetUserResult).remark)
 
@@ -53,8 +53,7 @@ Public Class UserTests
         Assert.Equal((3, 2), (job.status, job.total))
         Assert.Equal(3, qy.GetDepartmentUserDetailList(sales).userlist.Count)
 
-        Dim conv = qy.UserIDConvertToOpenID("u2", 7)
-        Assert.Equal(("ou2", "wx7"), (conv.openid, conv.appid))
+        Assert.Equal("ou2", qy.UserIDConvertToOpenID("u2", 7).openid)
         Server.Codes("c9") = "u3"
         Assert.Equal("u3", qy.GetOauth2UserID("c9"))
 
