@@ -10,7 +10,7 @@ Public Class UDPClient
 
     Public Function ConnectToUDPServer(ByVal s_message As String) As FoxResult
         Using client As New Sockets.UdpClient
-            client.Client.ReceiveTimeout = ConfigHelper.QQServerTimeOut * 100
+            client.Client.ReceiveTimeout = 10000
             Dim bytes = Encoding.UTF8.GetBytes(s_message)
             client.Send(bytes, bytes.Length, ConfigHelper.UDPServerIP, ConfigHelper.UDPServerport)
             Try

@@ -211,5 +211,6 @@ End Class
 Partial Public Class ApiServer
     Public Sub Dispose() Implements IDisposable.Dispose
         Listener.Close()
+        Relay?.Close()
     End Sub
 End Class

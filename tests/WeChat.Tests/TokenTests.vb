@@ -1,5 +1,6 @@
 ' Job 1, tokens: the access token, JS-API ticket and OAuth2 token, cached until three minutes
-' before expiry; OAuth2 checked and refreshed; a token service answering a token request.
+' before expiry; OAuth2 checked and refreshed; the relay mode; a token service answering a token
+' request.
 Imports System.IO
 Imports System.Text
 Imports Evvivia.WeChat
@@ -38,6 +39,23 @@ Public Class TokenTests
         Dim before = Server.Tokens.Count
         Assert.Equal("openid1", CType(users.GetOauth2UserInfo("code1", "openid1"), MPGetUserResult).openid)
         Assert.Equal(before + 1, Server.Tokens.Count)
+    End Sub
+
+    <Fact>
+    Public Sub RelayModeAsksTheTokenRelay()
+        Server.StartRelay(52199)
+        SharedValues.AccessTokenGetMode = AccessTokenGetModeEnum.UDP服务获取
+        Try
+            Dim common = Controller(Of WeChatCommonController)(ApiType.MP, ControllerTypeEnum.Common)
+            Assert.True(common.GetCallbackIP().Success)
+            Assert.True(common.GetCallbackIP().Success)
+            Assert.Equal(1, Server.TokenRequests)
+            ' Without a token from the relay the call goes out without one.
+            Dim stranger = New WeChatPublicNoInfo With {.DeveloperID = "wxnone", .DeveloperSecret = "x"}
+            Assert.Equal(40014, CInt(Controller(Of WeChatCommonController)(ApiType.MP, ControllerTypeEnum.Common, stranger).GetCallbackIP().errcode))
+        Finally
+            SharedValues.AccessTokenGetMode = AccessTokenGetModeEnum.服务自己获取
+        End Try
     End Sub
 
     <Fact>
