@@ -54,7 +54,6 @@ End Enum
 ''' UDP中转结果码
 ''' </summary>
 Public Enum FoxResultCode
-    Failure = -1
     Success = 0
 End Enum
 
@@ -62,7 +61,6 @@ End Enum
 ''' 菜单按钮类型（名称即接口中的type）
 ''' </summary>
 Public Enum ButtonType
-    click
     view
     media_id
     view_limited

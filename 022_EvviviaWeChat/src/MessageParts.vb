@@ -60,5 +60,4 @@ Public MustInherit Class QYSendMessageBase
     Public Property toparty As String
     Public Property totag As String
     Public Property agentid As Integer
-    Public Property safe As Integer
 End Class

@@ -35,7 +35,10 @@ Public NotInheritable Class RequestUtility
         Return ReadText(Request(url, 10000), encoding)
     End Function
 
-    Public Shared Function HttpPost(ByVal url As String, ByVal data As String, Optional ByVal timeout As Integer = 10000, Optional ByVal contenttype As String = Nothing) As String
+    ''' <summary>
+    ''' 以UTF8提交文本；第四个参数（调用处都传"nothing"）不使用
+    ''' </summary>
+    Public Shared Function HttpPost(ByVal url As String, ByVal data As String, Optional ByVal timeout As Integer = 10000, Optional ByVal s_unused As String = Nothing) As String
         Using s As New MemoryStream(Encoding.UTF8.GetBytes(If(data, "")))
             Return HttpPost(url, s, timeout)
         End Using
