@@ -123,6 +123,10 @@ Partial Public Class ApiServer
         Dim api As String = path.Substring(host.Length + 1)
         Dim qy As Boolean = host.StartsWith("qyapi")
 
+        If api.EndsWith("NetService.aspx") Then
+            Return If(ServiceToken(body), Fail(40001, "invalid credential"))
+        End If
+
         ' Credentials and tickets
         Select Case api
             Case "cgi-bin/token", "cgi-bin/gettoken"

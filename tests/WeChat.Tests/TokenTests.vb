@@ -1,6 +1,6 @@
 ' Job 1, tokens: the access token, JS-API ticket and OAuth2 token, cached until three minutes
-' before expiry; OAuth2 checked and refreshed; the relay mode; a token service answering a token
-' request.
+' before expiry; OAuth2 checked and refreshed; the relay and web-service modes; a token service
+' answering a token request.
 Imports System.IO
 Imports System.Text
 Imports Evvivia.WeChat
@@ -42,17 +42,21 @@ Public Class TokenTests
     End Sub
 
     <Fact>
-    Public Sub RelayModeAsksTheTokenRelay()
+    Public Sub RelayAndWebServiceModesAskTheTokenService()
         Server.StartRelay(52199)
-        SharedValues.AccessTokenGetMode = AccessTokenGetModeEnum.UDP服务获取
+        SharedValues.AccessTokenGetWebUrl = "http://tokens.shop.example/NetService.aspx"
         Try
-            Dim common = Controller(Of WeChatCommonController)(ApiType.MP, ControllerTypeEnum.Common)
-            Assert.True(common.GetCallbackIP().Success)
-            Assert.True(common.GetCallbackIP().Success)
-            Assert.Equal(1, Server.TokenRequests)
-            ' Without a token from the relay the call goes out without one.
-            Dim stranger = New WeChatPublicNoInfo With {.DeveloperID = "wxnone", .DeveloperSecret = "x"}
-            Assert.Equal(40014, CInt(Controller(Of WeChatCommonController)(ApiType.MP, ControllerTypeEnum.Common, stranger).GetCallbackIP().errcode))
+            For Each mode In {AccessTokenGetModeEnum.UDP服务获取, AccessTokenGetModeEnum.通过WebService获取}
+                SharedValues.AccessTokenGetMode = mode
+                Dim before = Server.TokenRequests
+                Dim common = Controller(Of WeChatCommonController)(ApiType.MP, ControllerTypeEnum.Common)
+                Assert.True(common.GetCallbackIP().Success)
+                Assert.True(common.GetCallbackIP().Success)
+                Assert.Equal(before + 1, Server.TokenRequests)
+                ' Without a token from the service the call goes out without one.
+                Dim stranger = New WeChatPublicNoInfo With {.DeveloperID = "wxnone", .DeveloperSecret = "x"}
+                Assert.Equal(40014, CInt(Controller(Of WeChatCommonController)(ApiType.MP, ControllerTypeEnum.Common, stranger).GetCallbackIP().errcode))
+            Next
         Finally
             SharedValues.AccessTokenGetMode = AccessTokenGetModeEnum.服务自己获取
         End Try
