@@ -56,15 +56,14 @@ Public Class AllianceTests
         Press("增加用户", "确定")
     End Sub
 
-    Private Function Report(ParamArray rows As Object()()) As Integer
+    Private Shared Sub Report(ParamArray rows As Object()())
         For Each v As Object() In rows
             Dim r As Row = Tables("dayrpt").AddNew()
             r("cjr") = v(0)
             r("rptdate") = v(1)
         Next
         Tables("dayrpt").Save()
-        Return Tables("dayrpt").Rows.Count
-    End Function
+    End Sub
 
     <Fact>
     Public Sub Ribbon_items_open_their_forms()
