@@ -60,3 +60,9 @@ Partial Public Class ProjectEventArgs
     Inherits EventArgs
     Public Property Cancel As Boolean
 End Class
+
+''' <summary>A system event of a Table (AfterSelRangeChange, ...).</summary>
+Partial Public Class TableEventArgs
+    Inherits EventArgs
+    Public Property Table As Table
+End Class

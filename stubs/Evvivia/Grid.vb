@@ -11,7 +11,7 @@ Partial Public Class Table
                                                           _Grid.Columns("_Identify").Visible = False
                                                           _Grid.Columns("_SortKey").Visible = False
                                                       End Sub
-                AddHandler _Grid.CellBeginEdit, Sub(s, e) e.Cancel = Not PrepareEdit(e.RowIndex, ColName(e.ColumnIndex))
+                AddHandler _Grid.CellBeginEdit, Sub(s, e) e.Cancel = Not (Editable(ColName(e.ColumnIndex)) AndAlso PrepareEdit(e.RowIndex, ColName(e.ColumnIndex)))
                 AddHandler _Grid.EditingControlShowing, AddressOf ShowComboList
                 AddHandler _Grid.CellValidating, AddressOf CheckCell
                 ' Mono reports a double-click on a row header as the grid's MouseDoubleClick only.
@@ -28,6 +28,10 @@ Partial Public Class Table
                                                   End Sub
                 AddHandler _Grid.DataError, Sub(s, e) e.ThrowException = False
                 AddHandler _Grid.CellPainting, AddressOf PaintCell
+                ' Mono reports a cell selected by setting its Selected as the grid's CellStateChanged only.
+                AddHandler _Grid.SelectionChanged, Sub() RaiseSystemEvent(Me, SystemEventTypeEnum.AfterSelRangeChange)
+                AddHandler _Grid.CellStateChanged, Sub() RaiseSystemEvent(Me, SystemEventTypeEnum.AfterSelRangeChange)
+                AddHandler _Grid.MouseUp, AddressOf ShowContextMenu
                 AddHandler _Grid.DataBindingComplete, AddressOf MarkNodes
                 ' Bound from the start, also when not on a form.
                 _Grid.BindingContext = New BindingContext

@@ -21,7 +21,7 @@ Partial Public NotInheritable Class HostProject
         Xml = XElement.Load(ProjectPath & "Project.xml")
         Connection = New SqliteConnection("Data Source=" & ProjectPath & Xml.@Name & ".db")
         Connection.Open()
-        DataTables = New NamedSet(Of DataTable)
+        DataTables = New DataTableSet
         Tables = New NamedSet(Of Table)
         Forms = New NamedSet(Of WinForm.Form)
         CurrentTable = Nothing
@@ -36,9 +36,8 @@ Partial Public NotInheritable Class HostProject
             Forms.Add(New WinForm.Form(x))
         Next
         _MainTable = Tables(If(Xml.@MainTable, Tables(0).Name))
-        RibbonTabs = New RibbonTabSet
-        ContextMenus = New ContextMenuSet
-        RibbonMenu.Load(Xml)
+        RibbonMenu.Open(Xml)
+        RibbonMenu.RaiseSystemEvent("CurrentTableChanged", EventArgs.Empty)
         RaiseProjectEvent("AfterOpenProject", New ProjectEventArgs)
     End Sub
 

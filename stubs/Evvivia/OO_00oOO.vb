@@ -1,7 +1,7 @@
 ' Stand-in for the host's global module: the globals the parts use bare, as Evvivia.X or through
 ' an Import alias. HostProject.Open fills them from the project file.
 Public Module OO_00oOO
-    Public Property DataTables As New NamedSet(Of DataTable)
+    Public Property DataTables As New DataTableSet
     Public Property Tables As New NamedSet(Of Table)
     Public Property Forms As New NamedSet(Of WinForm.Form)
     Public Property Functions As New FunctionSet
@@ -18,6 +18,7 @@ Public Module OO_00oOO
             If value Is _MainTable Then Return
             HostProject.RaiseProjectEvent("MainTableChanging", New MaintableChangingEventArgs With {.OldTableName = _MainTable?.Name, .NewTableName = value?.Name})
             _MainTable = value
+            If _CurrentTable Is Nothing Then RibbonMenu.RaiseSystemEvent("CurrentTableChanged", EventArgs.Empty)
             HostProject.RaiseProjectEvent("MainTableChanged", EventArgs.Empty)
         End Set
     End Property
@@ -29,7 +30,9 @@ Public Module OO_00oOO
             Return If(_CurrentTable, MainTable)
         End Get
         Set(value As Table)
+            Dim was As Table = CurrentTable
             _CurrentTable = value
+            If CurrentTable IsNot was Then RibbonMenu.RaiseSystemEvent("CurrentTableChanged", EventArgs.Empty)
         End Set
     End Property
 
@@ -38,6 +41,26 @@ Public Module OO_00oOO
     Public ReadOnly Property Output As New OutputWindow
     Public ReadOnly Property Syscmd As New SyscmdSet
     Public ReadOnly Property FileSys As New FileSysHelper
-    Public Property RibbonTabs As New RibbonTabSet
-    Public Property ContextMenus As New ContextMenuSet
+    Public ReadOnly Property RibbonTabs As New RibbonTabSet
+    Public ReadOnly Property ContextMenus As New ContextMenuSet
+    Public ReadOnly Property QAT As New RibbonMenu.Bar
+    Public ReadOnly Property ConfigBar As New RibbonMenu.Bar
+    Public ReadOnly Property ApplicationMenu As New RibbonMenu.AppMenu
+    Public ReadOnly Property Vars As New VarSet
+    Public ReadOnly Property MyTimers As New TimerSet
+
+    ''' <summary>Raises a system event of a table (AfterSelRangeChange ...) to the menu's handlers.</summary>
+    Public Sub RaiseSystemEvent(table As Table, type As SystemEventTypeEnum)
+        RibbonMenu.RaiseSystemEvent(type.ToString(), New TableEventArgs With {.Table = table})
+    End Sub
+
+    ''' <summary>The host's help is not in the repo: its window writes its name to the Output window.</summary>
+    Public Sub ShowHelpWindow()
+        Output.Show("ShowHelpWindow")
+    End Sub
+
+    ''' <summary>The host's edition, as the about box shows it after the product's name.</summary>
+    Public Function IssueName() As String
+        Return " Stand-in"
+    End Function
 End Module

@@ -34,12 +34,13 @@ Partial Public Class RibbonMenu
     ''' <summary>A ribbon or menu item, shown as a ToolStrip item; a click raises Click.</summary>
     Public MustInherit Class Item
         Inherits Element
-        Friend ReadOnly View As ToolStripItem
+        Public ReadOnly Property View As ToolStripItem
 
         Protected Sub New(name As String, Optional view As ToolStripItem = Nothing)
             MyBase.New(name)
             Me.View = If(view, New ToolStripMenuItem(name))
             AddHandler Me.View.Click, Sub() Raise("Click")
+            AddHandler Me.View.DoubleClick, Sub() Raise("DoubleClick")
         End Sub
 
         Public Property Text As String
@@ -105,6 +106,9 @@ Partial Public Class RibbonMenu
             ArgsType = GetType(RibbonButtonEventArgs)
         End Sub
 
+        ''' <summary>Kept for the ribbon's layout: the stand-in's strip always shows the text.</summary>
+        Public Property AutoHideText As Boolean
+
         Public Sub PerformClick()
             View.PerformClick()
         End Sub
@@ -160,6 +164,9 @@ Partial Public Class RibbonMenu
             ArgsType = GetType(RibbonMenuButtonEventArgs)
             Items = DropDown("MouseEnter")
         End Sub
+
+        ''' <summary>Kept for the ribbon's layout: the stand-in's strip always shows the drop-down arrow.</summary>
+        Public Property ArrowVisible As Boolean
     End Class
 
     ''' <summary>A button with a drop-down: a click on it raises Click, its drop-down holds Items.</summary>
@@ -219,13 +226,17 @@ Partial Public Class RibbonMenu
         Inherits Element
         Public ReadOnly Property Items As ItemSet
         Friend ReadOnly Label As New ToolStripLabel
+        ''' <summary>The group's dialog launcher, shown when DialogLauncherClick is bound.</summary>
+        Friend ReadOnly Launcher As New ToolStripButton("↘")
         Private ReadOnly Tab As Tab
         Private _Visible As Boolean = True
 
         Friend Sub New(name As String, tab As Tab)
             MyBase.New(name)
             Me.Tab = tab
+            ArgsType = GetType(RibbonGroupEventArgs)
             Items = New ItemSet(AddressOf tab.Show)
+            AddHandler Launcher.Click, Sub() Raise("DialogLauncherClick")
         End Sub
 
         Public Property Text As String
@@ -259,7 +270,7 @@ Partial Public Class RibbonMenu
         Inherits Element
         Public ReadOnly Property Groups As New NamedSet(Of Group)
         Friend ReadOnly View As New TabPage With {.Tag = Me}
-        Private ReadOnly Strip As New ToolStrip With {.Dock = DockStyle.Fill, .GripStyle = ToolStripGripStyle.Hidden}
+        Private ReadOnly Strip As New ToolStrip With {.Dock = DockStyle.Fill, .GripStyle = ToolStripGripStyle.Hidden, .LayoutStyle = ToolStripLayoutStyle.Flow}
 
         Friend Sub New(name As String)
             MyBase.New(name)
@@ -289,6 +300,7 @@ Partial Public Class RibbonMenu
             For Each g As Group In Groups.Where(Function(x) x.Visible)
                 Strip.Items.Add(g.Label)
                 Strip.Items.AddRange(g.Items.Views())
+                If g.Handlers.ContainsKey("DialogLauncherClick") Then Strip.Items.Add(g.Launcher)
                 Strip.Items.Add(New ToolStripSeparator)
             Next
         End Sub
@@ -298,7 +310,7 @@ Partial Public Class RibbonMenu
     Public Class ContextMenu
         Inherits Element
         Public ReadOnly Property Items As New ItemSet(Sub() Return)
-        Friend ReadOnly View As New ContextMenuStrip
+        Public ReadOnly Property View As New ContextMenuStrip
 
         Friend Sub New(name As String)
             MyBase.New(name)
@@ -379,6 +391,7 @@ Partial Public Class RibbonMenu
             AddItems(menu.Items, c)
             ContextMenus.Items.Add(menu)
         Next
+        LoadBars(x)
     End Sub
 
     ''' <summary>Adds an item of each child element (its type named by the element), with its own items.</summary>
@@ -386,6 +399,7 @@ Partial Public Class RibbonMenu
         For Each e As XElement In x.Elements()
             Dim i As Item = CType(Activator.CreateInstance(GetType(RibbonMenu).GetNestedType(e.Name.LocalName), e.@Name), Item)
             Bind(i, e)
+            i.View.DoubleClickEnabled = i.Handlers.ContainsKey("DoubleClick")
             If e.HasElements Then AddItems(CType(CallByName(i, "Items", CallType.Get), ItemSet), e)
             items.Add(i)
         Next
@@ -408,11 +422,16 @@ End Class
 ''' <summary>The ribbon's tabs by name (the global RibbonTabs), shown as a tab control.</summary>
 Partial Public Class RibbonTabSet
     Inherits NamedSet(Of RibbonMenu.Tab)
-    Public ReadOnly Property View As New TabControl With {.Dock = DockStyle.Top, .Height = 60}
+    Public ReadOnly Property View As New TabControl With {.Dock = DockStyle.Top, .Height = 150}
 
     Protected Overrides Sub InsertItem(index As Integer, item As RibbonMenu.Tab)
         MyBase.InsertItem(index, item)
         View.TabPages.Add(item.View)
+    End Sub
+
+    Protected Overrides Sub RemoveItem(index As Integer)
+        View.TabPages.Remove(Me(index).View)
+        MyBase.RemoveItem(index)
     End Sub
 
     ''' <summary>The tab shown; Nothing when there is none.</summary>

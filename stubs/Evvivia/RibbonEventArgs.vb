@@ -67,3 +67,7 @@ Partial Public Class ContextMenuEventArgs
         End Get
     End Property
 End Class
+
+Partial Public Class RibbonGroupEventArgs
+    Inherits RibbonEventArgs
+End Class

@@ -7,7 +7,7 @@ Partial Public Class Table
 
     Public ReadOnly Property Name As String
     Public ReadOnly Property DataTable As DataTable
-    ''' <summary>The rows shown, in Sort order (default: _SortKey), within Filter.</summary>
+    ''' <summary>The rows shown, in Sort order (none set: _SortKey), within Filter.</summary>
     Public ReadOnly Property View As System.Data.DataView
     Public ReadOnly Property Cols As New NamedSet(Of Col)
     ''' <summary>The index of the current row.</summary>
@@ -45,7 +45,7 @@ Partial Public Class Table
 
     Public Property Sort As String
         Get
-            Return View.Sort
+            Return If(View.Sort = "_SortKey", "", View.Sort)
         End Get
         Set(value As String)
             View.Sort = If(value > "", value, "_SortKey")

@@ -1,5 +1,7 @@
-' The host stand-in's main window: the ribbon, the main table's grid with a table switcher, row
-' commands, the project's forms and its named functions. Closing it ends with Syscmd.Project.Exit.
+' The host stand-in's main window: the application menu, quick-access bar and ribbon (the system
+' menu's and the project's), the main table's grid with a table switcher, row commands, the
+' project's forms and its named functions, the config bar and status bar. While it is open, an idle
+' moment raises the system event SystemIdle. Closing it ends with Syscmd.Project.Exit.
 Imports Evvivia
 
 Public Class MainWindow
@@ -18,7 +20,7 @@ Public Class MainWindow
         Next
         AddHandler Switcher.SelectedIndexChanged, Sub() ShowTable(Tables(Switcher.Text))
         bar.Items.Add("新增行", Nothing, Sub() MainTable.AddNew())
-        bar.Items.Add("删除行", Nothing, Sub() MainTable.Current?.DataRow.Delete())
+        bar.Items.Add("删除行", Nothing, Sub() Syscmd.Row.Delete())
         bar.Items.Add("上移", Nothing, Sub() Syscmd.Row.MoveUp())
         bar.Items.Add("下移", Nothing, Sub() Syscmd.Row.MoveDown())
         bar.Items.Add("保存", Nothing, Sub() MainTable.Save())
@@ -34,7 +36,9 @@ Public Class MainWindow
         bar.Items.Add(fns)
         Controls.Add(Body)
         Controls.Add(bar)
-        Controls.Add(RibbonTabs.View)
+        ConfigBar.View.Dock = DockStyle.Bottom
+        Controls.AddRange(HostBars())
+        AddHandler Application.Idle, AddressOf Idle
         Switcher.SelectedItem = MainTable.Name
     End Sub
 
@@ -44,8 +48,21 @@ Public Class MainWindow
         Body.Controls.Add(t.Grid)
     End Sub
 
+    ''' <summary>The host's ribbon and bars (the system menu's and the project's), which outlive the window.</summary>
+    Private Shared Function HostBars() As Control()
+        Return {RibbonTabs.View, QAT.View, ApplicationMenu.View, ConfigBar.View, RibbonMenu.StatusBar.View}
+    End Function
+
+    Private Sub Idle(sender As Object, e As EventArgs)
+        RibbonMenu.RaiseSystemEvent("SystemIdle", EventArgs.Empty)
+    End Sub
+
     Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
         MyBase.OnFormClosed(e)
+        RemoveHandler Application.Idle, AddressOf Idle
+        For Each c As Control In HostBars()
+            Controls.Remove(c)
+        Next
         ' Closed by the person: the project closes too (Project.Exit closes this window itself).
         If HostProject.MainWindow IsNot Me Then Return
         HostProject.MainWindow = Nothing

@@ -57,6 +57,15 @@ Public MustInherit Class AppProject
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Lets the application go idle once, as it does after each thing a person does (Application.Idle).</summary>
+    Protected Shared Sub Idle()
+        Dim run As New ApplicationContext
+        Dim quit As EventHandler = Sub() run.ExitThread()
+        AddHandler Application.Idle, quit
+        Application.Run(run)
+        RemoveHandler Application.Idle, quit
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Holder.Dispose()
         Syscmd.Project.Exit()
