@@ -21,7 +21,7 @@ Partial Public Class DataTable
         For Each c As XElement In x.Elements("Column")
             Dim t As String = If(c.@Type, "String")
             BaseTable.Columns.Add(c.@Name, Type.GetType("System." & If(t = "Integer", "Int32", If(t = "Date", "DateTime", t))))
-            DataCols.Add(New DataCol(Me, c.@Name))
+            DataCols.Add(New DataCol(Me, c.@Name) With {.Attach = c.@Button = "File"})
             ddl &= ", [" & c.@Name & "] " & If(t = "String", "TEXT", t)
         Next
         If CLng(HostProject.Sql("SELECT count(*) FROM sqlite_master WHERE type = 'table' AND name = @p0", Name).ExecuteScalar()) = 0 Then
@@ -83,8 +83,12 @@ Partial Public Class DataTable
 
     ''' <summary>Writes the added, changed and deleted rows back; a new row gets its _Identify.</summary>
     Public Sub Save()
+        SaveRows(BaseTable.Rows.Cast(Of System.Data.DataRow)().ToList())
+    End Sub
+
+    Friend Sub SaveRows(rows As IEnumerable(Of System.Data.DataRow))
         Dim cols As List(Of String) = BaseTable.Columns.Cast(Of Data.DataColumn)().Skip(1).Select(Function(c) "[" & c.ColumnName & "]").ToList()
-        For Each dr As System.Data.DataRow In BaseTable.Rows.Cast(Of System.Data.DataRow)().ToList()
+        For Each dr As System.Data.DataRow In rows
             If dr.RowState = Data.DataRowState.Deleted Then
                 HostProject.Sql("DELETE FROM [" & Name & "] WHERE _Identify = @p0", dr("_Identify", Data.DataRowVersion.Original)).ExecuteNonQuery()
             ElseIf dr.RowState <> Data.DataRowState.Unchanged Then
@@ -121,9 +125,14 @@ Partial Public Class DataTable
         Return If(IsDBNull(v), Nothing, v)
     End Function
 
-    ''' <summary>The distinct non-empty values of col in the rows that match filter, as "a|b|c".</summary>
+    ''' <summary>GetValues as "a|b|c".</summary>
     Public Function GetComboListString(col As String, Optional filter As String = "", Optional sort As String = "") As String
-        Return String.Join("|", Me.Select(filter, sort).Select(Function(r) CStr(r(col))).Where(Function(s) s > "").Distinct())
+        Return String.Join("|", GetValues(col, filter, sort))
+    End Function
+
+    ''' <summary>The distinct non-empty values of col in the rows that match filter.</summary>
+    Public Function GetValues(col As String, Optional filter As String = "", Optional sort As String = "") As List(Of String)
+        Return Me.Select(filter, sort).Select(Function(r) CStr(r(col))).Where(Function(s) s > "").Distinct().ToList()
     End Function
 
     Public ReadOnly Property DataRows As List(Of DataRow)

@@ -9,7 +9,7 @@ Partial Public Class RibbonMenu
     Private Shared ReadOnly SystemEvents As New List(Of KeyValuePair(Of String, MethodInfo))
     Public Shared ReadOnly Property StatusBar As New StatusBarText
     Private Shared SystemLoaded As Boolean
-    ''' <summary>The tabs and context menus the open project's file added, taken away when another opens.</summary>
+    ''' <summary>The tabs, context menus and config bar items the open project's file added, taken away when another opens.</summary>
     Private Shared ReadOnly ProjectMenus As New List(Of Element)
 
     ''' <summary>The ribbon, bars and context menus of a project opening: the system menu (Menu.xml beside
@@ -20,7 +20,13 @@ Partial Public Class RibbonMenu
         If Not SystemLoaded AndAlso IO.File.Exists(menu) Then Load(XElement.Load(menu))
         SystemLoaded = True
         For Each m As Element In ProjectMenus
-            If TypeOf m Is Tab Then RibbonTabs.Remove(DirectCast(m, Tab)) Else ContextMenus.Items.Remove(DirectCast(m, ContextMenu))
+            If TypeOf m Is Tab Then
+                RibbonTabs.Remove(DirectCast(m, Tab))
+            ElseIf TypeOf m Is ContextMenu Then
+                ContextMenus.Items.Remove(DirectCast(m, ContextMenu))
+            Else
+                ConfigBar.Items.Remove(m)
+            End If
         Next
         Dim had As List(Of Element) = Menus()
         Load(project)
@@ -30,10 +36,10 @@ Partial Public Class RibbonMenu
     End Sub
 
     Private Shared Function Menus() As List(Of Element)
-        Return RibbonTabs.Cast(Of Element)().Concat(ContextMenus.Items).ToList()
+        Return RibbonTabs.Cast(Of Element)().Concat(ContextMenus.Items).Concat(ConfigBar.Items.Cast(Of Element)()).ToList()
     End Function
 
-    ''' <summary>Binds the system events and fills the bars a menu file declares.</summary>
+    ''' <summary>Binds the system events and fills the bars a menu (or project) file declares.</summary>
     Private Shared Sub LoadBars(x As XElement)
         For Each e As XElement In x.Elements("SystemEvent")
             SystemEvents.Add(New KeyValuePair(Of String, MethodInfo)(e.@Name, HostProject.Bind(e.@Handler)))
@@ -46,6 +52,12 @@ Partial Public Class RibbonMenu
         Next
         For Each b As XElement In x.Elements("ApplicationMenu")
             AddItems(ApplicationMenu.LeftItems, b)
+        Next
+        ' A project file's <ConfigBarItem Name Text>: a button of the config bar.
+        For Each b As XElement In x.Elements("ConfigBarItem")
+            Dim i As New Button(b.@Name)
+            Bind(i, b)
+            ConfigBar.Items.Add(i)
         Next
     End Sub
 

@@ -8,9 +8,11 @@ Public Class MainWindow
     Inherits Form
     Private ReadOnly Switcher As New ToolStripComboBox With {.DropDownStyle = ComboBoxStyle.DropDownList}
     Private ReadOnly Body As New Panel With {.Dock = DockStyle.Fill}
+    ''' <summary>The main table's caption, shown while TableCaptionVisible.</summary>
+    Private ReadOnly Caption As New Label With {.Dock = DockStyle.Top, .Height = 20}
 
     Public Sub New()
-        Text = HostProject.Xml.@Name
+        Text = ApplicationTitle
         Size = New Size(900, 600)
         HostProject.MainWindow = Me
         Dim bar As New ToolStrip
@@ -35,6 +37,7 @@ Public Class MainWindow
         Next
         bar.Items.Add(fns)
         Controls.Add(Body)
+        Controls.Add(Caption)
         Controls.Add(bar)
         ConfigBar.View.Dock = DockStyle.Bottom
         Controls.AddRange(HostBars())
@@ -44,6 +47,8 @@ Public Class MainWindow
 
     Private Sub ShowTable(t As Table)
         MainTable = t
+        Caption.Text = t.Name
+        Caption.Visible = TableCaptionVisible
         Body.Controls.Clear()
         Body.Controls.Add(t.Grid)
     End Sub

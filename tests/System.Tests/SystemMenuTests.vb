@@ -30,7 +30,7 @@ Public Class SystemMenuTests
         Return i
     End Function
 
-    Private Shared Sub Click(item As Object)
+    Private Shared Sub Press(item As Object)
         DirectCast(item.View, ToolStripItem).PerformClick()
     End Sub
 
@@ -89,29 +89,29 @@ Public Class SystemMenuTests
     Public Sub Ribbon_and_context_items_run_their_commands()
         Dim g As DataGridView = Pick("流水账", {"收入", 10}, {"收入", 20})
         g.CurrentCell = g("收入", 0)
-        Click(Item("Common", "Edit", "Copy"))
-        Click(Item("Common", "Data", "Other", "Clone"))
-        Click(CellMenu().Items("Ascending"))
-        Click(Item("Table", "Table", "AddTable"))
+        Press(Item("Common", "Edit", "Copy"))
+        Press(Item("Common", "Data", "Other", "Clone"))
+        Press(CellMenu().Items("Ascending"))
+        Press(Item("Table", "Table", "AddTable"))
         Assert.Equal({"Syscmd.Edit.Copy", "Syscmd.Row.Clone", "Syscmd.Sort.Ascending", "Syscmd.Table.AddDataTable"}, Out.ToString().Split({vbLf, vbCr}, StringSplitOptions.RemoveEmptyEntries))
-        Click(Item("Common", "Data", "Delete"))
+        Press(Item("Common", "Data", "Delete"))
         Assert.Equal(20.0, MainTable.Rows.Single()("收入"))
         MainTable.Filter = "收入 > 100"
-        Click(Item("Common", "SortAndFilter", "UnFilter"))
+        Press(Item("Common", "SortAndFilter", "UnFilter"))
         Assert.Equal("", MainTable.Filter)
         Assert.Single(MainTable.Rows)
     End Sub
 
     <Fact>
     Public Sub Print_boxes_switch_the_current_tables_print_options_and_print_buttons_print_it()
-        Click(Item("Print", "QuickSetting", "PrintTitle"))
-        Click(Item("Print", "DirectPrint", "DirectHighLight"))
-        Click(Item("Print", "DirectPrint", "DirectHighLight"))
+        Press(Item("Print", "QuickSetting", "PrintTitle"))
+        Press(Item("Print", "DirectPrint", "DirectHighLight"))
+        Press(Item("Print", "DirectPrint", "DirectHighLight"))
         Assert.True(MainTable.PrintInfo.PrintTitle)
         Assert.False(MainTable.PrintInfo.DirectHighLight)
-        Click(Item("Print", "Print", "Preview"))
-        Click(Item("Print", "DirectPrint", "DirectPrint"))
-        Click(Item("Print", "Print", "PrintSetting"))
+        Press(Item("Print", "Print", "Preview"))
+        Press(Item("Print", "DirectPrint", "DirectPrint"))
+        Press(Item("Print", "Print", "PrintSetting"))
         Assert.Equal("流水账.Print(True, False)|流水账.DirectPrint(False, False)|流水账.PrintSetting()", Out.ToString().Trim().Replace(Environment.NewLine, "|"))
     End Sub
 
@@ -121,11 +121,11 @@ Public Class SystemMenuTests
         SelectBlock(g, 0, "语文", 1, "数学")
         Idle()
         Assert.Equal("计数:4 累计:300 平均:75 最大:90 最小:60 ", StatusText)
-        Click(Item("Other", "Aggregate", "Other", "Var"))
+        Press(Item("Other", "Aggregate", "Other", "Var"))
         Idle()
         Assert.Equal("计数:4 累计:300 平均:75 最大:90 最小:60 方差:" & (500 / 3) & " ", StatusText)
-        Click(Item("Other", "Aggregate", "Sum"))
-        Click(Item("Other", "Aggregate", "Aggregate"))
+        Press(Item("Other", "Aggregate", "Sum"))
+        Press(Item("Other", "Aggregate", "Aggregate"))
         Idle()
         Assert.Equal("", StatusText)
     End Sub
@@ -163,11 +163,11 @@ Public Class SystemMenuTests
         Pick("流水账", {"收入", 1})
         MainTable.Save()
         MainTable.AddNew()("收入") = 2
-        Click(Item("Common", "SortAndFilter", "StateFilter", "Added"))
+        Press(Item("Common", "SortAndFilter", "StateFilter", "Added"))
         Assert.Equal(2.0, MainTable.Rows.Single()("收入"))
         Dim menu As Object = Opened(Item("Common", "SortAndFilter", "StateFilter"))
         Assert.Equal({True, False}, {menu.Items("Added").Pressed, menu.Items("Default").Pressed})
-        Click(menu.Items("Default"))
+        Press(menu.Items("Default"))
         Opened(menu)
         Assert.Equal({False, True}, {menu.Items("Added").Pressed, menu.Items("Default").Pressed})
         Assert.Equal(2, MainTable.Rows.Count)
@@ -184,15 +184,15 @@ Public Class SystemMenuTests
     <Fact>
     Public Sub Edit_switches_refuse_edits_in_all_tables_a_table_or_a_column()
         Pick("流水账", {"收入", 1})
-        Click(ConfigBar.Items("BrowseMode"))
+        Press(ConfigBar.Items("BrowseMode"))
         Idle()
         Assert.False(CanEdit(0, "收入"))
         Assert.True(ConfigBar.Items("BrowseMode").Pressed)
-        Click(ConfigBar.Items("BrowseMode"))
-        Click(Item("Table", "Table", "AllowEdit"))
+        Press(ConfigBar.Items("BrowseMode"))
+        Press(Item("Table", "Table", "AllowEdit"))
         Assert.False(CanEdit(0, "收入"))
-        Click(Item("Table", "Table", "AllowEdit"))
-        Click(Item("Table", "Column", "AllowEdit"))
+        Press(Item("Table", "Table", "AllowEdit"))
+        Press(Item("Table", "Column", "AllowEdit"))
         Assert.False(CanEdit(0, "收入"))
         Assert.True(Type("流水账", 0, "支出", "5"))
         Assert.Equal(-4.0, MainTable.Rows(0)("余额"))
@@ -200,16 +200,16 @@ Public Class SystemMenuTests
 
     <Fact>
     Public Sub View_switches_set_the_tables_and_hosts_states()
-        Click(Item("Common", "Edit", "ListMode"))
-        Click(ConfigBar.Items("RecordWindow"))
-        Click(Item("Project", "Timers", "Pause"))
-        Click(Item("Other", "Setting", "MarkModifiedCell"))
-        Click(Item("Table", "View", "ShowTree"))
+        Press(Item("Common", "Edit", "ListMode"))
+        Press(ConfigBar.Items("RecordWindow"))
+        Press(Item("Project", "Timers", "Pause"))
+        Press(Item("Other", "Setting", "MarkModifiedCell"))
+        Press(Item("Table", "View", "ShowTree"))
         Idle()
         Assert.Equal({True, True, True, True, False, True}, {MainTable.ListMode, MainTable.NeedSaveSetting, MainTable.RecordGridVisible, MyTimers.Pause, MarkModifedCell, MainTable.TreeVisible})
         Assert.True(Item("Common", "Edit", "ListMode").Pressed)
         Assert.True(RibbonTabs("Project")("Timers")("Pause").Pressed)
-        Click(ConfigBar.Items("RecordWindow"))
+        Press(ConfigBar.Items("RecordWindow"))
         Assert.False(MainTable.RecordGridVisible)
         Assert.False(ConfigBar.Items("RecordWindow").Pressed)
     End Sub
@@ -219,12 +219,12 @@ Public Class SystemMenuTests
         Dim g As DataGridView = Pick("流水账", {"收入", 10}, {"收入", 5})
         MainTable.Rows(1).DataRow.BaseRow("余额") = 99
         g.CurrentCell = g("收入", 0)
-        Click(Item("Table", "Column", "Recompute"))
+        Press(Item("Table", "Column", "Recompute"))
         Assert.Equal(15.0, MainTable.Rows(1)("余额"))
-        Click(Item("Table", "Tree", "SetLoadTree"))
-        Click(Item("Table", "Tree", "OpenFilterTree"))
-        Click(Item("Common", "Statisic", "Chart"))
-        Click(QAT.Items("Save"))
+        Press(Item("Table", "Tree", "SetLoadTree"))
+        Press(Item("Table", "Tree", "OpenFilterTree"))
+        Press(Item("Common", "Statisic", "Chart"))
+        Press(QAT.Items("Save"))
         Assert.Equal("流水账.SetLoadTree()|流水账.OpenFilterTree()|流水账.BuildChart()|Syscmd.Project.Save", Out.ToString().Trim().Replace(Environment.NewLine, "|"))
     End Sub
 
@@ -238,7 +238,7 @@ Public Class SystemMenuTests
     <Fact>
     Public Sub Idle_keeps_print_boxes_undo_and_sort_filter_toggle_with_the_current_table()
         Pick("学生成绩", {"语文", 1})
-        Click(Item("Print", "QuickSetting", "WrapMemo"))
+        Press(Item("Print", "QuickSetting", "WrapMemo"))
         MainTable.Filter = "语文 > 0"
         Idle()
         Assert.True(Item("Common", "SortAndFilter", "Toggle").Pressed)
@@ -257,10 +257,10 @@ Public Class SystemMenuTests
     Public Sub Help_about_and_web_items()
         Dim started As New List(Of String)
         Evvivia.Process.Shell = AddressOf started.Add
-        Click(Item("Other", "Help", "Help"))
-        Click(Item("Other", "Help", "About"))
+        Press(Item("Other", "Help", "Help"))
+        Press(Item("Other", "Help", "About"))
         For Each k As String In {"Mail", "Contact", "Web", "Publisher"}
-            Click(Item("Other", "Help", k))
+            Press(Item("Other", "Help", k))
         Next
         Assert.Equal("ShowHelpWindow", Out.ToString().Trim())
         Assert.StartsWith("Evvivia Stand-in: ", Dialogs.Shown.Single())
