@@ -72,6 +72,15 @@ Public MustInherit Class AppProject
         Click(g, New Drawing.Point(r.Left + r.Width \ 2, r.Top + r.Height \ 2))
     End Sub
 
+    ''' <summary>Lets the application go idle once, as it does after each thing a person does (Application.Idle).</summary>
+    Protected Shared Sub Idle()
+        Dim run As New ApplicationContext
+        Dim quit As EventHandler = Sub() run.ExitThread()
+        AddHandler Application.Idle, quit
+        Application.Run(run)
+        RemoveHandler Application.Idle, quit
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Holder.Dispose()
         Syscmd.Project.Exit()
