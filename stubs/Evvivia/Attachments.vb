@@ -6,7 +6,7 @@ Imports System.IO
 
 Partial Public Class Table
     Private Sub AddButtonColumns()
-        ' A related table has its child table's columns; a table the project file does not declare has none.
+        ' A table the project file does not declare (DataTables.Load) has no button columns.
         For Each c As XElement In HostProject.Xml.Elements("Table").Where(Function(x) x.@Name = DataTable.Name).Elements("Column").Where(Function(x) x.@Button IsNot Nothing)
             _Grid.Columns.Add(New DataGridViewButtonColumn With {.Name = c.@Name, .DataPropertyName = c.@Name, .HeaderText = c.@Name})
         Next
@@ -71,7 +71,7 @@ Namespace WinForm
             BaseControl.Controls.Add(List)
             BaseControl.Controls.Add(New ToolStrip(New ToolStripItem() {AddFileCommand, AddFolderCommand, ManagerCommand}))
             AddHandler AddFileCommand.Click, Sub()
-                                                 Dim t As Table = Tables(Field(0))
+                                                 Dim t As Evvivia.Table = Tables(Field(0))
                                                  If t.Current Is Nothing Then Return
                                                  t.DataTable.DataCols(Field(1)).AttachFiles(t.Current.DataRow)
                                                  ShowFiles()

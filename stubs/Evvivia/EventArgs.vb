@@ -61,7 +61,7 @@ Partial Public Class ProjectEventArgs
     Public Property Cancel As Boolean
 End Class
 
-''' <summary>A table's event: AfterLoadTableSetting, ...</summary>
+''' <summary>A system event of a Table (AfterSelRangeChange, ...) or a table event (AfterLoadTableSetting).</summary>
 Partial Public Class TableEventArgs
     Inherits EventArgs
     Public Property Table As Table

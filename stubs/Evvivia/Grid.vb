@@ -8,12 +8,13 @@ Partial Public Class Table
             If _Grid Is Nothing Then
                 _Grid = New C1.Win.C1FlexGrid.C1FlexGrid With {.AllowUserToAddRows = False, .Dock = DockStyle.Fill}
                 AddButtonColumns()
+                AddCheckColumn()
                 _Grid.DataSource = View
                 AddHandler _Grid.DataBindingComplete, Sub()
                                                           _Grid.Columns("_Identify").Visible = False
                                                           _Grid.Columns("_SortKey").Visible = False
                                                       End Sub
-                AddHandler _Grid.CellBeginEdit, Sub(s, e) e.Cancel = Not PrepareEdit(e.RowIndex, ColName(e.ColumnIndex))
+                AddHandler _Grid.CellBeginEdit, Sub(s, e) e.Cancel = Not (Editable(ColName(e.ColumnIndex)) AndAlso PrepareEdit(e.RowIndex, ColName(e.ColumnIndex)))
                 AddHandler _Grid.EditingControlShowing, AddressOf ShowComboList
                 AddHandler _Grid.CellValidating, AddressOf CheckCell
                 ' Mono reports a double-click on a row header as the grid's MouseDoubleClick only.
@@ -34,6 +35,10 @@ Partial Public Class Table
                                                   End Sub
                 AddHandler _Grid.DataError, Sub(s, e) e.ThrowException = False
                 AddHandler _Grid.CellPainting, AddressOf PaintCell
+                ' Mono reports a cell selected by setting its Selected as the grid's CellStateChanged only.
+                AddHandler _Grid.SelectionChanged, Sub() RaiseSystemEvent(Me, SystemEventTypeEnum.AfterSelRangeChange)
+                AddHandler _Grid.CellStateChanged, Sub() RaiseSystemEvent(Me, SystemEventTypeEnum.AfterSelRangeChange)
+                AddHandler _Grid.MouseUp, AddressOf ShowContextMenu
                 AddHandler _Grid.DataBindingComplete, AddressOf MarkNodes
                 AddHandler _Grid.DataBindingComplete, Sub() MarkLevels()
                 ' Bound from the start, also when not on a form.

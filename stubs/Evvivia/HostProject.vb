@@ -24,10 +24,9 @@ Partial Public NotInheritable Class HostProject
         DataTables = New DataTableSet
         Tables = New NamedSet(Of Table)
         Forms = New NamedSet(Of WinForm.Form)
-        CurrentTable = Nothing
+        _CurrentTable = Nothing
         ApplicationTitle = Xml.@Name
         TableCaptionVisible = True
-        ConfigBar.Load(Xml)
         Connections.Load(Xml)
         For Each x As XElement In Xml.Elements("Table")
             Dim e As New BeforeLoadInnerTableEventArgs With {.DataTableName = x.@Name}
@@ -36,7 +35,7 @@ Partial Public NotInheritable Class HostProject
             DataTables.Add(dt)
             Tables.Add(New Table(dt))
         Next
-        Table.LoadRelations(Xml)
+        AddRelations()
         For Each t As Table In Tables.ToList()
             Raise(t.DataTable.Part, "AfterLoadTableSetting", New TableEventArgs With {.Table = t})
         Next
@@ -44,9 +43,8 @@ Partial Public NotInheritable Class HostProject
             Forms.Add(New WinForm.Form(x))
         Next
         _MainTable = Tables(If(Xml.@MainTable, Tables(0).Name))
-        RibbonTabs = New RibbonTabSet
-        ContextMenus = New ContextMenuSet
-        RibbonMenu.Load(Xml)
+        RibbonMenu.Open(Xml)
+        RibbonMenu.RaiseSystemEvent("CurrentTableChanged", EventArgs.Empty)
         RaiseProjectEvent("AfterOpenProject", New ProjectEventArgs)
         If IsOpen Then StartTimers()
     End Sub

@@ -17,12 +17,15 @@ Public Module OO_00oOO
         Set(value As Table)
             If value Is _MainTable Then Return
             HostProject.RaiseProjectEvent("MainTableChanging", New MaintableChangingEventArgs With {.OldTableName = _MainTable?.Name, .NewTableName = value?.Name})
+            Dim was As Table = CurrentTable
             _MainTable = value
+            ' The table shown becomes the current one.
+            _CurrentTable = Nothing
+            If CurrentTable IsNot was Then RaiseCurrentTableChanged()
             HostProject.RaiseProjectEvent("MainTableChanged", EventArgs.Empty)
-            CurrentTable = value
         End Set
     End Property
-    Private _CurrentTable As Table
+    Friend _CurrentTable As Table
 
     ''' <summary>The table the person works in (the grid last entered); the main table unless another was set.
     ''' A change to another table raises CurrentTableChanged.</summary>
@@ -31,11 +34,17 @@ Public Module OO_00oOO
             Return If(_CurrentTable, MainTable)
         End Get
         Set(value As Table)
-            If value Is _CurrentTable Then Return
+            Dim was As Table = CurrentTable
             _CurrentTable = value
-            If value IsNot Nothing Then HostProject.RaiseProjectEvent("CurrentTableChanged", EventArgs.Empty)
+            If CurrentTable IsNot was Then RaiseCurrentTableChanged()
         End Set
     End Property
+
+    ''' <summary>CurrentTableChanged: the system menu's event, then the project's.</summary>
+    Friend Sub RaiseCurrentTableChanged()
+        RibbonMenu.RaiseSystemEvent("CurrentTableChanged", EventArgs.Empty)
+        HostProject.RaiseProjectEvent("CurrentTableChanged", EventArgs.Empty)
+    End Sub
 
     ''' <summary>The project's folder, ending with a separator.</summary>
     Public Property ProjectPath As String = ""
@@ -45,7 +54,6 @@ Public Module OO_00oOO
     Public ReadOnly Property ProjectConfig As New ProjectConfigSet
     Public ReadOnly Property Connections As New ConnectionSet
     Public Property User As New UserInfo
-    Public ReadOnly Property ConfigBar As New ConfigBarSet
     ''' <summary>The main window shows the table's caption above its grid.</summary>
     Public Property TableCaptionVisible As Boolean = True
     Private _ApplicationTitle As String
@@ -71,10 +79,31 @@ Public Module OO_00oOO
             End Using
         End Get
     End Property
+    Public ReadOnly Property RibbonTabs As New RibbonTabSet
+    Public ReadOnly Property ContextMenus As New ContextMenuSet
+    Public ReadOnly Property QAT As New RibbonMenu.Bar
+    Public ReadOnly Property ConfigBar As New RibbonMenu.Bar
+    Public ReadOnly Property ApplicationMenu As New RibbonMenu.AppMenu
+    Public ReadOnly Property Vars As New VarSet
+    Public ReadOnly Property MyTimers As New TimerSet
+
+    ''' <summary>Raises a system event of a table (AfterSelRangeChange ...) to the menu's handlers.</summary>
+    Public Sub RaiseSystemEvent(table As Table, type As SystemEventTypeEnum)
+        RibbonMenu.RaiseSystemEvent(type.ToString(), New TableEventArgs With {.Table = table})
+    End Sub
+
+    ''' <summary>The host's help is not in the repo: its window writes its name to the Output window.</summary>
+    Public Sub ShowHelpWindow()
+        Output.Show("ShowHelpWindow")
+    End Sub
+
+    ''' <summary>The host's edition, as the about box shows it after the product's name.</summary>
+    Public Function IssueName() As String
+        Return " Stand-in"
+    End Function
+
     ''' <summary>The date the project was published: the project file's PublishDate (yyyy-MM-dd).</summary>
     Public Function PublishDate() As Date
         Return Date.ParseExact(HostProject.Xml.@PublishDate, "yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture)
     End Function
-    Public Property RibbonTabs As New RibbonTabSet
-    Public Property ContextMenus As New ContextMenuSet
 End Module

@@ -31,15 +31,3 @@ End Class
 Partial Public Class UserInfo
     Public Property Type As UserTypeEnum = UserTypeEnum.Developer
 End Class
-
-''' <summary>The host's config bar: the project file's &lt;ConfigBarItem Name Text&gt;, shown in the main window.</summary>
-Partial Public Class ConfigBarSet
-    Public ReadOnly Property Items As New NamedSet(Of ToolStripItem)
-
-    Friend Sub Load(x As XElement)
-        Items.Clear()
-        For Each i As XElement In x.Elements("ConfigBarItem")
-            Items.Add(New ToolStripButton(i.@Text) With {.Name = i.@Name})
-        Next
-    End Sub
-End Class

@@ -86,10 +86,7 @@ Public Class ADOXTable
     End Function
 End Class
 
-''' <summary>The project's DataTables by name.</summary>
 Partial Public Class DataTableSet
-    Inherits NamedSet(Of DataTable)
-
     ''' <summary>Loads a table of the database that the project file does not declare (it has no part) and adds its Table.</summary>
     Public Sub Load(name As String)
         Dim x As New XElement("Table", New XAttribute("Name", name))

@@ -7,26 +7,28 @@ Partial Public Class Table
 
     Public ReadOnly Property Name As String
     Public ReadOnly Property DataTable As DataTable
-    ''' <summary>The rows shown, in Sort order (default: _SortKey), within Filter.</summary>
+    ''' <summary>The rows shown, in Sort order (none set: _SortKey), within Filter.</summary>
     Public ReadOnly Property View As System.Data.DataView
     Public ReadOnly Property Cols As New NamedSet(Of Col)
     Private _Position As Integer
 
-    ''' <summary>The index of the current row; the related tables below it show its child rows.</summary>
+    ''' <summary>The index of the current row; a related table follows it (Relations.vb).</summary>
     Public Property Position As Integer
         Get
             Return _Position
         End Get
         Set(value As Integer)
             _Position = value
-            For Each c As Table In Children
-                c.Follow()
-            Next
+            PositionChanged()
         End Set
     End Property
+    Partial Private Sub PositionChanged()
+    End Sub
+    Partial Private Sub Link(r As System.Data.DataRow)
+    End Sub
 
-    Friend Sub New(dt As DataTable, Optional tableName As String = Nothing)
-        Name = If(tableName, dt.Name)
+    Friend Sub New(dt As DataTable)
+        Name = dt.Name
         DataTable = dt
         View = New System.Data.DataView(dt.BaseTable, "", "_SortKey", Data.DataViewRowState.CurrentRows)
         For Each c As DataCol In dt.DataCols
@@ -46,27 +48,18 @@ Partial Public Class Table
         End Get
     End Property
 
-    Private _Filter As String = ""
-
-    ''' <summary>The rows shown (a related table: of those of the parent's current row).</summary>
     Public Property Filter As String
         Get
-            Return _Filter
+            Return View.RowFilter
         End Get
         Set(value As String)
-            _Filter = If(value, "")
-            ApplyFilter()
+            View.RowFilter = value
         End Set
     End Property
 
-    Private Sub ApplyFilter()
-        Dim parts As String() = {RelationFilter, _Filter}.Where(Function(f) f > "").ToArray()
-        View.RowFilter = If(parts.Length > 1, "(" & String.Join(") AND (", parts) & ")", String.Join("", parts))
-    End Sub
-
     Public Property Sort As String
         Get
-            Return View.Sort
+            Return If(View.Sort = "_SortKey", "", View.Sort)
         End Get
         Set(value As String)
             View.Sort = If(value > "", value, "_SortKey")
@@ -75,7 +68,7 @@ Partial Public Class Table
 
     ''' <summary>Adds a row at the end and makes it the current one.</summary>
     Public Function AddNew() As Row
-        Dim r As DataRow = If(Relation Is Nothing, DataTable.AddNew(), DataTable.AddRow(AddressOf Relation.SetKey))
+        Dim r As DataRow = DataTable.AddRow(Sub(dr) Link(dr))
         If r Is Nothing Then Return Nothing
         Position = Rows.FindIndex(Function(x) x.DataRow.BaseRow Is r.BaseRow)
         Return Current

@@ -56,6 +56,12 @@ Public MustInherit Class AppProject
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Clicks a button of an open form.</summary>
+    Protected Shared Sub Press(form As String, button As String)
+        CType(Forms(form).Controls(button).BaseControl, Button).PerformClick()
+        Application.DoEvents()
+    End Sub
+
     Protected Shared Sub DoubleClickRowHeader(g As DataGridView, row As Integer)
         Dim r As Drawing.Rectangle = g.GetRowDisplayRectangle(row, False)
         Click(g, New Drawing.Point(g.RowHeadersWidth \ 2, r.Top + r.Height \ 2), True)
@@ -64,6 +70,15 @@ Public MustInherit Class AppProject
     Protected Shared Sub ClickCell(g As DataGridView, col As String, row As Integer)
         Dim r As Drawing.Rectangle = g.GetCellDisplayRectangle(g.Columns(col).Index, row, False)
         Click(g, New Drawing.Point(r.Left + r.Width \ 2, r.Top + r.Height \ 2))
+    End Sub
+
+    ''' <summary>Lets the application go idle once, as it does after each thing a person does (Application.Idle).</summary>
+    Protected Shared Sub Idle()
+        Dim run As New ApplicationContext
+        Dim quit As EventHandler = Sub() run.ExitThread()
+        AddHandler Application.Idle, quit
+        Application.Run(run)
+        RemoveHandler Application.Idle, quit
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
