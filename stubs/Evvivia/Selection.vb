@@ -42,9 +42,9 @@ Partial Public Class Table
         End Get
     End Property
 
-    ''' <summary>The selected cells; the current one alone when nothing is selected.</summary>
+    ''' <summary>The selected cells of the table's columns; the current one alone when nothing is selected.</summary>
     Private Function Selected() As IEnumerable(Of DataGridViewCell)
-        Dim cells As IEnumerable(Of DataGridViewCell) = If(_Grid Is Nothing, {}, _Grid.SelectedCells.Cast(Of DataGridViewCell)())
+        Dim cells As IEnumerable(Of DataGridViewCell) = If(_Grid Is Nothing, {}, _Grid.SelectedCells.Cast(Of DataGridViewCell)().Where(Function(c) Cols.Contains(ColName(c.ColumnIndex))))
         Return If(cells.Any(), cells, If(_Grid?.CurrentCell Is Nothing, {}, {_Grid.CurrentCell}))
     End Function
 
