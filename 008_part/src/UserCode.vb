@@ -96,8 +96,8 @@ Public Module UserCode
         End If
 
     End Sub
-    Public Sub BeforeSaveDataRow(ByVal e As Evvivia.DataRowEventArgs)
-        '正在保存数据,检查输入是否有效,返回True阻止保存。    
+    Public Sub AfterSaveDataRow(ByVal e As Evvivia.DataRowEventArgs)
+        '数据已保存,据此同步订单的入库出库
         Functions.Execute("订单_明细同步", e.DataRow("订单号"))
     End Sub
     Public Sub Click(ByVal e As Evvivia.RowColEventArgs)

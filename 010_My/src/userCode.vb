@@ -232,4 +232,20 @@ Public Module UserCode
 
     End Sub
 
+    ''' <summary>
+    ''' 登录: Args(0) the account, Args(1) the password. An enabled user of 用户 whose stored password
+    ''' is 029's hash of the one typed is logged in: the account is kept as config "zh" for the
+    ''' login form's next start and the form closes; otherwise the login is refused.
+    ''' </summary>
+    Public Function 登录(ByVal Args() As Object)
+        Dim r As DataRow = DataTables("用户").SQLFind("账号='" & Replace(Args(0), "'", "''") & "' and 启用=1")
+        If r Is Nothing OrElse r("密码") <> MD5Encrypt(MD5Encrypt(Args(1) & "ct-管理系统") & "~@54)FP[]") Then
+            MessageBox.Show("账号或密码错误")
+            Return False
+        End If
+        ProjectConfig.SaveConfigValue("zh", Args(0))
+        Forms("登录").Close()
+        Return True
+    End Function
+
 End Module

@@ -177,10 +177,9 @@ Public Module UserCode
         DD = DataTables("订单明细").SQLCompute("sum(订单数量)", "订单号='" & Replace(MDrN, "'", "''") & "'")
 
         ' Since sum1 and sum2 never exceed DD, num1 and num2 stay within 0..100. The Integer
-        ' conversion rounds, so 13/15 gives 87. If DD is zero the division is not finite and the
-        ' conversion throws.
-        Dim num1 As Integer = sum1 / DD * 100
-        Dim num2 As Integer = sum2 / DD * 100
+        ' conversion rounds, so 13/15 gives 87. An order whose lines total 0 counts 0.
+        Dim num1 As Integer = If(DD = 0, 0, sum1 / DD * 100)
+        Dim num2 As Integer = If(DD = 0, 0, sum2 / DD * 100)
         If num1 >= 100 Then
             DataTables("订单管理").SQLReplaceFor("入库", 1, "订单号='" & Replace(MDrN, "'", "''") & "'", False) '记得如果要设为False，必须同时写上默认的筛选条件
         Else

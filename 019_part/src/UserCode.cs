@@ -5,7 +5,6 @@ using Microsoft.VisualBasic.CompilerServices;
 
 using Evvivia;
 using Evvivia.Database;
-using Evvivia.Script;
 
 [StandardModule, OptionText]
 public sealed class UserCode

@@ -92,6 +92,19 @@ Public Module UserCode
         Next
         '把list中所有数据增加到下拉框中
     End Sub
+    ''' <summary>
+    ''' 菜单按键函数: runs a ribbon button, Args(0) its tab, Args(1) its name: a button named after a
+    ''' form opens that form, one named after a function runs it.
+    ''' </summary>
+    Public Function 菜单按键函数(ByVal Args() As Object)
+        If thefoxapp.Forms.Contains(CStr(Args(1))) Then
+            thefoxapp.Forms(CStr(Args(1))).Open()
+        Else
+            thefoxapp.Functions.Execute(CStr(Args(1)))
+        End If
+        Return Nothing
+    End Function
+
     Sub AlNUDNw4lb5wHeQhY(ByVal e As Evvivia.RibbonButtonEventArgs)
         MessageBox.Show("可以增加功能和模版:联系QQ 123456789,请附言:XY订单管理!")
     End Sub

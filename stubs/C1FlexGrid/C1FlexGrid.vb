@@ -7,6 +7,8 @@ Namespace C1.Win.C1FlexGrid
         Inherits DataGridView
 
         Public ReadOnly Property Tree As New GridTree(Me)
+        ''' <summary>The grid's styles by name: Normal (the cells), CurrentRow (the selected row), EmptyArea (below the rows).</summary>
+        Public ReadOnly Property Styles As New CellStyleCollection(Me)
         ''' <summary>False: the grid does not paint (until set True again).</summary>
         Public Property Redraw As Boolean = True
 
@@ -32,6 +34,70 @@ Namespace C1.Win.C1FlexGrid
                 If TypeOf r.Tag Is Integer AndAlso CInt(r.Tag) > level AndAlso r.Visible Then hiding = CInt(r.Tag)
             Next
         End Sub
+    End Class
+
+    Public Class CellStyleCollection
+        Private ReadOnly Grid As C1FlexGrid
+
+        Friend Sub New(g As C1FlexGrid)
+            Grid = g
+        End Sub
+
+        Default Public ReadOnly Property Item(name As String) As CellStyle
+            Get
+                Return New CellStyle(Grid, name)
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>A style of the grid, over the DataGridView's colours.</summary>
+    Public Class CellStyle
+        Private ReadOnly Grid As C1FlexGrid
+        Private ReadOnly Name As String
+
+        Friend Sub New(g As C1FlexGrid, name As String)
+            Grid = g
+            Me.Name = name
+        End Sub
+
+        Public Property BackColor As Drawing.Color
+            Get
+                Return If(Name = "EmptyArea", Grid.BackgroundColor, If(Name = "CurrentRow", Grid.DefaultCellStyle.SelectionBackColor, Grid.DefaultCellStyle.BackColor))
+            End Get
+            Set(value As Drawing.Color)
+                If Name = "EmptyArea" Then
+                    Grid.BackgroundColor = value
+                ElseIf Name = "CurrentRow" Then
+                    Grid.DefaultCellStyle.SelectionBackColor = value
+                Else
+                    Grid.DefaultCellStyle.BackColor = value
+                End If
+            End Set
+        End Property
+
+        ''' <summary>The cells' border: the grid lines.</summary>
+        Public ReadOnly Property Border As CellBorder
+            Get
+                Return New CellBorder(Grid)
+            End Get
+        End Property
+    End Class
+
+    Public Class CellBorder
+        Private ReadOnly Grid As C1FlexGrid
+
+        Friend Sub New(g As C1FlexGrid)
+            Grid = g
+        End Sub
+
+        Public Property Color As Drawing.Color
+            Get
+                Return Grid.GridColor
+            End Get
+            Set(value As Drawing.Color)
+                Grid.GridColor = value
+            End Set
+        End Property
     End Class
 
 End Namespace

@@ -1,7 +1,8 @@
 ' Stand-in for the host's cell buttons and file attachments: a column the project file gives a
 ' cell button (<Column Button="True">, or "File" for an attachment column) shows button cells;
-' clicking one edits the cell: PrepareEdit, then CellButtonClick and, unless either cancels, an attachment column attaches files:
-' BeforeAttachFile names the folder, the files chosen are copied there and listed in the cell.
+' clicking one edits the cell: PrepareEdit, then CellButtonClick and, unless either cancels, an attachment column attaches files
+' (BeforeAttachFile names the folder, the files chosen are copied there and listed in the cell) and a
+' column with a drop-down form (<Column DropDown="Form">) opens that form as its drop-down box.
 Imports System.IO
 
 Partial Public Class Table
@@ -18,7 +19,10 @@ Partial Public Class Table
         If Not PrepareEdit(row, col) Then Return
         Dim e As New RowColEventArgs With {.Table = Me, .Row = Rows(row), .Col = Cols(col), .IsFocusCell = True}
         HostProject.Raise(DataTable.Part, "CellButtonClick", e)
-        If Not e.Cancel AndAlso DataTable.DataCols(col).Attach Then DataTable.DataCols(col).AttachFiles(e.Row.DataRow)
+        If e.Cancel Then Return
+        If DataTable.DataCols(col).Attach Then DataTable.DataCols(col).AttachFiles(e.Row.DataRow)
+        Dim dropDown As String = HostProject.Xml.Elements("Table").First(Function(x) x.@Name = Name).Elements("Column").First(Function(x) x.@Name = col).@DropDown
+        If dropDown IsNot Nothing Then Forms(dropDown).Open()
     End Sub
 End Class
 
@@ -53,6 +57,23 @@ Partial Public Class BeforeAttachFileEvents
 End Class
 
 Namespace WinForm
+    Partial Public Class Form
+        ''' <summary>The drop-down box the form is shown in, as a column's drop-down.</summary>
+        Public ReadOnly Property DropDownBox As DropDownBox
+            Get
+                Return New DropDownBox With {.Form = Me}
+            End Get
+        End Property
+    End Class
+
+    Public Class DropDownBox
+        Friend Form As Form
+
+        Public Sub CloseDropdown()
+            Form.Close()
+        End Sub
+    End Class
+
     ''' <summary>
     ''' The host's file manager control: lists the attachments of its column (&lt;Control BindingField="Table.Col"&gt;)
     ''' in the table's current row, with commands to attach files (and folders) and to manage them.

@@ -1,6 +1,6 @@
-' Stand-in for the host's checked rows (a grid of a <Table Checkable="True"> shows a check box
-' before each row; a click on it checks or unchecks the row) and the Row and Col members the
-' Alliance parts use.
+' Stand-in for the host's checked rows (a grid of a <Table ShowCheckBox="True|False"> has a column
+' of check boxes before the rows, shown while ShowCheckBox; a click on one checks or unchecks
+' its row) and the Row and Col members the Alliance parts use.
 Partial Public Class Table
     Friend ReadOnly CheckedRows As New HashSet(Of System.Data.DataRow)
 
@@ -17,9 +17,20 @@ Partial Public Class Table
         _Grid?.Invalidate()
     End Sub
 
+    ''' <summary>The check boxes show (a table whose project file sets no ShowCheckBox has none).</summary>
+    Public Property ShowCheckBox As Boolean
+        Get
+            Return Grid.Columns.Contains("_Checked") AndAlso Grid.Columns("_Checked").Visible
+        End Get
+        Set(value As Boolean)
+            If Grid.Columns.Contains("_Checked") Then Grid.Columns("_Checked").Visible = value
+        End Set
+    End Property
+
     Private Sub AddCheckColumn()
-        If HostProject.Xml.Elements("Table").First(Function(x) x.@Name = DataTable.Name).@Checkable <> "True" Then Return
-        Dim col As New DataGridViewCheckBoxColumn With {.Name = "_Checked", .HeaderText = "", .Width = 24, .ReadOnly = True}
+        Dim show As String = HostProject.Xml.Elements("Table").First(Function(x) x.@Name = DataTable.Name).@ShowCheckBox
+        If show Is Nothing Then Return
+        Dim col As New DataGridViewCheckBoxColumn With {.Name = "_Checked", .HeaderText = "", .Width = 24, .ReadOnly = True, .Visible = show = "True"}
         _Grid.Columns.Add(col)
         AddHandler _Grid.CellFormatting, Sub(s, e) If e.ColumnIndex = col.Index AndAlso e.RowIndex >= 0 AndAlso e.RowIndex < View.Count Then e.Value = CheckedRows.Contains(View(e.RowIndex).Row)
         AddHandler _Grid.CellClick, Sub(s, e)

@@ -1,5 +1,5 @@
 ' Stand-in for the host's crypto helper module (O0__0_O0): DES in CBC mode, its key and IV the
-' first 8 bytes of the MD5 of each key string; the cipher text is Base64.
+' first 8 bytes of the MD5 of each key string; the cipher text is Base64. MD5Encrypt hashes.
 Imports System.Security.Cryptography
 Imports System.Text
 
@@ -26,5 +26,12 @@ Public Module O0__0_O0
         Catch ex As Exception When TypeOf ex Is FormatException OrElse TypeOf ex Is CryptographicException
             Return ""
         End Try
+    End Function
+
+    ''' <summary>The MD5 of text's UTF-8 bytes, as 32 lower-case hex digits.</summary>
+    Public Function MD5Encrypt(text As String) As String
+        Using md5 As MD5 = MD5.Create()
+            Return BitConverter.ToString(md5.ComputeHash(Encoding.UTF8.GetBytes(text))).Replace("-", "").ToLowerInvariant()
+        End Using
     End Function
 End Module

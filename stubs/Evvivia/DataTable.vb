@@ -10,8 +10,8 @@ Partial Public Class DataTable
     ''' <summary>The WHERE of the rows Load brings in; empty loads all.</summary>
     Public Property LoadFilter As String = ""
 
-    ''' <summary>The table of the project file's element x, loading the rows of loadFilter.</summary>
-    Friend Sub New(x As XElement, loadFilter As String)
+    ''' <summary>The table of the project file's element x (and the columns its database table has beyond them), loading the rows of loadFilter, or of selectString when one is given.</summary>
+    Friend Sub New(x As XElement, loadFilter As String, Optional selectString As String = "")
         Name = x.@Name
         Part = x.@Part
         BaseTable.TableName = Name
@@ -37,8 +37,12 @@ Partial Public Class DataTable
             Next
             Save()
         End If
+        For Each c As KeyValuePair(Of String, String) In Columns(Name).Where(Function(v) Not BaseTable.Columns.Contains(v.Key))
+            BaseTable.Columns.Add(c.Key, TypeOfColumn(c.Value))
+            DataCols.Add(New DataCol(Me, c.Key))
+        Next
         Me.LoadFilter = If(loadFilter, "")
-        Load()
+        If selectString > "" Then Fill(selectString) Else Load()
         AddHandler BaseTable.ColumnChanging, AddressOf Bound
     End Sub
 
@@ -86,7 +90,7 @@ Partial Public Class DataTable
         BaseTable.AcceptChanges()
     End Sub
 
-    ''' <summary>Writes the added, changed and deleted rows back; a new row gets its _Identify.</summary>
+    ''' <summary>Writes the added, changed and deleted rows back (BeforeSaveDataRow may cancel a row, AfterSaveDataRow follows it); a new row gets its _Identify.</summary>
     Public Sub Save()
         SaveRows(BaseTable.Rows.Cast(Of System.Data.DataRow)().ToList())
     End Sub
@@ -108,6 +112,8 @@ Partial Public Class DataTable
                     values.Add(dr("_Identify"))
                     HostProject.Sql("UPDATE [" & Name & "] SET " & String.Join(", ", cols.Select(Function(c, i) c & " = @p" & i)) & " WHERE _Identify = @p" & cols.Count, values.ToArray()).ExecuteNonQuery()
                 End If
+                dr.AcceptChanges()
+                HostProject.Raise(Part, "AfterSaveDataRow", e)
             End If
             dr.AcceptChanges()
         Next

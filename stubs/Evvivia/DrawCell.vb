@@ -1,4 +1,4 @@
-' Stand-in for the host's DrawCell event: the grid raises it to the table's part as it paints a cell.
+' Stand-in for the host's DrawCell event: the grid raises it to the table's part, then as a project event, as it paints a cell.
 Imports System.Drawing
 
 Partial Public Class Table
@@ -8,6 +8,7 @@ Partial Public Class Table
         Dim shown As String = If(IsDBNull(e.FormattedValue), "", CStr(e.FormattedValue))
         Dim a As New DrawCellEventArgs(e) With {.Table = Me, .Col = Cols(ColName(e.ColumnIndex)), .Row = New Row With {.Table = Me, .DataRow = New DataRow(DataTable, View(e.RowIndex).Row)}, .Text = shown}
         HostProject.Raise(DataTable.Part, "DrawCell", a)
+        HostProject.RaiseProjectEvent("DrawCell", a)
         ' The cell's Tag keeps the text it shows.
         _Grid(e.ColumnIndex, e.RowIndex).Tag = a.Text
         ' A handler that only set Text or Style (drew nothing itself) gets the cell drawn with them.
@@ -65,7 +66,9 @@ Partial Public Class DrawCellEventArgs
 End Class
 
 Partial Public Class Row
-    Public Function IsNull(col As String) As Boolean
-        Return DataRow.IsNull(col)
-    End Function
+    Public Overloads ReadOnly Property IsNull(col As String) As Boolean
+        Get
+            Return DataRow.IsNull(col)
+        End Get
+    End Property
 End Class

@@ -1,7 +1,7 @@
-' Stand-in for the host's file helper (the global FileSys), over System.IO.
+' Stand-in for the host's file helper (the global FileSys), over System.IO, on paths as HostProject.LocalPath maps them.
 Partial Public Class FileSysHelper
     Public Function FileExists(file As String) As Boolean
-        Return IO.File.Exists(file)
+        Return IO.File.Exists(HostProject.LocalPath(file))
     End Function
 
     Public Function ReadAllText(file As String, encoding As Text.Encoding) As String
@@ -14,7 +14,7 @@ Partial Public Class FileSysHelper
     End Sub
 
     Public Sub CreateDirectory(dir As String)
-        IO.Directory.CreateDirectory(dir)
+        IO.Directory.CreateDirectory(HostProject.LocalPath(dir))
     End Sub
 
     ''' <summary>Copies a folder with its files and subfolders into dest.</summary>
@@ -26,5 +26,13 @@ Partial Public Class FileSysHelper
         For Each d As String In IO.Directory.GetDirectories(source)
             CopyDirectory(d, IO.Path.Combine(dest, IO.Path.GetFileName(d)), overwrite)
         Next
+    End Sub
+
+    Public Function DirectoryExists(dir As String) As Boolean
+        Return IO.Directory.Exists(HostProject.LocalPath(dir))
+    End Function
+
+    Public Sub CopyFile(source As String, dest As String)
+        IO.File.Copy(HostProject.LocalPath(source), HostProject.LocalPath(dest))
     End Sub
 End Class

@@ -34,6 +34,7 @@ Partial Public Class Table
                                                       Rows(e.Row.Index).DataRow.Delete()
                                                   End Sub
                 AddHandler _Grid.DataError, Sub(s, e) e.ThrowException = False
+                AddHandler _Grid.CellClick, Sub(s, e) If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 AndAlso _Grid.DataSource Is View AndAlso Cols.Contains(ColName(e.ColumnIndex)) Then HostProject.Raise(DataTable.Part, "Click", New RowColEventArgs With {.Table = Me, .Row = Rows(e.RowIndex), .Col = Cols(ColName(e.ColumnIndex))})
                 AddHandler _Grid.CellPainting, AddressOf PaintCell
                 ' Mono reports a cell selected by setting its Selected as the grid's CellStateChanged only.
                 AddHandler _Grid.SelectionChanged, Sub() RaiseSystemEvent(Me, SystemEventTypeEnum.AfterSelRangeChange)

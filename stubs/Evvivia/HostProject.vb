@@ -19,7 +19,7 @@ Partial Public NotInheritable Class HostProject
         Close()
         ProjectPath = Path.GetFullPath(folder).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
         Xml = XElement.Load(ProjectPath & "Project.xml")
-        Connection = New SqliteConnection("Data Source=" & ProjectPath & Xml.@Name & ".db")
+        Connection = New SqliteConnection("Data Source=" & DataFile())
         Connection.Open()
         DataTables = New DataTableSet
         Tables = New NamedSet(Of Table)
@@ -31,7 +31,7 @@ Partial Public NotInheritable Class HostProject
         For Each x As XElement In Xml.Elements("Table")
             Dim e As New BeforeLoadInnerTableEventArgs With {.DataTableName = x.@Name}
             RaiseProjectEvent("BeforeLoadInnerTable", e)
-            Dim dt As New DataTable(x, e.Filter)
+            Dim dt As New DataTable(x, e.Filter, FirstSelect(x))
             DataTables.Add(dt)
             Tables.Add(New Table(dt))
         Next

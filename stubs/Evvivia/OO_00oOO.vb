@@ -53,6 +53,7 @@ Public Module OO_00oOO
     Public ReadOnly Property FileSys As New FileSysHelper
     Public ReadOnly Property ProjectConfig As New ProjectConfigSet
     Public ReadOnly Property Connections As New ConnectionSet
+    Public ReadOnly Property Rand As New RandomHelper
     Public Property User As New UserInfo
     ''' <summary>The main window shows the table's caption above its grid.</summary>
     Public Property TableCaptionVisible As Boolean = True

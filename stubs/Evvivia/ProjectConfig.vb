@@ -14,7 +14,7 @@ Partial Public Class ProjectConfigSet
     End Function
 
     ''' <summary>The value saved under key, or defaultValue when there is none.</summary>
-    Public Function GetConfigValue(key As String, defaultValue As Object) As Object
+    Public Function GetConfigValue(key As String, Optional defaultValue As Object = "") As Object
         Dim v As XElement = Load().Elements("Value").FirstOrDefault(Function(x) x.@Key = key)
         Return If(v Is Nothing, defaultValue, CObj(v.Value))
     End Function

@@ -424,6 +424,10 @@ Partial Public Class RibbonTabSet
     Inherits NamedSet(Of RibbonMenu.Tab)
     Public ReadOnly Property View As New TabControl With {.Dock = DockStyle.Top, .Height = 150}
 
+    Public Sub New()
+        AddHandler View.SelectedIndexChanged, Sub() SelectedTab?.Raise("Selected")
+    End Sub
+
     Protected Overrides Sub InsertItem(index As Integer, item As RibbonMenu.Tab)
         MyBase.InsertItem(index, item)
         View.TabPages.Add(item.View)

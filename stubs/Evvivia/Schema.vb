@@ -16,10 +16,15 @@ Public Enum ADOXType
     Currency
     DateTime
     BoolInt
+    IntNum
 End Enum
 
 ''' <summary>Builds tables and columns in the application's database (the project's open connection).</summary>
 Public Class ADOXBuilder
+    ''' <summary>A builder on a connection (every connection is the application's database).</summary>
+    Public Sub New(Optional connectionName As String = "")
+    End Sub
+
     Public Sub Open()
     End Sub
 
@@ -60,6 +65,10 @@ Public Class ADOXTable
         Me.Made = made
     End Sub
 
+    Public Sub DeleteColumn(name As String)
+        HostProject.Sql("ALTER TABLE [" & Me.Name & "] DROP COLUMN [" & name & "]").ExecuteNonQuery()
+    End Sub
+
     ''' <summary>Adds a column (size: a text column's length, which SQLite does not hold to).</summary>
     Public Sub AddColumn(name As String, type As ADOXType, Optional size As Integer = 0)
         Dim col As String = "[" & name & "] " & ADOXTable.SqlType(type)
@@ -74,7 +83,7 @@ Public Class ADOXTable
     Private Shared Function SqlType(type As ADOXType) As String
         Select Case type
             Case ADOXType.Text, ADOXType.LongText : Return "TEXT"
-            Case ADOXType.Integer : Return "Integer"
+            Case ADOXType.Integer, ADOXType.IntNum : Return "Integer"
             Case ADOXType.SmallInt : Return "Int16"
             Case ADOXType.UnsignedTinyInt : Return "Byte"
             Case ADOXType.Real : Return "Single"
@@ -87,13 +96,9 @@ Public Class ADOXTable
 End Class
 
 Partial Public Class DataTableSet
-    ''' <summary>Loads a table of the database that the project file does not declare (it has no part) and adds its Table.</summary>
+    ''' <summary>Loads a table of the database, as the project file declares it (else with no part), with the columns the database has, and adds its Table.</summary>
     Public Sub Load(name As String)
-        Dim x As New XElement("Table", New XAttribute("Name", name))
-        For Each c As KeyValuePair(Of String, String) In DataTable.Columns(name).Where(Function(v) Not v.Key.StartsWith("_"))
-            x.Add(New XElement("Column", New XAttribute("Name", c.Key), New XAttribute("Type", DataTable.TypeName(c.Value))))
-        Next
-        Dim dt As New DataTable(x, "")
+        Dim dt As New DataTable(If(HostProject.Xml.Elements("Table").FirstOrDefault(Function(x) x.@Name = name), New XElement("Table", New XAttribute("Name", name))), "")
         Add(dt)
         Tables.Add(New Table(dt))
     End Sub
@@ -119,12 +124,6 @@ Partial Public Class DataTable
             Case "DATE" : Return GetType(Date)
             Case Else : Return If(Type.GetType("System." & name, False, True), GetType(String))
         End Select
-    End Function
-
-    ''' <summary>The project file's name of a type the database declares (SQLite may give it in capitals).</summary>
-    Friend Shared Function TypeName(declared As String) As String
-        Dim t As Type = TypeOfColumn(declared)
-        Return If(t Is GetType(String), "String", If(t Is GetType(Integer), "Integer", If(t Is GetType(Date), "Date", t.Name)))
     End Function
 
     ''' <summary>Reloads the table with the rows of a query ({T} read as [T]); columns the table lacks

@@ -123,7 +123,9 @@ Partial Public Class Col
 End Class
 
 Partial Public Class Row
-    Public Function IsNull(col As Integer) As Boolean
-        Return DataRow.IsNull(Table.Cols(col).Name)
-    End Function
+    Public Overloads ReadOnly Property IsNull(col As Integer) As Boolean
+        Get
+            Return DataRow.IsNull(Table.Cols(col).Name)
+        End Get
+    End Property
 End Class

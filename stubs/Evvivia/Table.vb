@@ -12,14 +12,16 @@ Partial Public Class Table
     Public ReadOnly Property Cols As New NamedSet(Of Col)
     Private _Position As Integer
 
-    ''' <summary>The index of the current row; a related table follows it (Relations.vb).</summary>
+    ''' <summary>The index of the current row; a change raises CurrentChanged, and a related table follows it (Relations.vb).</summary>
     Public Property Position As Integer
         Get
             Return _Position
         End Get
         Set(value As Integer)
+            Dim changed As Boolean = value <> _Position
             _Position = value
             PositionChanged()
+            If changed Then HostProject.Raise(DataTable.Part, "CurrentChanged", New TableEventArgs With {.Table = Me})
         End Set
     End Property
     Partial Private Sub PositionChanged()
@@ -80,10 +82,11 @@ Partial Public Class Table
 
     ' The edit path of a person's edit in the grid (Grid.vb's handlers call these).
 
-    ''' <summary>Raises PrepareEdit for the cell about to be edited; False when the handler cancels.</summary>
+    ''' <summary>Raises PrepareEdit, then StartEdit, for the cell about to be edited; False when a handler cancels.</summary>
     Public Function PrepareEdit(row As Integer, col As String) As Boolean
         Dim e As New RowColEventArgs With {.Table = Me, .Row = Rows(row), .Col = Cols(col), .IsFocusCell = True}
         HostProject.Raise(DataTable.Part, "PrepareEdit", e)
+        If Not e.Cancel Then HostProject.Raise(DataTable.Part, "StartEdit", e)
         Return Not e.Cancel
     End Function
 

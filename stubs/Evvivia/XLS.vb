@@ -41,7 +41,7 @@ Namespace XLS
 
         ''' <summary>A path with \ read as the folder separator.</summary>
         Private Shared Function LocalPath(file As String) As String
-            Return file.Replace("\"c, IO.Path.DirectorySeparatorChar)
+            Return HostProject.LocalPath(file)
         End Function
 
         Public Function NewStyle() As Style

@@ -39,7 +39,7 @@ Public MustInherit Class AppProject
     Protected Function Type(table As String, row As Integer, col As String, text As String) As Boolean
         Dim g As DataGridView = Shown(table)
         g.CurrentCell = g(col, row)
-        g.BeginEdit(True)
+        If Not g.BeginEdit(True) Then Return False
         g.EditingControl.Text = text
         If g.EndEdit() Then Return True
         g.CancelEdit()

@@ -3,7 +3,7 @@
 Namespace WinForm
     Partial Public Class Form
         Public ReadOnly Property Name As String
-        Public ReadOnly Property Controls As New NamedSet(Of Control)
+        Public ReadOnly Property Controls As New ControlSet
         ''' <summary>The WinForms form while it is open.</summary>
         Public Property BaseForm As System.Windows.Forms.Form
         Friend ReadOnly Xml As XElement
@@ -59,5 +59,16 @@ Namespace WinForm
         Public Sub Close()
             If Opened Then BaseForm.Close()
         End Sub
+    End Class
+
+    ''' <summary>A form's controls by name; one is handed on as Object, so the parts reach its own members late-bound.</summary>
+    Public Class ControlSet
+        Inherits NamedSet(Of Control)
+
+        Default Public Overloads ReadOnly Property Item(name As String) As Object
+            Get
+                Return MyBase.Item(name)
+            End Get
+        End Property
     End Class
 End Namespace

@@ -55,6 +55,8 @@ Namespace WinForm
             BuildTree(DataTables(table), cols, filter, sort)
         End Sub
 
+        Public ReadOnly Property Nodes As New TreeNodes(Tree.Nodes)
+
         Public ReadOnly Property SelectedNode As TreeNode
             Get
                 Return If(Tree.SelectedNode Is Nothing, Nothing, New TreeNode(Tree.SelectedNode))
@@ -64,15 +66,7 @@ Namespace WinForm
         ''' <summary>Every node, each before its children.</summary>
         Public ReadOnly Property AllNodes As List(Of TreeNode)
             Get
-                Dim all As New List(Of TreeNode)
-                Dim add As Action(Of System.Windows.Forms.TreeNodeCollection) = Sub(nodes)
-                                                                                     For Each n As System.Windows.Forms.TreeNode In nodes
-                                                                                         all.Add(New TreeNode(n))
-                                                                                         add(n.Nodes)
-                                                                                     Next
-                                                                                 End Sub
-                add(Tree.Nodes)
-                Return all
+                Return TreeNode.All(Tree.Nodes)
             End Get
         End Property
 
@@ -82,17 +76,38 @@ Namespace WinForm
     End Class
 
     Public Class TreeNode
-        Friend ReadOnly Base As System.Windows.Forms.TreeNode
+        Inherits CustomTreeNodeProperty
 
         Friend Sub New(n As System.Windows.Forms.TreeNode)
-            Base = n
+            MyBase.New(n)
         End Sub
 
-        Public ReadOnly Property Name As String
+        ''' <summary>The nodes of a collection and all below them, each before its children.</summary>
+        Friend Shared Function All(nodes As System.Windows.Forms.TreeNodeCollection) As List(Of TreeNode)
+            Return nodes.Cast(Of System.Windows.Forms.TreeNode)().SelectMany(Function(n) {New TreeNode(n)}.Concat(All(n.Nodes))).ToList()
+        End Function
+
+        ''' <summary>The nodes below this one, each before its children.</summary>
+        Public ReadOnly Property AllNodes As List(Of TreeNode)
             Get
-                Return Base.Name
+                Return All(Base.Nodes)
             End Get
         End Property
+
+        ''' <summary>The names of the node's path from the top, joined by "\".</summary>
+        Public ReadOnly Property FullName As String
+            Get
+                Return If(ParentNode Is Nothing, Name, ParentNode.FullName & "\" & Name)
+            End Get
+        End Property
+
+        Public Sub Expand()
+            Base.Expand()
+        End Sub
+
+        Public Sub ExpandAll()
+            Base.ExpandAll()
+        End Sub
 
         Public ReadOnly Property Text As String
             Get
@@ -106,24 +121,15 @@ Namespace WinForm
             End Get
         End Property
 
-        Public Property Checked As Boolean
-            Get
-                Return Base.Checked
-            End Get
-            Set(value As Boolean)
-                Base.Checked = value
-            End Set
-        End Property
-
         Public ReadOnly Property ParentNode As TreeNode
             Get
                 Return If(Base.Parent Is Nothing, Nothing, New TreeNode(Base.Parent))
             End Get
         End Property
 
-        Public ReadOnly Property Nodes As List(Of TreeNode)
+        Public ReadOnly Property Nodes As TreeNodes
             Get
-                Return Base.Nodes.Cast(Of System.Windows.Forms.TreeNode)().Select(Function(n) New TreeNode(n)).ToList()
+                Return New TreeNodes(Base.Nodes)
             End Get
         End Property
 
@@ -131,7 +137,63 @@ Namespace WinForm
             Base.Remove()
         End Sub
     End Class
+    ''' <summary>The nodes under a tree view or a node.</summary>
+    Public Class TreeNodes
+        Implements IEnumerable(Of TreeNode)
+        Private ReadOnly Base As System.Windows.Forms.TreeNodeCollection
+
+        Friend Sub New(nodes As System.Windows.Forms.TreeNodeCollection)
+            Base = nodes
+        End Sub
+
+        ''' <summary>Adds a node whose name and text are text.</summary>
+        Public Function Add(text As String) As TreeNode
+            Return New TreeNode(Base.Add(text, text))
+        End Function
+
+        Public Sub Clear()
+            Base.Clear()
+        End Sub
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Base.Count
+            End Get
+        End Property
+
+        Public Function GetEnumerator() As IEnumerator(Of TreeNode) Implements IEnumerable(Of TreeNode).GetEnumerator
+            Return Base.Cast(Of System.Windows.Forms.TreeNode)().Select(Function(n) New TreeNode(n)).GetEnumerator()
+        End Function
+
+        Private Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
+            Return GetEnumerator()
+        End Function
+    End Class
 End Namespace
+
+''' <summary>A tree node's name and check box.</summary>
+Public Class CustomTreeNodeProperty
+    Friend ReadOnly Base As System.Windows.Forms.TreeNode
+
+    Friend Sub New(n As System.Windows.Forms.TreeNode)
+        Base = n
+    End Sub
+
+    Public ReadOnly Property Name As String
+        Get
+            Return Base.Name
+        End Get
+    End Property
+
+    Public Property Checked As Boolean
+        Get
+            Return Base.Checked
+        End Get
+        Set(value As Boolean)
+            Base.Checked = value
+        End Set
+    End Property
+End Class
 
 ''' <summary>A tree view's event about a node (AfterCheck).</summary>
 Partial Public Class TreeViewEventArgs
