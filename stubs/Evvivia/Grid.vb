@@ -23,7 +23,6 @@ Partial Public Class Table
                                                        If hit.Type = DataGridViewHitTestType.RowHeader Then DoubleClickRowHeader(hit.RowIndex)
                                                        If hit.Type = DataGridViewHitTestType.Cell Then DoubleClickCell(hit.RowIndex, ColName(hit.ColumnIndex))
                                                    End Sub
-                AddHandler _Grid.MouseDown, Sub(s, e) If e.Button = MouseButtons.Right Then ShowContextMenu(_Grid.HitTest(e.X, e.Y))
                 AddHandler _Grid.Enter, Sub() CurrentTable = Me
                 AddHandler _Grid.DataBindingComplete, Sub() StretchLastCol()
                 ' An edit in progress is cancelled when a row goes, so that it lands in no other row.

@@ -18,44 +18,50 @@ Partial Public Class Table
         End Get
     End Property
 
+    ''' <summary>The selection's first row; -1 when no cell of the table's columns is selected (so for BottomRow, LeftCol and RightCol).</summary>
     Public ReadOnly Property TopRow As Integer
         Get
-            Return Selected.Min(Function(c) c.RowIndex)
+            Return Selected.Select(Function(c) c.RowIndex).DefaultIfEmpty(-1).Min()
         End Get
     End Property
 
     Public ReadOnly Property BottomRow As Integer
         Get
-            Return Selected.Max(Function(c) c.RowIndex)
+            Return Selected.Select(Function(c) c.RowIndex).DefaultIfEmpty(-1).Max()
         End Get
     End Property
 
     Public ReadOnly Property LeftCol As Integer
         Get
-            Return Selected.Min(Function(c) ColIndex(c.ColumnIndex))
+            Return Selected.Select(Function(c) ColIndex(c.ColumnIndex)).DefaultIfEmpty(-1).Min()
         End Get
     End Property
 
     Public ReadOnly Property RightCol As Integer
         Get
-            Return Selected.Max(Function(c) ColIndex(c.ColumnIndex))
+            Return Selected.Select(Function(c) ColIndex(c.ColumnIndex)).DefaultIfEmpty(-1).Max()
         End Get
     End Property
 
-    ''' <summary>The selected cells of the table's columns; the current one alone when nothing is selected.</summary>
+    ''' <summary>The selected cells of the table's columns; the current one alone when nothing is selected (none when it is in another column).</summary>
     Private Function Selected() As IEnumerable(Of DataGridViewCell)
-        Dim cells As IEnumerable(Of DataGridViewCell) = If(_Grid Is Nothing, {}, _Grid.SelectedCells.Cast(Of DataGridViewCell)().Where(Function(c) Cols.Contains(ColName(c.ColumnIndex))))
-        Return If(cells.Any(), cells, If(_Grid?.CurrentCell Is Nothing, {}, {_Grid.CurrentCell}))
+        Dim ofCols As Func(Of DataGridViewCell, Boolean) = Function(c) Cols.Contains(ColName(c.ColumnIndex))
+        Dim cells As IEnumerable(Of DataGridViewCell) = If(_Grid Is Nothing, {}, _Grid.SelectedCells.Cast(Of DataGridViewCell)().Where(ofCols))
+        Return If(cells.Any(), cells, If(_Grid?.CurrentCell Is Nothing, {}, {_Grid.CurrentCell}.Where(ofCols)))
     End Function
 
     Private Function ColIndex(gridColumn As Integer) As Integer
         Return Cols.IndexOf(Cols(ColName(gridColumn)))
     End Function
 
-    ''' <summary>A right click on the grid shows the context menu Cell, or Range when more than one cell is selected.</summary>
+    ''' <summary>A right click on the grid shows the context menu Cell, or Range when more than one cell is selected;
+    ''' the table's BeforeShowContextMenu may name another menu (or none) in its place.</summary>
     Private Sub ShowContextMenu(sender As Object, e As MouseEventArgs)
+        If e.Button <> MouseButtons.Right Then Return
         Dim name As String = If(_Grid.SelectedCells.Count > 1, "Range", "Cell")
-        If e.Button = MouseButtons.Right AndAlso ContextMenus.Items.Contains(name) Then ContextMenus(name).View.Show(_Grid, e.Location)
+        Dim a As New BeforeShowContextMenuEventArgs With {.Table = Me, .ContextMenu = If(ContextMenus.Items.Contains(name), ContextMenus(name), Nothing)}
+        HostProject.Raise(DataTable.Part, "BeforeShowContextMenu", a)
+        a.ContextMenu?.View.Show(_Grid, e.Location)
     End Sub
 
     ''' <summary>A statistic of the numeric cells (a null one left out) from row top, col left to row bottom, col right.</summary>

@@ -35,7 +35,8 @@ Public Class OrderTests
         Assert.True(Forms("修改订单").Opened)
         Assert.False(g.IsCurrentCellInEditMode)
         RightClickCell(g, "客户名称", 1)
-        Assert.Equal("右键", g.ContextMenuStrip?.Name)
+        Assert.True(ContextMenus("右键").View.Visible)
+        ContextMenus("右键").View.Close()
     End Sub
 
     <Fact>
