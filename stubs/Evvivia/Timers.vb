@@ -1,6 +1,7 @@
 ' Stand-in for the host's project timers: each <Timer Name Interval Handler> of the project file
-' calls its handler every Interval milliseconds while the project is open. As the host reports an
-' error in event code, an error of the handler goes to the Output window and the timer goes on.
+' calls its handler every Interval milliseconds while the project is open and MyTimers.Pause is off.
+' As the host reports an error in event code, an error of the handler goes to the Output window and
+' the timer goes on.
 Partial Public NotInheritable Class HostProject
     Private Shared ReadOnly Timers As New List(Of System.Windows.Forms.Timer)
 
@@ -9,6 +10,7 @@ Partial Public NotInheritable Class HostProject
             Dim handler As Reflection.MethodInfo = Bind(x.@Handler)
             Dim t As New System.Windows.Forms.Timer With {.Interval = CInt(If(x.@Interval, "1000"))}
             AddHandler t.Tick, Sub()
+                                   If MyTimers.Pause Then Return
                                    Try
                                        Invoke(handler)
                                    Catch ex As Exception
