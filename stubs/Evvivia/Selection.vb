@@ -20,36 +20,38 @@ Partial Public Class Table
 
     Public ReadOnly Property TopRow As Integer
         Get
-            Return Selected.Min(Function(c) c.RowIndex)
+            Return Selected.Select(Function(c) c.RowIndex).DefaultIfEmpty(-1).Min()
         End Get
     End Property
 
     Public ReadOnly Property BottomRow As Integer
         Get
-            Return Selected.Max(Function(c) c.RowIndex)
+            Return Selected.Select(Function(c) c.RowIndex).DefaultIfEmpty(-1).Max()
         End Get
     End Property
 
     Public ReadOnly Property LeftCol As Integer
         Get
-            Return Selected.Min(Function(c) ColIndex(c.ColumnIndex))
+            Return Selected.Select(Function(c) ColIndex(c.ColumnIndex)).DefaultIfEmpty(-1).Min()
         End Get
     End Property
 
     Public ReadOnly Property RightCol As Integer
         Get
-            Return Selected.Max(Function(c) ColIndex(c.ColumnIndex))
+            Return Selected.Select(Function(c) ColIndex(c.ColumnIndex)).DefaultIfEmpty(-1).Max()
         End Get
     End Property
 
-    ''' <summary>The selected cells; the current one alone when nothing is selected.</summary>
+    ''' <summary>The selected cells; the current one alone when nothing is selected (none: the block's bounds are -1).</summary>
     Private Function Selected() As IEnumerable(Of DataGridViewCell)
         Dim cells As IEnumerable(Of DataGridViewCell) = If(_Grid Is Nothing, {}, _Grid.SelectedCells.Cast(Of DataGridViewCell)())
         Return If(cells.Any(), cells, If(_Grid?.CurrentCell Is Nothing, {}, {_Grid.CurrentCell}))
     End Function
 
+    ''' <summary>The index in Cols of a grid column; -1 for the system columns (_Identify, _SortKey).</summary>
     Private Function ColIndex(gridColumn As Integer) As Integer
-        Return Cols.IndexOf(Cols(ColName(gridColumn)))
+        Dim name As String = ColName(gridColumn)
+        Return If(Cols.Contains(name), Cols.IndexOf(Cols(name)), -1)
     End Function
 
     ''' <summary>A right click on the grid shows the context menu Cell, or Range when more than one cell is selected.</summary>

@@ -159,6 +159,16 @@ Public Class SystemMenuTests
     End Sub
 
     <Fact>
+    Public Sub Filter_menus_word_a_date_column_by_earlier_and_later_and_offer_its_periods()
+        Dim g As DataGridView = Pick("订单")
+        g.CurrentCell = g("日期", 0)
+        Dim filter As Object = Opened(Item("Common", "SortAndFilter", "Filter"))
+        Assert.Equal({"早于 " & MainTable.Text, "不晚于 " & MainTable.Text, "日期筛选"}, {filter.Items("Less").Text, filter.Items("LessOrEqual").Text, filter.Items("ValueFilter").Text})
+        Assert.Equal({True, True, True, False}, {filter.Items("Period").Visible, filter.Items("SamePeriod").Visible, filter.Items("SamePeriod").Items("Year").Visible, filter.Items("SamePeriod").Items("Hour").Visible})
+        Assert.Equal("晚于...", Opened(filter.Items("ValueFilter")).Items("More").Text)
+    End Sub
+
+    <Fact>
     Public Sub State_filter_toggles_follow_the_tables_state()
         Pick("流水账", {"收入", 1})
         MainTable.Save()
