@@ -1,7 +1,7 @@
 ' Stand-in for the host's ribbon and context menus (RibbonMenu's item types, the global RibbonTabs
-' and ContextMenus): plain items declared by a project file's <RibbonTab> and <ContextMenu>
-' elements, each shown as a ToolStrip item whose click, check and drop-down call the handlers
-' ("part.Method") bound to the item's events.
+' and ContextMenus): plain items declared by the <RibbonTab> and <ContextMenu> elements of 044's
+' system menu file and of a project file, each shown as a ToolStrip item whose click, check and
+' drop-down call the handlers ("part.Method") bound to the item's events.
 Imports System.Reflection
 
 Partial Public Class RibbonMenu

@@ -209,7 +209,7 @@ Public Class SystemMenuTests
     End Sub
 
     <Fact>
-    Public Sub View_switches_set_the_tables_and_hosts_states()
+    Public Sub View_switches_set_the_tables_and_hosts_states_and_follow_the_current_table()
         Press(Item("Common", "Edit", "ListMode"))
         Press(ConfigBar.Items("RecordWindow"))
         Press(Item("Project", "Timers", "Pause"))
@@ -222,6 +222,10 @@ Public Class SystemMenuTests
         Press(ConfigBar.Items("RecordWindow"))
         Assert.False(MainTable.RecordGridVisible)
         Assert.False(ConfigBar.Items("RecordWindow").Pressed)
+        Pick("学生成绩")
+        Idle()
+        Assert.False(Item("Common", "Edit", "ListMode").Pressed)
+        Assert.False(MainTable.NeedSaveSetting)
     End Sub
 
     <Fact>
