@@ -61,6 +61,7 @@ Partial Public Class RibbonMenu
         Next
     End Sub
 
+    ''' <summary>Calls the handlers of a system event (the main window raises SystemIdle, a grid AfterSelRangeChange ...).</summary>
     Public Shared Sub RaiseSystemEvent(name As String, e As EventArgs)
         For Each h As KeyValuePair(Of String, MethodInfo) In SystemEvents.Where(Function(x) x.Key = name).ToList()
             HostProject.Invoke(h.Value, e)
