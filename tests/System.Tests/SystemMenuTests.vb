@@ -124,10 +124,9 @@ Public Class SystemMenuTests
         Press(Item("Other", "Aggregate", "Other", "Var"))
         Idle()
         Assert.Equal("计数:4 累计:300 平均:75 最大:90 最小:60 方差:" & (500 / 3) & " ", StatusText)
-        Press(Item("Other", "Aggregate", "Sum"))
-        Press(Item("Other", "Aggregate", "Aggregate"))
+        Press(Item("Other", "Aggregate", "Other", "Var"))
         Idle()
-        Assert.Equal("", StatusText)
+        Assert.Equal("计数:4 累计:300 平均:75 最大:90 最小:60 ", StatusText)
     End Sub
 
     <Fact>
