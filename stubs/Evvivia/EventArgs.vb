@@ -61,8 +61,15 @@ Partial Public Class ProjectEventArgs
     Public Property Cancel As Boolean
 End Class
 
-''' <summary>A system event of a Table (AfterSelRangeChange, ...).</summary>
+''' <summary>A system event of a Table (AfterSelRangeChange, ...) or a table event (AfterLoadTableSetting).</summary>
 Partial Public Class TableEventArgs
     Inherits EventArgs
     Public Property Table As Table
+End Class
+
+''' <summary>A right click on a table's grid: the handler names the context menu to show.</summary>
+Partial Public Class BeforeShowContextMenuEventArgs
+    Inherits EventArgs
+    Public Property Table As Table
+    Public Property ContextMenu As RibbonMenu.ContextMenu
 End Class

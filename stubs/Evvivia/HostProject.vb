@@ -24,7 +24,7 @@ Partial Public NotInheritable Class HostProject
         DataTables = New DataTableSet
         Tables = New NamedSet(Of Table)
         Forms = New NamedSet(Of WinForm.Form)
-        CurrentTable = Nothing
+        _CurrentTable = Nothing
         ApplicationTitle = Xml.@Name
         TableCaptionVisible = True
         Connections.Load(Xml)
@@ -36,6 +36,9 @@ Partial Public NotInheritable Class HostProject
             Tables.Add(New Table(dt))
         Next
         AddRelations()
+        For Each t As Table In Tables.ToList()
+            Raise(t.DataTable.Part, "AfterLoadTableSetting", New TableEventArgs With {.Table = t})
+        Next
         For Each x As XElement In Xml.Elements("Form")
             Forms.Add(New WinForm.Form(x))
         Next
@@ -43,11 +46,13 @@ Partial Public NotInheritable Class HostProject
         RibbonMenu.Open(Xml)
         RibbonMenu.RaiseSystemEvent("CurrentTableChanged", EventArgs.Empty)
         RaiseProjectEvent("AfterOpenProject", New ProjectEventArgs)
+        If IsOpen Then StartTimers()
     End Sub
 
     ''' <summary>Closes the open project: BeforeCloseProject, saves its tables (unless SkipSave), closes its forms and the main window.</summary>
     Public Shared Sub Close()
         If Connection Is Nothing Then Return
+        StopTimers()
         Dim e As New BeforeCloseProjectEventArgs
         RaiseProjectEvent("BeforeCloseProject", e)
         For Each dt As DataTable In DataTables

@@ -17,14 +17,18 @@ Public Module OO_00oOO
         Set(value As Table)
             If value Is _MainTable Then Return
             HostProject.RaiseProjectEvent("MainTableChanging", New MaintableChangingEventArgs With {.OldTableName = _MainTable?.Name, .NewTableName = value?.Name})
+            Dim was As Table = CurrentTable
             _MainTable = value
-            If _CurrentTable Is Nothing Then RibbonMenu.RaiseSystemEvent("CurrentTableChanged", EventArgs.Empty)
+            ' The table shown becomes the current one.
+            _CurrentTable = Nothing
+            If CurrentTable IsNot was Then RaiseCurrentTableChanged()
             HostProject.RaiseProjectEvent("MainTableChanged", EventArgs.Empty)
         End Set
     End Property
-    Private _CurrentTable As Table
+    Friend _CurrentTable As Table
 
-    ''' <summary>The table the person works in; the main table unless another was set.</summary>
+    ''' <summary>The table the person works in (the grid last entered); the main table unless another was set.
+    ''' A change to another table raises CurrentTableChanged.</summary>
     Public Property CurrentTable As Table
         Get
             Return If(_CurrentTable, MainTable)
@@ -32,9 +36,15 @@ Public Module OO_00oOO
         Set(value As Table)
             Dim was As Table = CurrentTable
             _CurrentTable = value
-            If CurrentTable IsNot was Then RibbonMenu.RaiseSystemEvent("CurrentTableChanged", EventArgs.Empty)
+            If CurrentTable IsNot was Then RaiseCurrentTableChanged()
         End Set
     End Property
+
+    ''' <summary>CurrentTableChanged: the system menu's event, then the project's.</summary>
+    Friend Sub RaiseCurrentTableChanged()
+        RibbonMenu.RaiseSystemEvent("CurrentTableChanged", EventArgs.Empty)
+        HostProject.RaiseProjectEvent("CurrentTableChanged", EventArgs.Empty)
+    End Sub
 
     ''' <summary>The project's folder, ending with a separator.</summary>
     Public Property ProjectPath As String = ""
@@ -90,5 +100,10 @@ Public Module OO_00oOO
     ''' <summary>The host's edition, as the about box shows it after the product's name.</summary>
     Public Function IssueName() As String
         Return " Stand-in"
+    End Function
+
+    ''' <summary>The date the project was published: the project file's PublishDate (yyyy-MM-dd).</summary>
+    Public Function PublishDate() As Date
+        Return Date.ParseExact(HostProject.Xml.@PublishDate, "yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture)
     End Function
 End Module

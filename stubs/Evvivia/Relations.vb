@@ -1,7 +1,8 @@
 ' Stand-in for the host's related tables and form tables: a Table over another's DataTable.
 ' <Relation Parent="P" ParentColumn="a" Child="C" ChildColumn="b"/> makes the Table "P.C", which
-' shows the rows of C whose b is a of P's current row and links the rows added to it; a form's
-' <Control Type="Table" Name="Table1" DataTable="T"/> makes the Table "<Form>_Table1" over T.
+' shows the rows of C whose b is a of P's current row and gives a row added to it that value
+' before DataRowAdding; a form's <Control Type="Table" Name="Table1" DataTable="T"/> makes the
+' Table "<Form>_Table1" over T.
 Partial Public Class Table
     Friend Parent As Table
     Friend ParentCol, ChildCol As String
@@ -24,8 +25,9 @@ Partial Public Class Table
         Filter = If(p Is Nothing, "1 = 0", "[" & ChildCol & "] = '" & CStr(p(ParentCol)).Replace("'", "''") & "'")
     End Sub
 
-    Private Sub Added(r As DataRow)
-        If Parent?.Current IsNot Nothing Then r(ChildCol) = Parent.Current(ParentCol)
+    ''' <summary>A row added here has the parent's key from the start, before DataRowAdding.</summary>
+    Private Sub Link(r As System.Data.DataRow)
+        If Parent?.Current IsNot Nothing Then r(ChildCol) = Parent.Current.DataRow.BaseRow(ParentCol)
     End Sub
 End Class
 

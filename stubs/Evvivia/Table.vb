@@ -24,7 +24,7 @@ Partial Public Class Table
     End Property
     Partial Private Sub PositionChanged()
     End Sub
-    Partial Private Sub Added(r As DataRow)
+    Partial Private Sub Link(r As System.Data.DataRow)
     End Sub
 
     Friend Sub New(dt As DataTable)
@@ -68,9 +68,8 @@ Partial Public Class Table
 
     ''' <summary>Adds a row at the end and makes it the current one.</summary>
     Public Function AddNew() As Row
-        Dim r As DataRow = DataTable.AddNew()
+        Dim r As DataRow = DataTable.AddRow(Sub(dr) Link(dr))
         If r Is Nothing Then Return Nothing
-        Added(r)
         Position = Rows.FindIndex(Function(x) x.DataRow.BaseRow Is r.BaseRow)
         Return Current
     End Function
