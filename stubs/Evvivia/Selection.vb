@@ -43,15 +43,17 @@ Partial Public Class Table
         End Get
     End Property
 
-    ''' <summary>The selected cells of the table's columns; the current one alone when nothing is selected (none when it is in another column).</summary>
+    ''' <summary>The selected cells of the table's columns; the current one alone when nothing is selected (none: the block's bounds are -1).</summary>
     Private Function Selected() As IEnumerable(Of DataGridViewCell)
         Dim ofCols As Func(Of DataGridViewCell, Boolean) = Function(c) Cols.Contains(ColName(c.ColumnIndex))
         Dim cells As IEnumerable(Of DataGridViewCell) = If(_Grid Is Nothing, {}, _Grid.SelectedCells.Cast(Of DataGridViewCell)().Where(ofCols))
         Return If(cells.Any(), cells, If(_Grid?.CurrentCell Is Nothing, {}, {_Grid.CurrentCell}.Where(ofCols)))
     End Function
 
+    ''' <summary>The index in Cols of a grid column; -1 for the system columns (_Identify, _SortKey).</summary>
     Private Function ColIndex(gridColumn As Integer) As Integer
-        Return Cols.IndexOf(Cols(ColName(gridColumn)))
+        Dim name As String = ColName(gridColumn)
+        Return If(Cols.Contains(name), Cols.IndexOf(Cols(name)), -1)
     End Function
 
     ''' <summary>A right click on the grid shows the context menu Cell, or Range when more than one cell is selected;

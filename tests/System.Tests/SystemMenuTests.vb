@@ -124,10 +124,9 @@ Public Class SystemMenuTests
         Press(Item("Other", "Aggregate", "Other", "Var"))
         Idle()
         Assert.Equal("计数:4 累计:300 平均:75 最大:90 最小:60 方差:" & (500 / 3) & " ", StatusText)
-        Press(Item("Other", "Aggregate", "Sum"))
-        Press(Item("Other", "Aggregate", "Aggregate"))
+        Press(Item("Other", "Aggregate", "Other", "Var"))
         Idle()
-        Assert.Equal("", StatusText)
+        Assert.Equal("计数:4 累计:300 平均:75 最大:90 最小:60 ", StatusText)
     End Sub
 
     <Fact>
@@ -156,6 +155,16 @@ Public Class SystemMenuTests
         g.CurrentCell = g("数学", 0)
         Opened(CellMenu().Items("Filter"))
         Assert.False(cell.Items("Equal").Visible)
+    End Sub
+
+    <Fact>
+    Public Sub Filter_menus_word_a_date_column_by_earlier_and_later_and_offer_its_periods()
+        Dim g As DataGridView = Pick("订单")
+        g.CurrentCell = g("日期", 0)
+        Dim filter As Object = Opened(Item("Common", "SortAndFilter", "Filter"))
+        Assert.Equal({"早于 " & MainTable.Text, "不晚于 " & MainTable.Text, "日期筛选"}, {filter.Items("Less").Text, filter.Items("LessOrEqual").Text, filter.Items("ValueFilter").Text})
+        Assert.Equal({True, True, True, False}, {filter.Items("Period").Visible, filter.Items("SamePeriod").Visible, filter.Items("SamePeriod").Items("Year").Visible, filter.Items("SamePeriod").Items("Hour").Visible})
+        Assert.Equal("晚于...", Opened(filter.Items("ValueFilter")).Items("More").Text)
     End Sub
 
     <Fact>
@@ -199,7 +208,7 @@ Public Class SystemMenuTests
     End Sub
 
     <Fact>
-    Public Sub View_switches_set_the_tables_and_hosts_states()
+    Public Sub View_switches_set_the_tables_and_hosts_states_and_follow_the_current_table()
         Press(Item("Common", "Edit", "ListMode"))
         Press(ConfigBar.Items("RecordWindow"))
         Press(Item("Project", "Timers", "Pause"))
@@ -212,6 +221,10 @@ Public Class SystemMenuTests
         Press(ConfigBar.Items("RecordWindow"))
         Assert.False(MainTable.RecordGridVisible)
         Assert.False(ConfigBar.Items("RecordWindow").Pressed)
+        Pick("学生成绩")
+        Idle()
+        Assert.False(Item("Common", "Edit", "ListMode").Pressed)
+        Assert.False(MainTable.NeedSaveSetting)
     End Sub
 
     <Fact>
