@@ -1817,7 +1817,7 @@ Public Module UserCode
         If Not r Is Nothing Then
             If r.IsNull("客户名称") Then
                 MessageBox.Show("已经新增订单,请填入客户相关信息!")
-            ElseIf Evvivia.Us.DataTables("订单表").HasChanges Then
+            ElseIf us.DataTables("订单表").HasChanges Then
                 Dim li As DialogResult = MessageBox.Show("订单信息已被修改!,是否保存?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                 If li = Windows.Forms.DialogResult.Yes Then
                     Us.DataTables("订单表").Save()
@@ -2602,7 +2602,7 @@ Public Module UserCode
             If r.IsNull("产品类别") Then
                 MessageBox.Show("产品类别不能为空!", "提醒")
             Else
-                If Evvivia.Us.DataTables("产品分类表").HasChanges Then
+                If us.DataTables("产品分类表").HasChanges Then
                     Dim li As DialogResult = MessageBox.Show("产品信息已被修改!,是否保存?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
                     If li = Windows.Forms.DialogResult.Yes Then
                         Us.DataTables("产品分类表").Save()

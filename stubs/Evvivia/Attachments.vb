@@ -84,7 +84,7 @@ Namespace WinForm
         Public ReadOnly Property AddFileCommand As New ToolStripButton("添加文件")
         Public ReadOnly Property AddFolderCommand As New ToolStripButton("添加文件夹")
         Public ReadOnly Property ManagerCommand As New ToolStripButton("管理")
-        Private ReadOnly List As New ListBox With {.Dock = DockStyle.Fill}
+        Private ReadOnly List As New System.Windows.Forms.ListBox With {.Dock = DockStyle.Fill}
         Private Field As String() = {}
 
         Public Sub New()

@@ -81,6 +81,11 @@ Public Module OO_00oOO
         End Get
     End Property
     Public ReadOnly Property RibbonTabs As New RibbonTabSet
+    Public ReadOnly Property HardDiskId As String = Machine.DiskId()
+    Public ReadOnly Property Registry As New RegistryAccess
+    Public Function InputValue(ByRef value As Object, title As String, prompt As String) As Boolean
+        Return Machine.Ask(value, title, prompt)
+    End Function
     Public ReadOnly Property ContextMenus As New ContextMenuSet
     Public ReadOnly Property QAT As New RibbonMenu.Bar
     Public ReadOnly Property ConfigBar As New RibbonMenu.Bar

@@ -9,8 +9,17 @@ Partial Public Class Table
     Public Property ListMode As Boolean
     ''' <summary>Set when the table's view settings are to be saved with the project.</summary>
     Public Property NeedSaveSetting As Boolean
-    ''' <summary>A filter and a sort that are set are applied.</summary>
-    Public ReadOnly Property ApplyFilter As Boolean = True
+    ''' <summary>A filter and a sort that are set are applied; False shows all rows, keeping the filter for True.</summary>
+    Private KeptFilter As String
+    Public Property ApplyFilter As Boolean
+        Get
+            Return KeptFilter Is Nothing
+        End Get
+        Set(value As Boolean)
+            If value = ApplyFilter Then Return
+            If value Then View.RowFilter = KeptFilter : KeptFilter = Nothing Else KeptFilter = View.RowFilter : View.RowFilter = ""
+        End Set
+    End Property
     Public ReadOnly Property ApplySort As Boolean = True
     ''' <summary>The stand-in keeps no undo history.</summary>
     Public ReadOnly Property CanUndo As Boolean
@@ -82,9 +91,9 @@ Partial Public Class Table
         Output.Show(Name & "." & member & "()")
     End Sub
 
-    ''' <summary>A cell of col may be edited: editing is allowed for all tables, this table and the column.</summary>
+    ''' <summary>A cell of col may be edited: editing is allowed for all tables, this table (DataTable and Table) and the column (DataCol and Col).</summary>
     Friend Function Editable(col As String) As Boolean
-        Return DataTables.AllowEdit AndAlso DataTable.AllowEdit AndAlso DataTable.DataCols(col).AllowEdit
+        Return DataTables.AllowEdit AndAlso DataTable.AllowEdit AndAlso AllowEdit AndAlso DataTable.DataCols(col).AllowEdit AndAlso Cols(col).AllowEdit
     End Function
 End Class
 

@@ -109,10 +109,13 @@ Namespace WinForm
             Base.ExpandAll()
         End Sub
 
-        Public ReadOnly Property Text As String
+        Public Property Text As String
             Get
                 Return Base.Text
             End Get
+            Set(value As String)
+                Base.Text = value
+            End Set
         End Property
 
         Public ReadOnly Property Level As Integer
@@ -179,10 +182,13 @@ Public Class CustomTreeNodeProperty
         Base = n
     End Sub
 
-    Public ReadOnly Property Name As String
+    Public Property Name As String
         Get
             Return Base.Name
         End Get
+        Set(value As String)
+            Base.Name = value
+        End Set
     End Property
 
     Public Property Checked As Boolean
