@@ -1,0 +1,69 @@
+' The Printing application's forms and ribbon: 004 and 027.
+Imports System.IO
+Imports System.Windows.Forms
+Imports Evvivia
+Imports Xunit
+
+Public Class PrintingFormsTests
+    Inherits PrintingProject
+
+    Private ReadOnly Out As New StringWriter
+
+    Public Sub New()
+        Console.SetOut(Out)
+    End Sub
+
+    ''' <summary>Clicks a link of the main menu's topic bar, with the mouse messages the display sends.</summary>
+    Private Shared Sub Link(text As String)
+        If Not Forms("主菜单").Opened Then Forms("主菜单").Open()
+        Dim l As LinkLabel = Dialogs.AllControls(Forms("主菜单").BaseForm).OfType(Of LinkLabel)().First(Function(x) x.Text = text)
+        Click(l, New Drawing.Point(3, l.Height \ 2))
+    End Sub
+
+    <Fact>
+    Public Sub Main_menu_links_open_their_forms_pages_fold_and_exit_saves_all()
+        For Each pair As String() In {({"纸张/物料管理", "纸张管理"}), ({"管理客户", "客户管理"}), ({"订单明细管理", "订单明细"}), ({"新增采购订单", "产品采购"})}
+            Link(pair(0))
+            Assert.True(Forms(pair(1)).Opened, pair(0))
+        Next
+        Link("系统更新")
+        Assert.Contains("Syscmd.Project.Update", Out.ToString())
+        ' A page chosen folds the others.
+        Dim bar As WinForm.TopicBar = Forms("主菜单").Controls("TopicBar1")
+        Dim header As Button = Dialogs.AllControls(bar.BaseControl).OfType(Of Button)().First(Function(b) b.Text = "订单")
+        header.PerformClick()
+        header.PerformClick()
+        Assert.Equal({"订单"}, bar.Pages.Where(Function(p) Not p.Collapsed).Select(Function(p) p.Name))
+        ' A form's open and close buttons.
+        Link("订单管理")
+        Press("订单管理", "新增订单")
+        Assert.True(Forms("新增订单").Opened)
+        Press("订单管理", "关闭")
+        Assert.False(Forms("订单管理").Opened)
+        ' Exit asks, then saves all tables and closes the project.
+        Add("客户表", "客户名称", "星辰广告")
+        Dialogs.Answer("No")
+        Press("主菜单", "退出系统")
+        Assert.True(Forms("主菜单").Opened)
+        Dialogs.Answer("Yes")
+        Press("主菜单", "退出系统")
+        Assert.Equal({"确定要退出系统 ?", "确定要退出系统 ?"}, Dialogs.Shown)
+        HostProject.Open(Folder)
+        Assert.Equal("星辰广告", DataTables("客户表").Find("")("客户名称"))
+    End Sub
+
+    <Fact>
+    Public Sub Registration_shows_the_id_and_the_trial_and_refuses_a_wrong_code()
+        Link("系统注册")
+        Dim f As WinForm.Form = Forms("注册")
+        Assert.True(f.Opened)
+        Assert.Equal({HardDiskId, "剩余试用次数:100"}, {f.Controls("TextBox1").Text, f.Controls("注册提示").Text})
+        f.Controls("TextBox2").Text = "1234"
+        Press("注册", "注册")
+        Assert.Equal("注册码错误,请重新输入", Dialogs.Shown.Last())
+        Assert.True(f.Opened)
+        ' Inside the trial, closing the form goes on with the program.
+        Press("注册", "关闭")
+        Assert.False(f.Opened)
+    End Sub
+End Class
