@@ -66,4 +66,26 @@ Public Class PrintingFormsTests
         Press("注册", "关闭")
         Assert.False(f.Opened)
     End Sub
+    <Fact>
+    Public Sub Ribbon_opens_forms_updates_shows_registration_and_sets_saved_order_states()
+        Dim w As New EvviviaHost.MainWindow()
+        w.Show()
+        Dim ribbon = Function(text As String) Dialogs.AllControls(RibbonTabs.View.SelectedTab).OfType(Of ToolStrip)().SelectMany(Function(s) s.Items.Cast(Of ToolStripItem)()).First(Function(i) i.Text = text)
+        RibbonTabs.SelectedTab = RibbonTabs("印刷管理")
+        Application.DoEvents()
+        ribbon("订单管理").PerformClick()
+        Assert.True(Forms("订单管理").Opened)
+        ribbon("在线更新").PerformClick()
+        Assert.Contains("Syscmd.Project.Update", Out.ToString())
+        ribbon("系统注册").PerformClick()
+        Assert.True(Forms("注册").Opened)
+
+        Tables("订单表").AddNew()
+        Dim g As DataGridView = Shown("订单表")
+        RightClickCell(g, "客户名称", 0)
+        ContextMenus("右键").View.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "已审核").PerformClick()
+        Dim cmd As New SQLCommand With {.CommandText = "SELECT 订单状态 FROM {订单表}"}
+        Assert.Equal("已审核", cmd.ExecuteScalar())
+        w.Close()
+    End Sub
 End Class
