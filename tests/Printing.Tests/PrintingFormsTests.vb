@@ -88,4 +88,46 @@ Public Class PrintingFormsTests
         Assert.Equal("已审核", cmd.ExecuteScalar())
         w.Close()
     End Sub
+    <Fact>
+    Public Sub Users_are_listed_added_with_md5_passwords_and_deleted_but_not_the_administrator()
+        Add("数据字典", "部门", "印刷部")
+        Add("数据字典", "部门", "财务部")
+        Link("用户管理")
+        Dim list As WinForm.ListBox = Forms("用户管理").Controls("ListBox1")
+        Assert.Equal({"管理员"}, list.Items.Cast(Of String)())
+        Press("用户管理", "增加用户")
+        Dim f As WinForm.Form = Forms("增加用户")
+        Dim group As System.Windows.Forms.ComboBox = f.Controls("UserGroup").BaseControl
+        group.Focus()
+        Dim wndProc As Reflection.MethodInfo = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        wndProc.Invoke(group, {Message.Create(group.Handle, &H100, CType(Keys.Down, IntPtr), IntPtr.Zero)}) ' the down arrow opens the list
+        Assert.Equal({True, "印刷部|财务部"}, {CObj(group.DroppedDown), f.Controls("UserGroup").ComboList})
+        group.DroppedDown = False
+        f.Controls("UserName").Text = "张三"
+        Press("增加用户", "确定")
+        Assert.Equal("请输入用户名和用户分组!", Dialogs.Shown.Last())
+        group.Text = "印刷部"
+        f.Controls("PassWord").Text = "abc"
+        Press("增加用户", "确定")
+        Assert.Equal("添加用户成功!", Dialogs.Shown.Last())
+        Dim cmd As New SQLCommand With {.CommandText = "SELECT [Group] || '/' || Password FROM {Users} WHERE Name = '张三'"}
+        Assert.Equal("印刷部/" & MD5Encrypt("abc"), cmd.ExecuteScalar())
+        Assert.Equal({"管理员", "张三"}, list.Items.Cast(Of String)())
+        Press("用户管理", "增加用户")
+        f.Controls("UserName").Text = "张三"
+        f.Controls("UserGroup").Text = "财务部"
+        Press("增加用户", "确定")
+        Assert.Equal("增加用户失败,已经能存在同名用户!", Dialogs.Shown.Last())
+        f.Close()
+
+        list.SelectedIndex = 0
+        Press("用户管理", "删除用户")
+        Assert.Equal("系统默认管理员不可删除!", Dialogs.Shown.Last())
+        list.SelectedIndex = 1
+        Dialogs.Answer("Yes")
+        Press("用户管理", "删除用户")
+        Assert.Equal({"管理员"}, list.Items.Cast(Of String)())
+        cmd.CommandText = "SELECT count(*) FROM {Users}"
+        Assert.Equal(1L, cmd.ExecuteScalar())
+    End Sub
 End Class
