@@ -90,7 +90,7 @@ Namespace WinForm
         Public Sub New()
             MyBase.New(New Panel)
             BaseControl.Controls.Add(List)
-            BaseControl.Controls.Add(New ToolStrip(New ToolStripItem() {AddFileCommand, AddFolderCommand, ManagerCommand}))
+            BaseControl.Controls.Add(New System.Windows.Forms.ToolStrip(New ToolStripItem() {AddFileCommand, AddFolderCommand, ManagerCommand}))
             AddHandler AddFileCommand.Click, Sub()
                                                  Dim t As Evvivia.Table = Tables(Field(0))
                                                  If t.Current Is Nothing Then Return

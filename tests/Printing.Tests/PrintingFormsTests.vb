@@ -130,4 +130,36 @@ Public Class PrintingFormsTests
         cmd.CommandText = "SELECT count(*) FROM {Users}"
         Assert.Equal(1L, cmd.ExecuteScalar())
     End Sub
+    <Fact>
+    Public Sub Permissions_add_groups_make_column_rows_refuse_duplicate_names_save_and_delete()
+        Forms("用户授权").Open() ' as the 窗口 menu opens it
+        Dim f As WinForm.Form = Forms("用户授权")
+        Dim strip As ToolStrip = f.Controls("ToolStrip1").BaseControl
+        Dim tree As TreeView = f.Controls("TreeView1").BaseControl
+        For Each g As String In {"印刷部", "财务部"}
+            Dialogs.Answer(Sub(d As Form)
+                               Dialogs.AllControls(d).OfType(Of TextBox)().First().Text = g
+                               Dialogs.AllControls(d).OfType(Of Button)().First(Function(b) b.Text = "确定").PerformClick()
+                           End Sub)
+            strip.Items("增加用户组").PerformClick()
+        Next
+        Assert.Equal({"印刷部", "财务部"}, tree.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Name))
+        tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "客户表")
+        Dim rows As Func(Of List(Of String)) = Function() DataTables("授权表").Select("").Select(Function(r) CStr(r("用户组") & "/" & r("表名") & "/" & r("lm") & "/" & r("列名"))).ToList()
+        Assert.Equal({"客户名称", "联系人", "联系电话", "手机", "客户地址", "折扣"}.Select(Function(c) "印刷部/客户表/" & c & "/" & c), rows().Where(Function(r) Not r.EndsWith("//")).ToList())
+        strip.Items("保存设置").PerformClick()
+        ' A group renamed to another group's name keeps its name.
+        tree.Nodes(1).BeginEdit()
+        Dim edit As Control = Dialogs.AllControls(tree).OfType(Of TextBox)().First()
+        edit.Text = "印刷部"
+        tree.Nodes(1).EndEdit(False)
+        Assert.Equal("已有这个用户组 印刷部", Dialogs.Shown.Last())
+        Assert.Equal("财务部", tree.Nodes(1).Text)
+        ' The group deleted leaves no rows.
+        tree.SelectedNode = tree.Nodes(0)
+        strip.Items("删除用户组").PerformClick()
+        Dim cmd As New SQLCommand With {.CommandText = "SELECT count(*) FROM {授权表}"}
+        Assert.Equal({"财务部"}, tree.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Name))
+        Assert.Equal(0L, cmd.ExecuteScalar())
+    End Sub
 End Class

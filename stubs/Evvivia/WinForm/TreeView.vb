@@ -25,6 +25,8 @@ Namespace WinForm
         Public Sub New()
             MyBase.New(New System.Windows.Forms.TreeView)
             AddHandler Tree.AfterCheck, Sub(s, e) RaiseEvent AfterCheck(Me, New TreeViewEventArgs With {.Form = Form, .Sender = Me, .Node = New TreeNode(e.Node)})
+            AddHandler Tree.AfterSelect, Sub(s, e) RaiseEvent AfterSelect(Me, New TreeViewEventArgs With {.Form = Form, .Sender = Me, .Node = New TreeNode(e.Node)})
+            AddHandler Tree.AfterLabelEdit, AddressOf LabelEdited
         End Sub
 
         Private ReadOnly Property Tree As System.Windows.Forms.TreeView
@@ -35,6 +37,7 @@ Namespace WinForm
 
         Protected Overrides Sub Configure(x As XElement)
             Tree.CheckBoxes = x.@CheckBoxes = "True"
+            Tree.LabelEdit = x.@LabelEdit = "True"
         End Sub
 
         ''' <summary>Nodes of the distinct values of each column of cols ("a|b"), a level each, in the rows' order.</summary>
