@@ -1341,7 +1341,7 @@ Public Module UserCode
         End If
         If MessageBox.Show("确认要删除当前产品信息吗?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
             r.Delete()
-            us.DataTables("订单表").Save()
+            us.DataTables("订单明细表").Save()
         End If
 
     End Sub
@@ -1759,7 +1759,7 @@ Public Module UserCode
         End If
         If MessageBox.Show("确认要删除当前产品信息吗?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
             r.Delete()
-            us.DataTables("订单表").Save()
+            us.DataTables("订单明细表").Save()
         End If
 
     End Sub

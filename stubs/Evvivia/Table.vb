@@ -56,6 +56,7 @@ Partial Public Class Table
         End Get
         Set(value As String)
             View.RowFilter = value
+            PositionChanged() ' the related tables follow the current row the filter leaves
         End Set
     End Property
 

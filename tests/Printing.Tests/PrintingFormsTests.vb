@@ -162,4 +162,48 @@ Public Class PrintingFormsTests
         Assert.Equal({"财务部"}, tree.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Name))
         Assert.Equal(0L, cmd.ExecuteScalar())
     End Sub
+    <Fact>
+    Public Sub Order_entry_adds_checks_saves_and_deletes_lines_and_keeps_checked_orders()
+        Link("新增订单")
+        Press("新增订单", "添加明细")
+        Assert.Equal("您还没有新增订单!", Dialogs.Shown.Last())
+        Press("新增订单", "新增")
+        Press("新增订单", "新增")
+        Assert.Equal("已经新增订单,请填入客户相关信息!", Dialogs.Shown.Last())
+        Dim o As Row = Tables("订单表").Current
+        Press("新增订单", "添加明细")
+        Assert.Equal("客户名称不能为空!", Dialogs.Shown.Last())
+        For Each c As String() In {({"客户名称", "星辰广告"}), ({"联系人", "李明"}), ({"手机", "13800138000"}), ({"提货方式", "自提"})}
+            o(c(0)) = c(1)
+        Next
+        Press("新增订单", "添加明细")
+        Dim l As Row = Tables("订单表.订单明细表").Current
+        Assert.Equal(o("订单编号"), l("订单编号"))
+        Press("新增订单", "直接保存")
+        Forms("新增订单").Close()
+
+        ' The order list: search, save with checks, delete a line, keep a checked order.
+        Link("订单管理")
+        Press("订单管理", "查询")
+        Assert.Equal(1, Tables("订单表").Rows.Count)
+        Press("订单管理", "保存")
+        Assert.Equal("客户地址不能为空!", Dialogs.Shown.Last())
+        o("客户地址") = "深圳南山"
+        o("结算方式") = "月结"
+        Press("订单管理", "保存")
+        Assert.Equal("供货商家不能为空!", Dialogs.Shown.Last())
+        l("供货商家") = "华艺纸业"
+        l("成本") = 100
+        Press("订单管理", "保存")
+        Assert.Equal("保存成功!", Dialogs.Shown.Last())
+        Dim count = Function(t As String) New SQLCommand With {.CommandText = "SELECT count(*) FROM {" & t & "}"}.ExecuteScalar()
+        Assert.Equal({1L, 1L}, {count("订单表"), count("订单明细表")})
+        Dialogs.Answer("Yes")
+        Press("订单管理", "删除明细")
+        Assert.Equal(0L, count("订单明细表"))
+        o("订单状态") = "已审核"
+        Press("订单管理", "删除订单")
+        Assert.Equal("订单编号 " & o("订单编号") & " 已审核 , 不能删除!", Dialogs.Shown.Last())
+        Assert.Equal(1L, count("订单表"))
+    End Sub
 End Class

@@ -23,6 +23,16 @@ Namespace WinForm
         Public Sub New()
             MyBase.New(New System.Windows.Forms.DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "yyyy-MM-dd"})
         End Sub
+
+        ''' <summary>The day picked (a date without its time).</summary>
+        Public Shadows Property Value As Object
+            Get
+                Return CType(BaseControl, System.Windows.Forms.DateTimePicker).Value.Date
+            End Get
+            Set(value As Object)
+                CType(BaseControl, System.Windows.Forms.DateTimePicker).Value = CDate(value)
+            End Set
+        End Property
     End Class
 
     Partial Public Class ComboBox
