@@ -84,13 +84,13 @@ Namespace WinForm
         Public ReadOnly Property AddFileCommand As New ToolStripButton("添加文件")
         Public ReadOnly Property AddFolderCommand As New ToolStripButton("添加文件夹")
         Public ReadOnly Property ManagerCommand As New ToolStripButton("管理")
-        Private ReadOnly List As New ListBox With {.Dock = DockStyle.Fill}
+        Private ReadOnly List As New System.Windows.Forms.ListBox With {.Dock = DockStyle.Fill}
         Private Field As String() = {}
 
         Public Sub New()
             MyBase.New(New Panel)
             BaseControl.Controls.Add(List)
-            BaseControl.Controls.Add(New ToolStrip(New ToolStripItem() {AddFileCommand, AddFolderCommand, ManagerCommand}))
+            BaseControl.Controls.Add(New System.Windows.Forms.ToolStrip(New ToolStripItem() {AddFileCommand, AddFolderCommand, ManagerCommand}))
             AddHandler AddFileCommand.Click, Sub()
                                                  Dim t As Evvivia.Table = Tables(Field(0))
                                                  If t.Current Is Nothing Then Return
