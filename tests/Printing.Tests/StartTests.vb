@@ -90,7 +90,6 @@ Public Class StartTests
             Assert.False(Forms("提示窗口").Opened)
             served = "v2099-01-01|新版"
             Assert.True(Until(Function() Forms("提示窗口").Opened, 15))
-            listener.Stop()
         End Using
     End Sub
 End Class
