@@ -36,8 +36,9 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class Workbooks
         Friend ReadOnly List As New List(Of Workbook)
 
+        ''' <summary>Opens a workbook; a Windows path's "\" is read as this system's separator.</summary>
         Public Function Open(file As String) As Workbook
-            Dim b As New Workbook(file)
+            Dim b As New Workbook(file.Replace("\"c, Path.DirectorySeparatorChar))
             List.Add(b)
             Return b
         End Function

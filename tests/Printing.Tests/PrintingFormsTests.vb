@@ -206,4 +206,25 @@ Public Class PrintingFormsTests
         Assert.Equal("订单编号 " & o("订单编号") & " 已审核 , 不能删除!", Dialogs.Shown.Last())
         Assert.Equal(1L, count("订单表"))
     End Sub
+    <Fact>
+    Public Sub Printing_an_order_fills_the_template_and_previews_it()
+        Dim o As Row = Add("订单表", "客户名称", "星辰广告")
+        Add("订单表.订单明细表", "纸张名称", "157g铜版纸")
+        DataTables("订单表").Save()
+        DataTables("订单明细表").Save()
+        Link("订单管理")
+        Press("订单管理", "查询")
+        Dim shown As New List(Of String)
+        Dialogs.Answer(Sub(d As Form)
+                           For Each r As DataGridViewRow In Dialogs.AllControls(d).OfType(Of DataGridView)().First().Rows
+                               shown.Add(String.Join("|", r.Cells.Cast(Of DataGridViewCell)().Select(Function(c) c.Value).Take(4)))
+                           Next
+                           d.Close()
+                       End Sub)
+        Press("订单管理", "打印")
+        Assert.Equal("打印预览 - 订单.xls - 订单", Dialogs.Shown.Last())
+        Assert.True(File.Exists(Path.Combine(Folder, "Reports", "订单.xls")))
+        Assert.Equal("订单编号|" & o("订单编号") & "|客户名称|星辰广告", shown(1))
+        Assert.StartsWith("|157g铜版纸|", shown(5))
+    End Sub
 End Class
