@@ -146,7 +146,7 @@ Public Class PrintingFormsTests
         Assert.Equal({"印刷部", "财务部"}, tree.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Name))
         tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "客户表")
         Dim rows As Func(Of List(Of String)) = Function() DataTables("授权表").Select("").Select(Function(r) CStr(r("用户组") & "/" & r("表名") & "/" & r("lm") & "/" & r("列名"))).ToList()
-        Assert.Equal({"客户名称", "联系人", "联系电话", "手机", "客户地址", "折扣"}.Select(Function(c) "印刷部/客户表/" & c & "/" & c), rows().Where(Function(r) Not r.EndsWith("//")).ToList())
+        Assert.Equal({"客户名称", "客户类型", "联系人", "联系电话", "手机", "客户地址", "折扣"}.Select(Function(c) "印刷部/客户表/" & c & "/" & c), rows().Where(Function(r) Not r.EndsWith("//")).ToList())
         strip.Items("保存设置").PerformClick()
         ' A group renamed to another group's name keeps its name.
         tree.Nodes(1).BeginEdit()
@@ -226,5 +226,31 @@ Public Class PrintingFormsTests
         Assert.True(File.Exists(Path.Combine(Folder, "Reports", "订单.xls")))
         Assert.Equal("订单编号|" & o("订单编号") & "|客户名称|星辰广告", shown(1))
         Assert.StartsWith("|157g铜版纸|", shown(5))
+    End Sub
+    <Fact>
+    Public Sub Customers_are_added_with_checks_and_unsaved_rows_dropped_on_close()
+        Link("添加客户")
+        Press("添加客户", "保存")
+        Assert.Equal("客户名称不能为空!", Dialogs.Shown.Last())
+        Dim r As Row = Tables("客户表").Current
+        r("客户名称") = "星辰广告"
+        r("客户类型") = "公司"
+        Press("添加客户", "保存")
+        Assert.Equal("联系人不能为空!", Dialogs.Shown.Last())
+        r("联系人") = "李明"
+        Press("添加客户", "保存")
+        Assert.Equal("保存成功!", Dialogs.Shown.Last())
+        Press("添加客户", "新增")
+        Tables("客户表").Current("客户名称") = "华艺纸业"
+        Dialogs.Answer("Yes")
+        Press("添加客户", "新增")
+        Assert.Equal("客户信息已被修改!,是否保存?", Dialogs.Shown.Last())
+        Press("添加客户", "新增")
+        Assert.Equal("已经新增一行,请填入客户信息!", Dialogs.Shown.Last())
+        Forms("添加客户").Close() ' the unsaved row is dropped
+        Assert.Equal(2, Tables("客户表").Rows.Count)
+
+        Dim cmd As New SQLCommand With {.CommandText = "SELECT group_concat(客户名称) FROM {客户表}"}
+        Assert.Equal("星辰广告,华艺纸业", cmd.ExecuteScalar())
     End Sub
 End Class
