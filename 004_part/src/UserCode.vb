@@ -2134,7 +2134,7 @@ Public Module UserCode
         End If
         If MessageBox.Show("确认要删除当前产品信息吗?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
             r.Delete()
-            us.DataTables("产品采购表.产品采购明细表").Save()
+            us.DataTables("产品采购明细表").Save()
         End If
 
     End Sub
@@ -2293,7 +2293,7 @@ Public Module UserCode
         End If
         If MessageBox.Show("确认要删除当前产品信息吗?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
             r.Delete()
-            us.DataTables("产品采购表.产品采购明细表").Save()
+            us.DataTables("产品采购明细表").Save()
         End If
 
     End Sub

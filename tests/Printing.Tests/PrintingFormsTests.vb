@@ -253,4 +253,21 @@ Public Class PrintingFormsTests
         Dim cmd As New SQLCommand With {.CommandText = "SELECT group_concat(客户名称) FROM {客户表}"}
         Assert.Equal("星辰广告,华艺纸业", cmd.ExecuteScalar())
     End Sub
+    <Fact>
+    Public Sub Purchases_need_a_supplier_for_lines_which_are_saved_and_deleted()
+        Link("新增采购订单")
+        Press("产品采购", "新增")
+        Press("产品采购", "添加明细")
+        Assert.Equal("供货商家不能为空!", Dialogs.Shown.Last())
+        Tables("产品采购表").Current("供货商家") = "华艺纸业"
+        Press("产品采购", "添加明细")
+        Tables("产品采购表.产品采购明细表").Current("纸张名称") = "157g铜版纸"
+        Press("产品采购", "保存明细")
+        Dim count As New SQLCommand With {.CommandText = "SELECT count(*) FROM {产品采购明细表}"}
+        Assert.Equal(1L, count.ExecuteScalar())
+        ' A line deleted is deleted in the database too.
+        Dialogs.Answer("Yes")
+        Press("产品采购", "删除明细")
+        Assert.Equal(0L, count.ExecuteScalar())
+    End Sub
 End Class
