@@ -321,7 +321,7 @@ Public Module UserCode
     Public Sub ABLJxKClx3e92ofwA(ByVal e As Evvivia.ControlEventArgs)
         Dim index As Integer = e.Form.Controls("ListBox1").SelectedIndex
         If index >= 0 Then
-
+            Us.Forms("更改用户").Text = "更改用户-" & e.Form.Controls("ListBox1").Items(index)
             Us.Forms("更改用户").Open(Integer.MaxValue, Integer.MaxValue)
         End If
 
@@ -969,7 +969,7 @@ Public Module UserCode
         roles = e.Form.Controls("UserRoles").Value      '用户权限
         psw = e.Form.Controls("PassWord").Value        '密码
         ss = e.Form.Text.Split("-")                     '文本
-        old = ss(ss.Length - 1)
+        old = name                                      '选中的用户
         sc.ConnectionName = "Dingdan"
         psw = MD5Encrypt(psw)           '密码转md5
 

@@ -131,6 +131,36 @@ Public Class PrintingFormsTests
         Assert.Equal(1L, cmd.ExecuteScalar())
     End Sub
     <Fact>
+    Public Sub A_user_chosen_in_the_list_is_edited_and_a_chosen_users_password_changed()
+        Add("数据字典", "部门", "印刷部")
+        Link("用户管理")
+        Press("用户管理", "增加用户")
+        Forms("增加用户").Controls("UserName").Text = "张三"
+        Forms("增加用户").Controls("UserGroup").Text = "印刷部"
+        Press("增加用户", "确定")
+        Dim list As WinForm.ListBox = Forms("用户管理").Controls("ListBox1")
+        list.SelectedIndex = 1
+        Press("用户管理", "更改用户")
+        Dim f As WinForm.Form = Forms("更改用户")
+        Assert.Equal("更改用户-张三", f.Text)
+        f.Controls("UserName").Text = "李四"
+        f.Controls("UserGroup").Text = "印刷部"
+        Press("更改用户", "确定")
+        Assert.Equal("更改用户成功!", Dialogs.Shown.Last())
+        Assert.Equal({"管理员", "李四"}, list.Items.Cast(Of String)())
+        ' The password form changes the user chosen in its list.
+        Link("修改密码")
+        f = Forms("修改密码")
+        CType(f.Controls("UserName").BaseControl, System.Windows.Forms.ComboBox).SelectedIndex = 1
+        f.Controls("UserGroup").Text = "印刷部"
+        f.Controls("UserRoles").Text = "录入"
+        f.Controls("PassWord").Text = "xyz"
+        Press("修改密码", "确定")
+        Assert.Equal("密码更改成功!", Dialogs.Shown.Last())
+        Dim cmd As New SQLCommand With {.CommandText = "SELECT Roles || '/' || Password FROM {Users} WHERE Name = '李四'"}
+        Assert.Equal("录入/" & MD5Encrypt("xyz"), cmd.ExecuteScalar())
+    End Sub
+    <Fact>
     Public Sub Permissions_add_groups_make_column_rows_refuse_duplicate_names_save_and_delete()
         Forms("用户授权").Open() ' as the 窗口 menu opens it
         Dim f As WinForm.Form = Forms("用户授权")

@@ -91,5 +91,13 @@ Public Class StartTests
             served = "v2099-01-01|新版"
             Assert.True(Until(Function() Forms("提示窗口").Opened, 15))
         End Using
+        ' Its button asks first, then updates and closes.
+        Dim out As New IO.StringWriter
+        Console.SetOut(out)
+        Dialogs.Answer("Yes")
+        Press("提示窗口", "升级")
+        Assert.Equal("升级前请先保存相关数据,以免造成数据丢失", Dialogs.Shown.Last())
+        Assert.Contains("Syscmd.Project.Update", out.ToString())
+        Assert.False(Forms("提示窗口").Opened)
     End Sub
 End Class
