@@ -1917,7 +1917,7 @@ Public Module UserCode
     End Sub
 
 
-    '订单查询
+    '采购订单查询
     Public Sub AapX6vHTafA6lOduZ(ByVal e As Evvivia.ControlEventArgs)
         Dim paper As String
         Dim StartDate As String
@@ -1931,11 +1931,11 @@ Public Module UserCode
         End If
 
         If StartDate > "" Then
-            str.Add("订单日期 >=  #" & StartDate & "# ")
+            str.Add("采购日期 >=  #" & StartDate & "# ")
         End If
 
         If EndtDate > "" Then
-            str.Add("订单日期 <=  #" & EndtDate & "# ")
+            str.Add("采购日期 <=  #" & EndtDate & "# ")
         End If
 
         us.Tables("产品采购表").Filter = String.Join(" and ", str.ToArray())
