@@ -298,8 +298,8 @@ Public Module UserCode
         End If
 
         us.Tables("订单明细查询表").Filter = String.Join(" and ", str.ToArray())
-        e.Form.Controls("Label7").Text = us.Tables("订单明细查询表").Compute("Sum(订单金额)")
-        e.Form.Controls("Label8").Text = us.Tables("订单明细查询表").Compute("Sum(成本)")
+        e.Form.Controls("Label7").Text = us.Tables("订单明细查询表").Compute("Sum(金额)")
+        e.Form.Controls("Label8").Text = us.Tables("订单明细查询表").Compute("Sum(成本总价)")
         e.Form.Controls("Label9").Text = us.Tables("订单明细查询表").Compute("Sum(利润)")
 
 
@@ -1046,8 +1046,8 @@ Public Module UserCode
         e.Form.Controls("ComboBox1").Value = Nothing
         e.Form.Controls("开始日期").Value = Nothing
         e.Form.Controls("结束日期").Value = Nothing
-        e.Form.Controls("Label7").Text = Us.Tables("订单明细查询表").Compute("Sum(订单金额)")
-        e.Form.Controls("Label8").Text = Us.Tables("订单明细查询表").Compute("Sum(成本)")
+        e.Form.Controls("Label7").Text = Us.Tables("订单明细查询表").Compute("Sum(金额)")
+        e.Form.Controls("Label8").Text = Us.Tables("订单明细查询表").Compute("Sum(成本总价)")
         e.Form.Controls("Label9").Text = Us.Tables("订单明细查询表").Compute("Sum(利润)")
 
     End Sub
@@ -1194,7 +1194,7 @@ Public Module UserCode
 
     Public Sub AVGnXhstimWkkA0lg(ByVal e As Evvivia.FormEventArgs)
         e.Form.Controls("Label7").Text = Us.Tables("订单明细查询表").Compute("Sum(金额)")
-        e.Form.Controls("Label8").Text = Us.Tables("订单明细查询表").Compute("Sum(成本)")
+        e.Form.Controls("Label8").Text = Us.Tables("订单明细查询表").Compute("Sum(成本总价)")
         e.Form.Controls("Label9").Text = Us.Tables("订单明细查询表").Compute("Sum(利润)")
 
     End Sub
@@ -1232,15 +1232,15 @@ Public Module UserCode
         End If
 
         If StartDate > "" Then
-            str.Add("开始日期 >=  #" & StartDate & "# ")
+            str.Add("采购日期 >=  #" & StartDate & "# ")
         End If
 
         If EndtDate > "" Then
-            str.Add("结束日期 <=  #" & EndtDate & "# ")
+            str.Add("采购日期 <=  #" & EndtDate & "# ")
         End If
 
         us.Tables("产品采购明细查询表").Filter = String.Join(" and ", str.ToArray())
-        e.Form.Controls("Label7").Text = us.Tables("产品采购明细查询表").Compute("Sum(订单金额)")
+        e.Form.Controls("Label7").Text = us.Tables("产品采购明细查询表").Compute("Sum(金额)")
 
     End Sub
     '数据字典保存
@@ -2020,7 +2020,7 @@ Public Module UserCode
         Dim t As Evvivia.Table = us.Tables("订单明细查询表")
 
 
-        Dim ff() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "订单金额", "订单日期"}
+        Dim ff() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "金额", "订单日期"}
         Dim cc() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价(纸价)", "印色(双面)", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "订单金额", "订单日期"}
         Dim ss() As Integer = {180, 100, 60, 80, 120, 180, 80, 80, 80, 80, 80, 80, 180, 80, 80, 80, 80, 120}
 

@@ -24,8 +24,8 @@ Partial Public Class DataTable
             DataCols.Add(New DataCol(Me, c.@Name) With {.Attach = c.@Button = "File"})
             ddl &= ", [" & c.@Name & "] " & If(t = "String", "TEXT", t)
         Next
-        If CLng(HostProject.Sql("SELECT count(*) FROM sqlite_master WHERE type = 'table' AND name = @p0", Name).ExecuteScalar()) = 0 Then
-            ' A missing table is created with the rows the project file ships for it.
+        If x.@Select Is Nothing AndAlso CLng(HostProject.Sql("SELECT count(*) FROM sqlite_master WHERE type = 'table' AND name = @p0", Name).ExecuteScalar()) = 0 Then
+            ' A missing table is created with the rows the project file ships for it (a query table has none of its own).
             HostProject.Sql(ddl & ")").ExecuteNonQuery()
             For Each r As XElement In x.Elements("Row")
                 Dim dr As System.Data.DataRow = BaseTable.NewRow()

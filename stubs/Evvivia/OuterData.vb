@@ -1,7 +1,8 @@
 ' Stand-in for the host's outer data source: a project file's <Connection> is the application's
 ' SQLite database, whose file BeforeConnectOuterDataSource may name in its connection string
 ' ("Data Source=..."); a table of a connection (<Table Connection>) loads the rows of the
-' SelectString that BeforeLoadOuterTable sets. A drive letter the parts name is a folder of the
+' SelectString that BeforeLoadOuterTable sets, a query table (<Table Select>) the rows of its
+' Select over the project's tables, read as loaded. A drive letter the parts name is a folder of the
 ' project (<Drive Letter Folder>).
 Imports System.Text.RegularExpressions
 
@@ -29,8 +30,9 @@ Partial Public NotInheritable Class HostProject
         Return LocalPath(Regex.Match(e.ConnectionString, "Data Source=([^;]*)", RegexOptions.IgnoreCase).Groups(1).Value)
     End Function
 
-    ''' <summary>The select string of a table's first load: for a table of a connection, what BeforeLoadOuterTable sets.</summary>
+    ''' <summary>The select string of a table's first load: a query table's Select, or for a table of a connection what BeforeLoadOuterTable sets.</summary>
     Private Shared Function FirstSelect(x As XElement) As String
+        If x.@Select IsNot Nothing Then Return x.@Select
         If x.@Connection Is Nothing Then Return ""
         Dim e As New Database.BeforeLoadOuterTableEventArgs With {.DataTableName = x.@Name, .SelectString = "Select * From {" & x.@Name & "}"}
         RaiseProjectEvent("BeforeLoadOuterTable", e)

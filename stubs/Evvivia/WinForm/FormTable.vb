@@ -1,7 +1,7 @@
 ' Stand-in for the host's form controls that the Alliance forms hold: the table control (a grid
 ' on the form: <Control Type="Table" Table="T"/> shows the project's Table T, DataTable="T" the
 ' form's own Table "<Form>_<Name>" over T), the date picker (its value the date, read as
-' yyyy-MM-dd) and a combo box's items.
+' yyyy-MM-dd, or empty) and a combo box's items.
 Namespace WinForm
     Partial Public Class Table
         Inherits Control
@@ -10,10 +10,14 @@ Namespace WinForm
             MyBase.New(New System.Windows.Forms.Panel)
         End Sub
 
+        ''' <summary>The Table the control shows.</summary>
+        Public ReadOnly Property Table As Evvivia.Table
+
         Protected Overrides Sub Configure(x As XElement)
             Dim name As String = If(x.@Table, Form.Name & "_" & Me.Name)
             If Not Tables.Contains(name) Then Tables.Add(New Evvivia.Table(DataTables(x.@DataTable), name))
-            BaseControl.Controls.Add(Tables(name).Grid)
+            _Table = Tables(name)
+            BaseControl.Controls.Add(Table.Grid)
         End Sub
     End Class
 
@@ -22,16 +26,31 @@ Namespace WinForm
 
         Public Sub New()
             MyBase.New(New System.Windows.Forms.DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "yyyy-MM-dd"})
+            AddHandler Picker.ValueChanged, Sub() Picker.CustomFormat = "yyyy-MM-dd" ' a day picked shows in an emptied picker
         End Sub
 
-        ''' <summary>The day picked (a date without its time).</summary>
+        Private ReadOnly Property Picker As System.Windows.Forms.DateTimePicker
+            Get
+                Return CType(BaseControl, System.Windows.Forms.DateTimePicker)
+            End Get
+        End Property
+
+        ''' <summary>The day picked (a date without its time); Nothing empties the picker, and an empty one reads Nothing.</summary>
         Public Shadows Property Value As Object
             Get
-                Return CType(BaseControl, System.Windows.Forms.DateTimePicker).Value.Date
+                Return If(Text = "", Nothing, CObj(Picker.Value.Date))
             End Get
             Set(value As Object)
-                CType(BaseControl, System.Windows.Forms.DateTimePicker).Value = CDate(value)
+                Picker.CustomFormat = If(value Is Nothing, " ", "yyyy-MM-dd")
+                If value IsNot Nothing Then Picker.Value = CDate(value)
             End Set
+        End Property
+
+        ''' <summary>The day as yyyy-MM-dd, "" while the picker is empty.</summary>
+        Public Shadows ReadOnly Property Text As String
+            Get
+                Return Picker.Text.Trim()
+            End Get
         End Property
     End Class
 
