@@ -26,7 +26,9 @@ Namespace WinForm
 
         Public Sub New()
             MyBase.New(New System.Windows.Forms.DateTimePicker With {.Format = DateTimePickerFormat.Custom, .CustomFormat = "yyyy-MM-dd"})
-            AddHandler Picker.ValueChanged, Sub() Picker.CustomFormat = "yyyy-MM-dd" ' a day picked shows in an emptied picker
+            Dim show As EventHandler = Sub() Picker.CustomFormat = "yyyy-MM-dd" ' a day picked or typed shows in an emptied picker
+            AddHandler Picker.ValueChanged, show
+            AddHandler Picker.CloseUp, show
         End Sub
 
         Private ReadOnly Property Picker As System.Windows.Forms.DateTimePicker
