@@ -2575,8 +2575,8 @@ Public Module UserCode
     Public Sub AOp22Zdvg3oBBkfYZ(ByVal e As Evvivia.FormEventArgs)
         Us.DataTables("订单表").RejectChanges()
         Us.DataTables("订单明细表").RejectChanges()
-        Us.DataTables("订单表").AllowEdit = False
-        Us.DataTables("订单表").DataCols("客户名称").AllowEdit = True
+        Us.Tables("订单表").AllowEdit = False
+        Us.Tables("订单表").Cols("客户名称").AllowEdit = True
 
 
     End Sub

@@ -21,9 +21,12 @@ Partial Public Class Table
             Dim changed As Boolean = value <> _Position
             _Position = value
             PositionChanged()
+            RaiseEvent Moved()
             If changed Then HostProject.Raise(DataTable.Part, "CurrentChanged", New TableEventArgs With {.Table = Me})
         End Set
     End Property
+    ''' <summary>Raised when Position is set (bound form controls show the current row).</summary>
+    Friend Event Moved As Action
     Partial Private Sub PositionChanged()
     End Sub
     Partial Private Sub Link(r As System.Data.DataRow)

@@ -1,5 +1,5 @@
 ' Stand-in for the host's report builder Evvivia.XLS, over NPOI's .xls workbook (HSSF).
-' New Book() is an empty workbook with one sheet; New Book(file) opens a workbook or a report
+' New Book() is an empty workbook with one sheet; New Book(file) opens a workbook (.xls or .xlsx) or a report
 ' template, which Build fills in the template's plain form:
 ' - a cell "<name>" takes Marks(name);
 ' - a row whose first cell begins "<T>" (T a table added by AddDataTable, else the project's Table T
@@ -12,7 +12,7 @@ Imports NPOI.SS.UserModel
 
 Namespace XLS
     Public Class Book
-        Friend ReadOnly Workbook As HSSFWorkbook
+        Friend ReadOnly Workbook As IWorkbook
         Private _DateStyle As ICellStyle
         Public ReadOnly Property Sheets As New List(Of Sheet)
         ''' <summary>The values of the template's "&lt;name&gt;" cells.</summary>
@@ -28,7 +28,7 @@ Namespace XLS
 
         Public Sub New(file As String)
             Using s As New IO.FileStream(LocalPath(file), IO.FileMode.Open, IO.FileAccess.Read)
-                Workbook = New HSSFWorkbook(s)
+                Workbook = WorkbookFactory.Create(s)
             End Using
             ListSheets()
         End Sub
@@ -162,9 +162,9 @@ Namespace XLS
 
     Public Class Style
         Friend ReadOnly Base As ICellStyle
-        Private ReadOnly Workbook As HSSFWorkbook
+        Private ReadOnly Workbook As IWorkbook
 
-        Friend Sub New(wb As HSSFWorkbook)
+        Friend Sub New(wb As IWorkbook)
             Workbook = wb
             Base = wb.CreateCellStyle()
         End Sub

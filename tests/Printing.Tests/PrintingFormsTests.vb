@@ -146,7 +146,7 @@ Public Class PrintingFormsTests
         Assert.Equal({"印刷部", "财务部"}, tree.Nodes.Cast(Of TreeNode)().Select(Function(n) n.Name))
         tree.SelectedNode = tree.Nodes(0).Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "客户表")
         Dim rows As Func(Of List(Of String)) = Function() DataTables("授权表").Select("").Select(Function(r) CStr(r("用户组") & "/" & r("表名") & "/" & r("lm") & "/" & r("列名"))).ToList()
-        Assert.Equal({"客户名称", "客户类型", "联系人", "联系电话", "手机", "客户地址", "折扣"}.Select(Function(c) "印刷部/客户表/" & c & "/" & c), rows().Where(Function(r) Not r.EndsWith("//")).ToList())
+        Assert.Equal({"客户名称", "客户类型", "联系人", "联系电话", "手机", "客户地址", "客户ID", "QQ", "微信", "电子邮箱", "折扣"}.Select(Function(c) "印刷部/客户表/" & c & "/" & c), rows().Where(Function(r) Not r.EndsWith("//")).ToList())
         strip.Items("保存设置").PerformClick()
         ' A group renamed to another group's name keeps its name.
         tree.Nodes(1).BeginEdit()

@@ -18,6 +18,7 @@ Namespace WinForm
             If x.@Text IsNot Nothing Then BaseControl.Text = x.@Text
             If TypeOf Me Is ComboBox Then CType(Me, ComboBox).ComboList = x.@ComboList
             Configure(x)
+            If x.@BindingField IsNot Nothing Then Bind(x.@BindingField)
             HostProject.BindEvents(BaseControl, x, New ControlEventArgs With {.Form = f, .Sender = Me}, Me)
         End Sub
 

@@ -13,7 +13,10 @@ Namespace WinForm
         Protected Overrides Sub Configure(x As XElement)
             Dim name As String = If(x.@Table, Form.Name & "_" & Me.Name)
             If Not Tables.Contains(name) Then Tables.Add(New Evvivia.Table(DataTables(x.@DataTable), name))
-            BaseControl.Controls.Add(Tables(name).Grid)
+            Dim grid As System.Windows.Forms.Control = Tables(name).Grid
+            BaseControl.Controls.Add(grid)
+            ' The grid is the Table's own: a form that closes lets go of it rather than dispose it.
+            AddHandler Form.BaseForm.FormClosed, Sub() If grid.Parent Is BaseControl Then BaseControl.Controls.Remove(grid)
         End Sub
     End Class
 
