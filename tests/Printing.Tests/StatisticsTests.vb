@@ -25,18 +25,18 @@ Public Class StatisticsTests
     <Fact>
     Public Sub Order_lines_are_searched_summed_reset_and_exported()
         Orders({"星辰广告", 100, 2, 50, 0}, {"华南印务", 10, 1, 5, 10})
-        Dim f As WinForm.Form = Forms("订单明细")
+        Dim f As WinForm.Form = Forms("订单明细查询")
         f.Open()
-        Assert.Equal("210|55|155", Labels("订单明细"))
+        Assert.Equal("210|55|155", Labels("订单明细查询"))
         f.Controls("ComboBox1").Text = "星辰"
-        Press("订单明细", "查询")
-        Assert.Equal("200|50|150", Labels("订单明细"))
+        Press("订单明细查询", "查询")
+        Assert.Equal("200|50|150", Labels("订单明细查询"))
         ' Reset empties the search; dates left empty limit nothing.
-        Press("订单明细", "取消")
-        Assert.Equal({"", "", "210|55|155"}, {f.Controls("开始日期").Text, f.Controls("ComboBox1").Text, Labels("订单明细")})
+        Press("订单明细查询", "取消")
+        Assert.Equal({"", "", "210|55|155"}, {f.Controls("开始日期").Text, f.Controls("ComboBox1").Text, Labels("订单明细查询")})
         f.Controls("结束日期").Value = Date.Today.AddDays(-1)
-        Press("订单明细", "查询")
-        Assert.Equal("10|5|5", Labels("订单明细"))
+        Press("订单明细查询", "查询")
+        Assert.Equal("10|5|5", Labels("订单明细查询"))
 
         Dim file As String = Path.Combine(Folder, "明细.xls")
         Dim started As String = Nothing
@@ -45,7 +45,7 @@ Public Class StatisticsTests
                            Dialogs.AllControls(d).OfType(Of ComboBox)().ElementAt(1).Text = file
                            Dialogs.AllControls(d).OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
                        End Sub)
-        Press("订单明细", "导出")
+        Press("订单明细查询", "导出")
         Assert.Equal(file, started)
         Dim sheet As XLS.Sheet = New XLS.Book(file).Sheets(0)
         Assert.Equal({"客户名称", "印品名称", "订单金额", "订单日期", "华南印务", "名片", "10"}, {sheet(0, 0).Text, sheet(0, 4).Text, sheet(0, 16).Text, sheet(0, 17).Text, sheet(1, 0).Text, sheet(1, 4).Text, sheet(1, 16).Text})
