@@ -26,14 +26,6 @@ Public Class AllianceTests
         Return If(parts.Length > 1, n.Nodes(parts(1)), n)
     End Function
 
-    ''' <summary>An answer to a save dialog: types the file's path and clicks Save.</summary>
-    Private Shared Function SaveAs(file As String) As Action(Of Form)
-        Return Sub(dialog As Form)
-                   Dialogs.AllControls(dialog).OfType(Of ComboBox)().ElementAt(1).Text = file
-                   Dialogs.AllControls(dialog).OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
-               End Sub
-    End Function
-
     Private Shared Sub Fill(form As String, ParamArray pairs As String())
         For i As Integer = 0 To pairs.Length - 1 Step 2
             Forms(form).Controls(pairs(i)).Value = pairs(i + 1)
@@ -82,19 +74,19 @@ Public Class AllianceTests
         Report({"东店", #2026-12-01#}, {"西店", #2026-12-02#})
         Forms("数据明细").Open()
         Dim xls As String = Path.Combine(Folder, "日报.xls")
-        Dialogs.Answer(SaveAs(xls))
+        Dialogs.Answer(Dialogs.PickFile(xls, "Save"))
         Press("数据明细", "导出")
         Dim sheet As XLS.Sheet = New XLS.Book(xls).Sheets(0)
         Assert.Equal({"门店", "日期", "西店", "2026-12-02"}, {sheet(0, 0).Text, sheet(0, 1).Text, sheet(2, 0).Text, sheet(2, 1).Text})
 
         Forms("明细统计").Open()
         Fill("明细统计", "DateTimePicker1", "2026-12-01", "DateTimePicker2", "2026-12-31")
-        Dialogs.Answer(SaveAs(xls))
+        Dialogs.Answer(Dialogs.PickFile(xls, "Save"))
         Press("明细统计", "导出统计")
         sheet = New XLS.Book(xls).Sheets(0)
         Assert.Equal("统计区间:" & #2026-12-01# & "至" & #2026-12-31#, sheet(1, 1).Text)
         Assert.Equal({"东店", "西店"}, {sheet(3, 0).Text, sheet(4, 0).Text})
-        Dialogs.Answer(SaveAs(xls))
+        Dialogs.Answer(Dialogs.PickFile(xls, "Save"))
         Press("数据明细", "导出明细")
         sheet = New XLS.Book(xls).Sheets(0)
         Assert.Equal({"门店", "东店", "2026-12-01", "西店"}, {sheet(1, 0).Text, sheet(2, 0).Text, sheet(2, 1).Text, sheet(3, 0).Text})

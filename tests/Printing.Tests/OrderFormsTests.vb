@@ -15,14 +15,6 @@ Public Class OrderFormsTests
         Evvivia.Process.Shell = Sub(f) Started = f
     End Sub
 
-    ''' <summary>Answers a save dialog: types the file's path and clicks Save.</summary>
-    Private Shared Sub SaveTo(file As String)
-        Dialogs.Answer(Sub(d As Form)
-                           Dialogs.AllControls(d).OfType(Of ComboBox)().ElementAt(1).Text = file
-                           Dialogs.AllControls(d).OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
-                       End Sub)
-    End Sub
-
     ''' <summary>Focuses a field of a form (its Enter handler runs) and tells whether it is then locked.</summary>
     Private Shared Function Locked(form As String, field As String) As Boolean
         Forms(form).Controls("新增").BaseControl.Focus()
@@ -110,7 +102,7 @@ Public Class OrderFormsTests
         Press("订单管理", "清除")
         Assert.Equal(1, Tables("订单表").Rows.Count)
         Dim file As String = Path.Combine(Folder, "订单.xls")
-        SaveTo(file)
+        Dialogs.Answer(Dialogs.PickFile(file, "Save"))
         Press("订单管理", "导出")
         Assert.Equal(file, Started)
         Dim sheet As XLS.Sheet = New XLS.Book(file).Sheets(0)
@@ -164,7 +156,7 @@ Public Class OrderFormsTests
         Assert.Equal({2, ""}, {CObj(Tables("客户表").Rows.Count), Forms("客户管理").Controls("ComboBox1").Text})
 
         ' Export: nine columns, opened.
-        SaveTo(Path.Combine(Folder, "客户.xls"))
+        Dialogs.Answer(Dialogs.PickFile(Path.Combine(Folder, "客户.xls"), "Save"))
         Press("客户管理", "导出")
         Dim sheet As XLS.Sheet = New XLS.Book(Started).Sheets(0)
         Assert.Equal({"客户ID", "客户名称", "QQ", "客户地址", "K01", "星辰广告", "10001"}, {sheet(0, 0).Text, sheet(0, 1).Text, sheet(0, 5).Text, sheet(0, 8).Text, sheet(1, 0).Text, sheet(1, 1).Text, sheet(1, 5).Text})

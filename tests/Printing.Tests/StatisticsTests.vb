@@ -41,10 +41,7 @@ Public Class StatisticsTests
         Dim file As String = Path.Combine(Folder, "明细.xls")
         Dim started As String = Nothing
         Evvivia.Process.Shell = Sub(s) started = s
-        Dialogs.Answer(Sub(d As Form)
-                           Dialogs.AllControls(d).OfType(Of ComboBox)().ElementAt(1).Text = file
-                           Dialogs.AllControls(d).OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
-                       End Sub)
+        Dialogs.Answer(Dialogs.PickFile(file, "Save"))
         Press("订单明细查询", "导出")
         Assert.Equal(file, started)
         Dim sheet As XLS.Sheet = New XLS.Book(file).Sheets(0)

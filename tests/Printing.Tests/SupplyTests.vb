@@ -42,10 +42,7 @@ Public Class SupplyTests
 
         Dim xls As String = Path.Combine(Folder, "供货商.xls"), started As String = Nothing
         Evvivia.Process.Shell = Sub(f) started = f
-        Dialogs.Answer(Sub(d As Form)
-                           Dialogs.AllControls(d).OfType(Of ComboBox)().ElementAt(1).Text = xls
-                           Dialogs.AllControls(d).OfType(Of Button)().First(Function(b) b.Text = "Save").PerformClick()
-                       End Sub)
+        Dialogs.Answer(Dialogs.PickFile(xls, "Save"))
         Press("供货商管理", "导出")
         Dim sheet As XLS.Sheet = New XLS.Book(xls).Sheets(0)
         Assert.Equal({xls, "主要经营", "华艺纸业", "星辰纸品"}, {started, sheet(0, 9).Text, sheet(1, 1).Text, sheet(2, 1).Text})

@@ -74,11 +74,11 @@ Public Module Dialogs
                End Sub
     End Function
 
-    ''' <summary>An answer to a file dialog: types the file's path and clicks Open.</summary>
-    Public Function PickFile(file As String) As Action(Of Form)
+    ''' <summary>An answer to a file dialog: types the file's path and clicks Open (or the button named, e.g. Save).</summary>
+    Public Function PickFile(file As String, Optional button As String = "Open") As Action(Of Form)
         Return Sub(dialog As Form)
                    AllControls(dialog).OfType(Of ComboBox)().ElementAt(1).Text = file
-                   AllControls(dialog).OfType(Of Button)().First(Function(b) b.Text = "Open").PerformClick()
+                   AllControls(dialog).OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
                End Sub
     End Function
 
