@@ -635,8 +635,12 @@ Partial Public Class SyscmdTable
         Say()
     End Sub
 
+    ''' <summary>Loads the current table's rows of its LoadFilter from the database again; its first row becomes the current one (CurrentChanged).</summary>
     Public Sub Load()
-        Say()
+        Dim t As Table = CurrentTable
+        t.DataTable.Load()
+        t.Position = 0
+        HostProject.Raise(t.DataTable.Part, "CurrentChanged", New TableEventArgs With {.Table = t})
     End Sub
 
     Public Sub Merge()

@@ -102,6 +102,15 @@ Public Class OrdersTests
     End Sub
 
     <Fact>
+    Public Sub Load_data_brings_back_an_order_saved_before_a_restart_and_its_lines()
+        Order("A1", "甲", {"纸", "A4", "70g", 5, #2026-12-20#})
+        HostProject.Open(Folder)
+        Ribbon("Table", "加载数据").PerformClick()
+        Assert.Equal("A1", Tables("订单管理").Rows(0)("订单号"))
+        Assert.Equal("A4", Tables("订单明细").Rows(0)("产品名称"))
+    End Sub
+
+    <Fact>
     Public Sub Detail_lines_take_the_order_key_and_total_and_refuse_duplicates()
         Order("A1", "甲")
         Dim r As Row = Tables("订单明细").AddNew()
