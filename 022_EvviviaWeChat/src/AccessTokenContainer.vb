@@ -226,7 +226,7 @@ Friend NotInheritable Class AccessTokenContainer
                 ' For enterprise accounts the stored TokenType is the interface-credential type,
                 ' not the OAuth2 type. The code is part of the filter, so each code gets its own
                 ' row.
-                sqlcmd.CommandText = String.Format("select * from {0} where TokenType={4} and ID='{1}' and Secret='{2}' and PubNoType={3} and Code='{5}'", SharedValues.AccessTokenGetTableName, SqlText(s_id), SqlText(s_secret), s_PubNoType, IIf(e_type = ApiType.QY, TokenTypeEnum.最新接口调用凭据, TokenTypeEnum.OAuth2接口凭据), SqlText(s_code))
+                sqlcmd.CommandText = String.Format("select * from {0} where TokenType={4} and ID='{1}' and Secret='{2}' and PubNoType={3} and Code='{5}'", SharedValues.AccessTokenGetTableName, SqlText(s_id), SqlText(s_secret), s_PubNoType, CInt(IIf(e_type = ApiType.QY, TokenTypeEnum.最新接口调用凭据, TokenTypeEnum.OAuth2接口凭据)), SqlText(s_code))
                 Dim dt As DataTable = sqlcmd.ExecuteReader(True)
                 Dim dr As DataRow
                 Dim dtExpireTime As Date = Date.Today
@@ -240,7 +240,7 @@ Friend NotInheritable Class AccessTokenContainer
                     dr("Secret") = s_secret
                     ' The code is stored so that a later call with the same code finds this row.
                     dr("Code") = s_code
-                    dr("TokenType") = IIf(e_type = ApiType.QY, TokenTypeEnum.最新接口调用凭据, TokenTypeEnum.OAuth2接口凭据)
+                    dr("TokenType") = CInt(IIf(e_type = ApiType.QY, TokenTypeEnum.最新接口调用凭据, TokenTypeEnum.OAuth2接口凭据))
                 End If
 
                 If dtExpireTime < Date.Now Then
@@ -327,7 +327,7 @@ Friend NotInheritable Class AccessTokenContainer
                 sqlcmd.ConnectionName = SharedValues.AccessTokenGetConnectionName
                 sqlcmd.CommandText = String.Format("select * from {0} " _
                                 & "where TokenType={4} and ID='{1}' and Secret='{2}' and PubNoType={3} and openid='{5}'", SharedValues.AccessTokenGetTableName, SqlText(s_id), SqlText(s_secret), s_PubNoType,
-                                                   IIf(e_type = ApiType.QY, TokenTypeEnum.最新接口调用凭据, TokenTypeEnum.OAuth2接口凭据), SqlText(s_openid))
+                                                   CInt(IIf(e_type = ApiType.QY, TokenTypeEnum.最新接口调用凭据, TokenTypeEnum.OAuth2接口凭据)), SqlText(s_openid))
                 Dim dt As DataTable = sqlcmd.ExecuteReader(True)
                 Dim dr As DataRow
                 Dim dtExpireTime As Date = Date.Today

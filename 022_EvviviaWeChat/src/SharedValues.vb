@@ -2,7 +2,7 @@
 ''' Public shared fields that are shared across the whole process: a write from any caller
 ''' changes them for every caller.
 ''' </summary>
-Class SharedValues
+Public Class SharedValues
     '是否通过通道获取
     Public Shared AccessTokenGetMode As Integer = 0
 

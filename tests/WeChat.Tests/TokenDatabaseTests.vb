@@ -1,5 +1,5 @@
-' Job 1, tokens kept in the application's database (the token mode a host sets): one row per
-' account holds the token and ticket until three minutes before they expire.
+' Job 1, tokens kept in the application's database (the token mode a caller sets): one row per
+' account holds the token and ticket until three minutes before they expire, one per code the OAuth2 token.
 Imports Evvivia
 Imports Evvivia.WeChat
 Imports WeChatServer
@@ -40,6 +40,15 @@ Public Class TokenDatabaseTests
                 Assert.Equal(2, server.TokenRequests)
                 t.Load()
                 Assert.True(CDate(t.DataRows.Single()("ExpireTime")) > Date.Now.AddHours(1))
+
+                ' An OAuth2 user by the code granted, kept in its own row, then (the code spent) by the openid.
+                server.Codes("codedb") = "openiddb"
+                Dim users = WeChatControllerManager.GetController(Of MPWeChatUserController)(ApiType.MP, ControllerTypeEnum.User, info)
+                Assert.Equal("openiddb", CType(users.GetOauth2UserInfo("codedb"), MPGetUserResult).nickname)
+                Assert.Equal("openiddb", CType(users.GetOauth2UserInfo("codedb", "openiddb"), MPGetUserResult).nickname)
+                ' A wrong secret gets no token: the call goes out without one.
+                info.DeveloperSecret = "wrong"
+                Assert.Equal(40014, CInt(WeChatControllerManager.GetController(Of WeChatCommonController)(ApiType.MP, ControllerTypeEnum.Common, info).GetCallbackIP().errcode))
             Finally
                 SharedValues.AccessTokenGetMode = AccessTokenGetModeEnum.服务自己获取
             End Try

@@ -49,12 +49,18 @@ Public Class TokenTests
             For Each mode In {AccessTokenGetModeEnum.UDP服务获取, AccessTokenGetModeEnum.通过WebService获取}
                 SharedValues.AccessTokenGetMode = mode
                 Dim before = Server.TokenRequests
-                Dim common = Controller(Of WeChatCommonController)(ApiType.MP, ControllerTypeEnum.Common)
+                Dim info = Account()
+                Dim common = Controller(Of WeChatCommonController)(ApiType.MP, ControllerTypeEnum.Common, info)
                 Assert.True(common.GetCallbackIP().Success)
                 Assert.True(common.GetCallbackIP().Success)
                 Assert.Equal(before + 1, Server.TokenRequests)
-                ' Without a token from the service the call goes out without one.
-                Dim stranger = New WeChatPublicNoInfo With {.DeveloperID = "wxnone", .DeveloperSecret = "x"}
+                ' An OAuth2 user by the code granted, then (the code spent) by the openid.
+                Server.Codes("code1") = "openid1"
+                Dim users = Controller(Of MPWeChatUserController)(ApiType.MP, ControllerTypeEnum.User, info)
+                Assert.Equal("openid1", CType(users.GetOauth2UserInfo("code1"), MPGetUserResult).nickname)
+                Assert.Equal("openid1", CType(users.GetOauth2UserInfo("code1", "openid1"), MPGetUserResult).nickname)
+                ' Without a token from the service (a wrong secret) the call goes out without one.
+                Dim stranger = New WeChatPublicNoInfo With {.DeveloperID = info.DeveloperID, .DeveloperSecret = "wrong"}
                 Assert.Equal(40014, CInt(Controller(Of WeChatCommonController)(ApiType.MP, ControllerTypeEnum.Common, stranger).GetCallbackIP().errcode))
             Next
         Finally
