@@ -12,8 +12,28 @@ Namespace C1.Win.C1FlexGrid
         ''' <summary>False: the grid does not paint (until set True again).</summary>
         Public Property Redraw As Boolean = True
 
+        Public Sub New()
+            AddHandler HorizontalScrollBar.Scroll, AddressOf ScrollColumns
+        End Sub
+
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             If Redraw Then MyBase.OnPaint(e)
+        End Sub
+
+        ''' <summary>Mono's grid scrolls a column at a time, counting hidden columns' widths, and its bar ends before
+        ''' the last columns show: after it, the bar's value picks the first visible column, its end the first from which the rest fit.</summary>
+        Private Sub ScrollColumns(sender As Object, e As ScrollEventArgs)
+            Dim shown As List(Of DataGridViewColumn) = Columns.Cast(Of DataGridViewColumn)().Where(Function(c) c.Visible).OrderBy(Function(c) c.DisplayIndex).ToList()
+            If shown.Count = 0 Then Return
+            Dim room As Integer = ClientSize.Width - If(RowHeadersVisible, RowHeadersWidth, 0) - If(VerticalScrollBar.Visible, VerticalScrollBar.Width, 0)
+            Dim atEnd As Boolean = e.NewValue > HorizontalScrollBar.Maximum - HorizontalScrollBar.LargeChange
+            Dim first As Integer = 0, left As Integer = 0
+            While first < shown.Count - 1 AndAlso (atEnd OrElse left + shown(first).Width <= e.NewValue) AndAlso shown.Skip(first).Sum(Function(c) c.Width) > room
+                left += shown(first).Width
+                first += 1
+            End While
+            GetType(DataGridView).GetField("first_col_index", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.SetValue(Me, shown(first).Index)
+            Invalidate()
         End Sub
     End Class
 

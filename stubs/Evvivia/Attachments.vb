@@ -90,7 +90,10 @@ Namespace WinForm
         Public Sub New()
             MyBase.New(New Panel)
             BaseControl.Controls.Add(List)
-            BaseControl.Controls.Add(New System.Windows.Forms.ToolStrip(New ToolStripItem() {AddFileCommand, AddFolderCommand, ManagerCommand}))
+            ' Mono's ToolStrip(items) leaves the items without an owner, and so undrawn: they are added to an empty strip.
+            Dim strip As New System.Windows.Forms.ToolStrip
+            strip.Items.AddRange({AddFileCommand, AddFolderCommand, ManagerCommand})
+            BaseControl.Controls.Add(strip)
             AddHandler AddFileCommand.Click, Sub()
                                                  Dim t As Evvivia.Table = Tables(Field(0))
                                                  If t.Current Is Nothing Then Return

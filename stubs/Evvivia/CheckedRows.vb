@@ -32,7 +32,14 @@ Partial Public Class Table
         If show Is Nothing Then Return
         Dim col As New DataGridViewCheckBoxColumn With {.Name = "_Checked", .HeaderText = "", .Width = 24, .ReadOnly = True, .Visible = show = "True"}
         _Grid.Columns.Add(col)
-        AddHandler _Grid.CellFormatting, Sub(s, e) If e.ColumnIndex = col.Index AndAlso e.RowIndex >= 0 AndAlso e.RowIndex < View.Count Then e.Value = CheckedRows.Contains(View(e.RowIndex).Row)
+        ' Mono draws a check box from its cell's own value, which an unbound column's cells don't keep: each row's box is drawn here.
+        AddHandler _Grid.CellPainting, Sub(s, e)
+                                           If e.ColumnIndex <> col.Index OrElse e.RowIndex < 0 OrElse e.RowIndex >= View.Count Then Return
+                                           e.Paint(e.ClipBounds, e.PaintParts And Not DataGridViewPaintParts.ContentForeground)
+                                           Dim at As New Drawing.Point(e.CellBounds.X + (e.CellBounds.Width - 13) \ 2, e.CellBounds.Y + (e.CellBounds.Height - 13) \ 2)
+                                           CheckBoxRenderer.DrawCheckBox(e.Graphics, at, If(CheckedRows.Contains(View(e.RowIndex).Row), VisualStyles.CheckBoxState.CheckedNormal, VisualStyles.CheckBoxState.UncheckedNormal))
+                                           e.Handled = True
+                                       End Sub
         AddHandler _Grid.CellClick, Sub(s, e)
                                         If e.ColumnIndex <> col.Index OrElse e.RowIndex < 0 Then Return
                                         Rows(e.RowIndex).Checked = Not Rows(e.RowIndex).Checked

@@ -19,7 +19,7 @@ Partial Public Class Table
     End Sub
 End Class
 
-''' <summary>A grid cell being painted: StartDraw paints its background, the handler draws, EndDraw draws Text in Style.</summary>
+''' <summary>A grid cell being painted: StartDraw paints its background, the handler draws, EndDraw draws Text in Style (a Boolean cell: its check box).</summary>
 Partial Public Class DrawCellEventArgs
     Inherits EventArgs
     Private ReadOnly P As DataGridViewCellPaintingEventArgs
@@ -54,6 +54,10 @@ Partial Public Class DrawCellEventArgs
     End Sub
 
     Public Sub EndDraw()
+        If Col.IsBoolean Then
+            P.Paint(P.ClipBounds, DataGridViewPaintParts.ContentForeground)
+            Return
+        End If
         Dim s As XElement = StyleOf()
         TextRenderer.DrawText(Graphics, Text, P.CellStyle.Font, P.CellBounds, If(s?.@ForeColor Is Nothing, P.CellStyle.ForeColor, ColorTranslator.FromHtml(s.@ForeColor)), TextFormatFlags.VerticalCenter)
     End Sub

@@ -27,6 +27,13 @@ Partial Public Class SyscmdProject
         HostProject.Close()
     End Sub
 
+    ''' <summary>Saves every table, as the main window's 保存 saves its own (a save handler may unload and load a table).</summary>
+    Public Sub Save()
+        For Each t As Table In Tables.ToList()
+            t.Save()
+        Next
+    End Sub
+
     ''' <summary>The parts call it as Update() and Update(True, False); it writes its name.</summary>
     Public Sub Update(Optional value1 As Boolean = False, Optional value2 As Boolean = False)
         Say()
@@ -477,10 +484,6 @@ Partial Public Class SyscmdProject
     End Sub
 
     Public Sub Refrence()
-        Say()
-    End Sub
-
-    Public Sub Save()
         Say()
     End Sub
 

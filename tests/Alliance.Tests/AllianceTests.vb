@@ -191,6 +191,7 @@ Public Class AllianceTests
         Assert.Equal("admin", Forms("数据权限").Controls("TextBox1").Value)
         Assert.Equal({"财务"}, Tables("groups").GetCheckedRows().Select(Function(r) CStr(r("gname"))))
         Dim g As DataGridView = Tables("groups").Grid
+        Assert.NotEqual(Drawn(g, "_Checked", 1), Drawn(g, "_Checked", 2)) ' 财务's box shows its tick, 门店's none
         ClickCell(g, "_Checked", 0)
         ClickCell(g, "_Checked", 2)
         Press("数据权限", "保存")
@@ -198,6 +199,8 @@ Public Class AllianceTests
         Assert.Equal("admin|管理员", Query("SELECT username, qxgroup FROM usergroups"))
         Press("数据权限", "关闭")
         Assert.False(Forms("数据权限").Opened)
+        Press("用户管理", "数据权限")
+        Assert.Equal("数据权限-admin", Forms("数据权限").Text)
     End Sub
 
     <Fact>

@@ -32,6 +32,16 @@ Public Class DocumentsTests
         Press("增加内容", "确定")
     End Sub
 
+    ''' <summary>Clicks the file manager's 添加文件 where its strip draws it (its text there).</summary>
+    Private Shared Sub AddFile(form As String)
+        Dim strip As ToolStrip = Dialogs.AllControls(Forms(form).BaseForm).OfType(Of ToolStrip)().Single()
+        Dim b As Drawing.Rectangle = strip.Items(0).Bounds
+        Dim shot As New Drawing.Bitmap(strip.Width, strip.Height)
+        strip.DrawToBitmap(shot, New Drawing.Rectangle(Drawing.Point.Empty, strip.Size))
+        Assert.Contains(Enumerable.Range(0, b.Width * b.Height), Function(i) shot.GetPixel(b.X + i Mod b.Width, b.Y + i \ b.Width).GetBrightness() < 0.5)
+        Click(strip, New Drawing.Point(b.X + b.Width \ 2, b.Y + b.Height \ 2))
+    End Sub
+
     Private Shared Function Column(table As String, col As String) As String
         Return String.Join(",", Tables(table).Rows.Select(Function(r) CStr(r(col))))
     End Function
@@ -217,7 +227,7 @@ Public Class DocumentsTests
         ClickCell(g, "资料附件", 2)
         Assert.True(Forms("文件管理").Opened)
         Dialogs.Answer(PickFile(file))
-        CType(Forms("文件管理").Controls("FileManager1"), WinForm.FileManager).AddFileCommand.PerformClick()
+        AddFile("文件管理")
         Assert.True(IO.File.Exists(Path.Combine(dir, "商务资料", "报价单", "甲", "资料", "a.txt")))
         Directory.CreateDirectory(Path.Combine(Folder, "src", "sub"))
         IO.File.Copy(file, Path.Combine(Folder, "src", "sub", "b.txt"))
@@ -236,7 +246,7 @@ Public Class DocumentsTests
         ClickCell(g, "附件", 0)
         Assert.True(Forms("备忘录附件").Opened)
         Dialogs.Answer(PickFile(file))
-        CType(Forms("备忘录附件").Controls("FileManager1"), WinForm.FileManager).AddFileCommand.PerformClick()
+        AddFile("备忘录附件")
         Assert.StartsWith("备忘录\", CStr(r("附件")))
         Assert.True(IO.File.Exists(Path.Combine(dir, CStr(r("附件")).Replace("\"c, Path.DirectorySeparatorChar))))
         Tables("备忘录").AddNew()

@@ -67,8 +67,10 @@ Public Class OrdersTests
         Dim b As New Bitmap(g.Width, g.Height)
         g.DrawToBitmap(b, New Rectangle(Point.Empty, g.Size))
         Dim c As Rectangle = g.GetCellDisplayRectangle(g.Columns("入库").Index, 0, False)
-        Dim gold = Function(x As Integer) b.GetPixel(x, c.Y + c.Height \ 2).ToArgb() = Color.Goldenrod.ToArgb()
+        Dim gold = Function(x As Integer) b.GetPixel(x, c.Y + 2).ToArgb() = Color.Goldenrod.ToArgb()
         Assert.True(gold(c.X + 2) AndAlso gold(c.X + (c.Width - 2) \ 2 - 1) AndAlso Not gold(c.X + (c.Width - 2) \ 2 + 3))
+        ' Right of the bar (seen above the box), 入库 shows its check box as 出库 (not painted by 028) does.
+        Assert.Equal(Drawn(g, "出库", 0).Skip(c.Width \ 2 + 2), Drawn(g, "入库", 0).Skip(c.Width \ 2 + 2))
 
         Forms("订单明细").Open()
         Ribbon("订单管理", "显示明细")
@@ -82,6 +84,7 @@ Public Class OrdersTests
         AddRows("用户", "账号,所属组,密码", {"王", "销售", "pw"})
         Assert.NotEqual("pw", Saved("用户", "密码", ""))
         Forms("登录").Open()
+        Assert.True(CType(Forms("登录").Controls("密码").BaseControl, TextBox).UseSystemPasswordChar)
         Forms("登录").Controls("账号").Value = "王"
         Forms("登录").Controls("密码").Value = "bad"
         Press("登录", "登录")
@@ -99,6 +102,27 @@ Public Class OrdersTests
         Press("登录", "退出")
         User.Type = UserTypeEnum.Developer
         Assert.False(HostProject.IsOpen)
+    End Sub
+
+    <Fact>
+    Public Sub Save_in_the_quick_access_bar_saves_the_lines_of_the_detail_form()
+        Order("A1", "甲")
+        Ribbon("订单管理", "显示明细").PerformClick()
+        Dim r As Row = Tables("订单明细").AddNew()
+        r("产品分类") = "纸" : r("产品名称") = "A4" : r("产品规格") = "70g" : r("交货日期") = #2026-12-20#
+        QAT.Items("Save").View.PerformClick()
+        Assert.Equal(1L, DataTables("订单明细").SQLCompute("count(*)"))
+    End Sub
+
+    <Fact>
+    Public Sub The_detail_forms_grid_scrolls_to_its_last_column()
+        Forms("订单明细").Open()
+        Dim g As DataGridView = Tables("订单明细").Grid
+        Dim bar As HScrollBar = g.Controls.OfType(Of HScrollBar)().Single()
+        For i As Integer = 1 To 15
+            Click(bar, New Point(bar.Width - 5, bar.Height \ 2))
+        Next
+        Assert.InRange(g.GetColumnDisplayRectangle(g.Columns("备注").Index, False).Right, 1, g.ClientSize.Width)
     End Sub
 
     <Fact>

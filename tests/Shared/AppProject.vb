@@ -50,8 +50,8 @@ Public MustInherit Class AppProject
     Protected Shared Sub Click(c As Control, p As Drawing.Point, Optional twice As Boolean = False)
         Dim at As IntPtr = CType(p.Y << 16 Or p.X, IntPtr)
         Dim wndProc As Reflection.MethodInfo = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        For Each msg As Integer In If(twice, {&H201, &H202, &H203, &H202}, {&H201, &H202}) ' button down, up (double-click, up)
-            wndProc.Invoke(c, {Message.Create(c.Handle, msg, CType(If(msg = &H202, 0, 1), IntPtr), at)})
+        For Each msg As Integer In If(twice, {&H200, &H201, &H202, &H203, &H202}, {&H200, &H201, &H202}) ' move there, button down, up (double-click, up)
+            wndProc.Invoke(c, {Message.Create(c.Handle, msg, CType(If(msg = &H201 OrElse msg = &H203, 1, 0), IntPtr), at)})
         Next
         Application.DoEvents()
     End Sub
@@ -71,6 +71,14 @@ Public MustInherit Class AppProject
         Dim r As Drawing.Rectangle = g.GetCellDisplayRectangle(g.Columns(col).Index, row, False)
         Click(g, New Drawing.Point(r.Left + r.Width \ 2, r.Top + r.Height \ 2))
     End Sub
+
+    ''' <summary>The colours of the row of pixels through the middle of a grid cell, as the grid draws it.</summary>
+    Protected Shared Function Drawn(g As DataGridView, col As String, row As Integer) As Integer()
+        Dim shot As New Drawing.Bitmap(g.Width, g.Height)
+        g.DrawToBitmap(shot, New Drawing.Rectangle(Drawing.Point.Empty, g.Size))
+        Dim r As Drawing.Rectangle = g.GetCellDisplayRectangle(g.Columns(col).Index, row, False)
+        Return Enumerable.Range(r.X, r.Width).Select(Function(x) shot.GetPixel(x, r.Y + r.Height \ 2).ToArgb()).ToArray()
+    End Function
 
     ''' <summary>Lets the application go idle once, as it does after each thing a person does (Application.Idle).</summary>
     Protected Shared Sub Idle()

@@ -228,7 +228,7 @@ Public Class SystemMenuTests
     End Sub
 
     <Fact>
-    Public Sub Table_commands_recompute_a_column_and_reach_trees_chart_save_and_new_table()
+    Public Sub Table_commands_recompute_a_column_and_reach_trees_and_chart()
         Dim g As DataGridView = Pick("流水账", {"收入", 10}, {"收入", 5})
         MainTable.Rows(1).DataRow.BaseRow("余额") = 99
         g.CurrentCell = g("收入", 0)
@@ -237,8 +237,7 @@ Public Class SystemMenuTests
         Press(Item("Table", "Tree", "SetLoadTree"))
         Press(Item("Table", "Tree", "OpenFilterTree"))
         Press(Item("Common", "Statisic", "Chart"))
-        Press(QAT.Items("Save"))
-        Assert.Equal("流水账.SetLoadTree()|流水账.OpenFilterTree()|流水账.BuildChart()|Syscmd.Project.Save", Out.ToString().Trim().Replace(Environment.NewLine, "|"))
+        Assert.Equal("流水账.SetLoadTree()|流水账.OpenFilterTree()|流水账.BuildChart()", Out.ToString().Trim().Replace(Environment.NewLine, "|"))
     End Sub
 
     <Fact>

@@ -1,5 +1,6 @@
 ' Stand-in for the host's form control wrappers: each holds the WinForms control it shows
-' (BaseControl), placed and bound from the project file's <Control Type Name Left Top Width Height Text>.
+' (BaseControl), placed and bound from the project file's <Control Type Name Left Top Width Height Text>
+' (a text box's UseSystemPasswordChar too).
 Namespace WinForm
     Partial Public Class Control
         Public ReadOnly Property BaseControl As System.Windows.Forms.Control
@@ -55,6 +56,10 @@ Namespace WinForm
         Inherits Control
         Public Sub New()
             MyBase.New(New System.Windows.Forms.TextBox)
+        End Sub
+
+        Protected Overrides Sub Configure(x As XElement)
+            CType(BaseControl, System.Windows.Forms.TextBox).UseSystemPasswordChar = x.@UseSystemPasswordChar = "True"
         End Sub
     End Class
 

@@ -24,8 +24,7 @@ Namespace WinForm
                 Return If(Opened, BaseForm.Text, If(Xml.@Text, Name))
             End Get
             Set(value As String)
-                Xml.@Text = value
-                If Opened Then BaseForm.Text = value
+                If Opened Then BaseForm.Text = value Else Xml.@Text = value ' a title changed while open is not kept
             End Set
         End Property
 
