@@ -15,6 +15,19 @@ Namespace C1.Win.C1FlexGrid
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             If Redraw Then MyBase.OnPaint(e)
         End Sub
+
+        ''' <summary>A right click on a cell of the selected block keeps the block (Mono's grid would select that cell alone).</summary>
+        Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+            Dim hit As HitTestInfo = HitTest(e.X, e.Y)
+            Dim block As List(Of DataGridViewCell) = SelectedCells.Cast(Of DataGridViewCell)().ToList()
+            MyBase.OnMouseDown(e)
+            If e.Button = MouseButtons.Right AndAlso block.Count > 1 AndAlso block.Any(Function(c) c.RowIndex = hit.RowIndex AndAlso c.ColumnIndex = hit.ColumnIndex) Then block.ForEach(Sub(c) c.Selected = True)
+        End Sub
+
+        ''' <summary>A right click on a column header opens its menu and does not sort (Mono's grid sorts on either button).</summary>
+        Protected Overrides Sub OnColumnHeaderMouseClick(e As DataGridViewCellMouseEventArgs)
+            If e.Button <> MouseButtons.Right Then MyBase.OnColumnHeaderMouseClick(e)
+        End Sub
     End Class
 
     ''' <summary>The outline: a row whose Tag is an Integer is a node of that level, heading the rows below it.</summary>

@@ -4,10 +4,10 @@ Imports System.Security.Cryptography
 Imports System.Text
 
 Public Module O0__0_O0
-    ''' <summary>The text encrypted with the keys, as Base64.</summary>
+    ''' <summary>The text (Nothing as "") encrypted with the keys, as Base64.</summary>
     Public Function EncryptText(text As String, key As String, iv As String) As String
         Using des As New DESCryptoServiceProvider, md5 As MD5 = MD5.Create()
-            Dim data As Byte() = Encoding.UTF8.GetBytes(text)
+            Dim data As Byte() = Encoding.UTF8.GetBytes(If(text, ""))
             Using t As ICryptoTransform = des.CreateEncryptor(md5.ComputeHash(Encoding.UTF8.GetBytes(key)).Take(8).ToArray(), md5.ComputeHash(Encoding.UTF8.GetBytes(iv)).Take(8).ToArray())
                 Return Convert.ToBase64String(t.TransformFinalBlock(data, 0, data.Length))
             End Using
@@ -28,10 +28,10 @@ Public Module O0__0_O0
         End Try
     End Function
 
-    ''' <summary>The MD5 of text's UTF-8 bytes, as 32 lower-case hex digits.</summary>
+    ''' <summary>The MD5 of text's UTF-8 bytes (Nothing as ""), as 32 lower-case hex digits.</summary>
     Public Function MD5Encrypt(text As String) As String
         Using md5 As MD5 = MD5.Create()
-            Return BitConverter.ToString(md5.ComputeHash(Encoding.UTF8.GetBytes(text))).Replace("-", "").ToLowerInvariant()
+            Return BitConverter.ToString(md5.ComputeHash(Encoding.UTF8.GetBytes(If(text, "")))).Replace("-", "").ToLowerInvariant()
         End Using
     End Function
 End Module

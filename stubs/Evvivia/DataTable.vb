@@ -98,6 +98,7 @@ Partial Public Class DataTable
     Friend Sub SaveRows(rows As IEnumerable(Of System.Data.DataRow))
         Dim cols As List(Of String) = BaseTable.Columns.Cast(Of Data.DataColumn)().Skip(1).Select(Function(c) "[" & c.ColumnName & "]").ToList()
         For Each dr As System.Data.DataRow In rows
+            dr.EndEdit() ' the edit the grid keeps open in its current row is saved too
             If dr.RowState = Data.DataRowState.Deleted Then
                 HostProject.Sql("DELETE FROM [" & Name & "] WHERE _Identify = @p0", dr("_Identify", Data.DataRowVersion.Original)).ExecuteNonQuery()
             ElseIf dr.RowState <> Data.DataRowState.Unchanged Then

@@ -27,7 +27,7 @@ Public Module OO_00oOO
     End Property
     Friend _CurrentTable As Table
 
-    ''' <summary>The table the person works in (the grid last entered); the main table unless another was set.
+    ''' <summary>The table the person works in (the grid last clicked or focused); the main table unless another was set.
     ''' A change to another table raises CurrentTableChanged.</summary>
     Public Property CurrentTable As Table
         Get

@@ -2,6 +2,7 @@
 ' and ContextMenus): plain items declared by the <RibbonTab> and <ContextMenu> elements of 044's
 ' system menu file and of a project file, each shown as a ToolStrip item whose click, check and
 ' drop-down call the handlers ("part.Method") bound to the item's events.
+Imports System.Drawing
 Imports System.Reflection
 
 Partial Public Class RibbonMenu
@@ -35,6 +36,8 @@ Partial Public Class RibbonMenu
     Public MustInherit Class Item
         Inherits Element
         Public ReadOnly Property View As ToolStripItem
+        ''' <summary>The set that shows View; another set that holds the item shows a copy of it.</summary>
+        Friend Home As ItemSet
 
         Protected Sub New(name As String, Optional view As ToolStripItem = Nothing)
             MyBase.New(name)
@@ -74,7 +77,30 @@ Partial Public Class RibbonMenu
         Protected Sub Checkable(changed As String)
             DirectCast(View, ToolStripMenuItem).CheckOnClick = True
             AddHandler DirectCast(View, ToolStripMenuItem).CheckedChanged, Sub() Raise(changed)
+            ' Mono draws the tick only inside drop-downs: on a bar, a ticked item shows framed.
+            AddHandler View.Paint, Sub(s, e)
+                                       If Not Ticked OrElse View.IsOnDropDown Then Return
+                                       Using fill As New SolidBrush(Color.FromArgb(64, SystemColors.Highlight))
+                                           e.Graphics.FillRectangle(fill, 0, 0, View.Width, View.Height)
+                                       End Using
+                                       e.Graphics.DrawRectangle(SystemPens.Highlight, 0, 0, View.Width - 1, View.Height - 1)
+                                   End Sub
         End Sub
+
+        ''' <summary>A view of the item's own for another set that holds it: its text and state, raising its events.</summary>
+        Friend Function Copy() As ToolStripItem
+            Dim v As New ToolStripMenuItem(Text) With {.Available = View.Available, .Enabled = View.Enabled}
+            AddHandler v.Click, Sub() Raise("Click")
+            Dim menu As ContextCommandMenu = TryCast(Me, ContextCommandMenu)
+            If menu Is Nothing Then Return v
+            v.DropDownItems.AddRange(menu.Items.Views(True))
+            AddHandler v.DropDownOpening, Sub()
+                                              Raise("Popup")
+                                              v.DropDownItems.Clear()
+                                              v.DropDownItems.AddRange(menu.Items.Views(True))
+                                          End Sub
+            Return v
+        End Function
 
         Protected Property Ticked As Boolean
             Get
@@ -333,6 +359,7 @@ Partial Public Class RibbonMenu
 
         Protected Overrides Sub InsertItem(index As Integer, item As Object)
             MyBase.InsertItem(index, item)
+            If CType(item, Item).Home Is Nothing Then CType(item, Item).Home = Me
             Changed()
         End Sub
 
@@ -352,17 +379,17 @@ Partial Public Class RibbonMenu
             Add(item)
         End Sub
 
-        ''' <summary>The items' views, a line before each command with Delimiter.</summary>
-        Friend Function Views() As ToolStripItem()
+        ''' <summary>The items' views (copies for items of another set, or all when copies), a line before each command with Delimiter.</summary>
+        Friend Function Views(Optional copies As Boolean = False) As ToolStripItem()
             Dim list As New List(Of ToolStripItem)
             For Each i As Item In Me
                 If TypeOf i Is ContextCommand AndAlso DirectCast(i, ContextCommand).Delimiter Then list.Add(New ToolStripSeparator With {.Available = i.Visible})
-                list.Add(i.View)
+                list.Add(If(copies OrElse i.Home IsNot Me, i.Copy(), i.View))
             Next
             Return list.ToArray()
         End Function
 
-        ''' <summary>Puts the items' views into a strip or drop-down (an item shared by two menus moves to the one opening).</summary>
+        ''' <summary>Puts the items' views into a strip or drop-down.</summary>
         Friend Sub Show(target As ToolStripItemCollection)
             target.Clear()
             target.AddRange(Views())

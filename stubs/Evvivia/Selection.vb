@@ -56,11 +56,17 @@ Partial Public Class Table
         Return If(Cols.Contains(name), Cols.IndexOf(Cols(name)), -1)
     End Function
 
-    ''' <summary>A right click on the grid shows the context menu Cell, or Range when more than one cell is selected;
+    ''' <summary>A right click on the grid shows the context menu RowHeader on a row header, ColHeader on a column header,
+    ''' Table below the rows, else Cell, or Range when more than one cell is selected;
     ''' the table's BeforeShowContextMenu may name another menu (or none) in its place.</summary>
     Private Sub ShowContextMenu(sender As Object, e As MouseEventArgs)
         If e.Button <> MouseButtons.Right Then Return
         Dim name As String = If(_Grid.SelectedCells.Count > 1, "Range", "Cell")
+        Select Case _Grid.HitTest(e.X, e.Y).Type
+            Case DataGridViewHitTestType.RowHeader : name = "RowHeader"
+            Case DataGridViewHitTestType.ColumnHeader : name = "ColHeader"
+            Case DataGridViewHitTestType.None : name = "Table"
+        End Select
         Dim a As New BeforeShowContextMenuEventArgs With {.Table = Me, .ContextMenu = If(ContextMenus.Items.Contains(name), ContextMenus(name), Nothing)}
         HostProject.Raise(DataTable.Part, "BeforeShowContextMenu", a)
         a.ContextMenu?.View.Show(_Grid, e.Location)

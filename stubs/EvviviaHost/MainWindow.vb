@@ -1,9 +1,9 @@
 ' The host stand-in's main window: the application menu, quick-access bar and ribbon (the system
 ' menu's and the project's), the main table's grid with a table switcher and its related tables
-' below, row commands (新增行 adds to the grid last entered, 保存 saves the main table and its
+' below, row commands (新增行 adds to the grid last clicked, 保存 saves the main table and its
 ' related tables), the project's forms and its named functions, the config bar and status bar.
-' While it is open, an idle moment raises the system event SystemIdle. Closing it ends with
-' Syscmd.Project.Exit.
+' While it is open, an idle moment shows the main table set in code and raises the system event
+' SystemIdle. Closing it ends with Syscmd.Project.Exit.
 Imports Evvivia
 
 Public Class MainWindow
@@ -12,6 +12,8 @@ Public Class MainWindow
     Private ReadOnly Body As New Panel With {.Dock = DockStyle.Fill}
     ''' <summary>The main table's caption, shown while TableCaptionVisible.</summary>
     Private ReadOnly Caption As New Label With {.Dock = DockStyle.Top, .Height = 20}
+    ''' <summary>The tables shown and their places, left when another table is shown.</summary>
+    Private ReadOnly Places As New List(Of Tuple(Of Table, Control))
 
     Public Sub New()
         Text = ApplicationTitle
@@ -56,22 +58,29 @@ Public Class MainWindow
         MainTable = t
         Caption.Text = t.Name
         Caption.Visible = TableCaptionVisible
+        Places.ForEach(Sub(p) p.Item1.Leave(p.Item2))
+        Places.Clear()
         Body.Controls.Clear()
         Dim related As List(Of Table) = Tables.Where(Function(v) v.Name.StartsWith(t.Name & ".")).ToList()
         If related.Count = 0 Then
-            Body.Controls.Add(t.Grid)
+            Place(t, Body)
             Return
         End If
         Dim split As New SplitContainer With {.Dock = DockStyle.Fill, .Orientation = Orientation.Horizontal}
-        split.Panel1.Controls.Add(t.Grid)
+        Place(t, split.Panel1)
         Dim tabs As New TabControl With {.Dock = DockStyle.Fill}
         For Each r As Table In related
             Dim page As New TabPage(r.DataTable.Name)
-            page.Controls.Add(r.Grid)
+            Place(r, page)
             tabs.TabPages.Add(page)
         Next
         split.Panel2.Controls.Add(tabs)
         Body.Controls.Add(split)
+    End Sub
+
+    Private Sub Place(t As Table, place As Control)
+        Places.Add(Tuple.Create(t, place))
+        t.ShowIn(place)
     End Sub
 
     ''' <summary>The host's ribbon and bars (the system menu's and the project's), which outlive the window.</summary>
@@ -80,6 +89,8 @@ Public Class MainWindow
     End Function
 
     Private Sub Idle(sender As Object, e As EventArgs)
+        ' A main table set in code (a ribbon tab, a form's button) shows, as the switcher shows it.
+        If Switcher.Text <> MainTable.Name AndAlso Switcher.Items.Contains(MainTable.Name) Then Switcher.SelectedItem = MainTable.Name
         RibbonMenu.RaiseSystemEvent("SystemIdle", EventArgs.Empty)
     End Sub
 

@@ -148,6 +148,8 @@ Public Class DocumentsTests
         Assert.Equal("合同|报价单", CType(Forms("增加内容").Controls("ComboBox2"), WinForm.ComboBox).ComboList)
         Forms("增加内容").Controls("ComboBox2").Value = "报价单"
         Assert.EndsWith("报价单、询价记录", CStr(Forms("增加内容").Controls("TextBox2").Value))
+        Press("增加内容", "确定")
+        Assert.Equal("请完善内容", Dialogs.Shown.Last())
         Forms("增加内容").Controls("TextBox1").Value = "甲"
         Press("增加内容", "确定")
         Assert.False(Forms("增加内容").Opened)

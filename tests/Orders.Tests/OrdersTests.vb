@@ -146,7 +146,10 @@ Public Class OrdersTests
 
     <Fact>
     Public Sub Orders_list_partner_customers_delete_with_their_lines_and_load_theirs()
-        AddRows("客户管理", "客户名称,联系电话,地址,合作中", {"甲", "123", "北京", True}, {"乙", "456", "上海", False})
+        AddRows("客户管理", "客户名称,联系电话,地址", {"甲", "123", "北京"}, {"乙", "456", "上海"})
+        Dim c As DataGridView = Shown("客户管理")
+        ClickCell(c, "合作中", 0) ' a check box still null
+        Tables("客户管理").Save()
         Order("A1", "甲", {"纸", "B", "1", 1, #2026-12-20#}, {"纸", "A", "1", 1, #2026-12-21#})
         Order("A2", "甲", {"纸", "C", "1", 1, #2026-12-20#})
         Assert.Equal(2L, DataTables("订单管理").SQLCompute("count(*)"))
@@ -201,6 +204,23 @@ Public Class OrdersTests
     End Sub
 
     <Fact>
+    Public Sub A_line_clicked_in_its_form_is_the_one_deleted_and_the_form_and_main_window_both_show_the_lines()
+        Order("A1", "甲", {"纸", "A4", "70g", 1, #2026-12-20#}, {"纸", "A5", "70g", 1, #2026-12-20#})
+        AddRows("出入库", "订单号,明细键", {"A1", "x"})
+        Ribbon("出入库", "保存") ' its tab chosen, the main window shows 出入库
+        Idle()
+        Forms("订单明细").Open()
+        ClickCell(Tables("订单明细").Grid, "产品名称", 0)
+        ClickCell(Tables("出入库").Grid, "订单号", 0)
+        ClickCell(Tables("订单明细").Grid, "产品名称", 1)
+        Dim bar As ToolStrip = Dialogs.AllControls(Window).OfType(Of ToolStrip)().First()
+        bar.Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "删除行").PerformClick()
+        Assert.Equal({1, 1}, {Tables("出入库").Rows.Count, Tables("订单明细").Rows.Count})
+        bar.Items.OfType(Of ToolStripComboBox)().First().SelectedItem = "订单明细"
+        Assert.True(ShowsTable(Window, "订单明细") AndAlso ShowsTable(Forms("订单明细").BaseForm, "订单明细"))
+    End Sub
+
+    <Fact>
     Public Sub Users_and_groups_lists_defaults_and_the_permission_drop_down()
         AddRows("用户组", "用户组,表名,列名", {"销售", "订单管理", "订单号"})
         Assert.True(Tables("用户组").Rows(0)("不可编辑"))
@@ -237,6 +257,8 @@ Public Class OrdersTests
         Ribbon("订单管理", "关于")
         RibbonTabs.SelectedTab = RibbonTabs("客户管理")
         Assert.Equal("客户管理", MainTable.Name)
+        Idle()
+        Assert.True(Window.Contains(Tables("客户管理").Grid))
         Assert.Equal(2, Tables("客户管理").Rows.Count)
         Assert.True(Tables("客户管理").ListMode)
         Assert.False(RibbonTabs("客户管理")("其他操作").Visible)

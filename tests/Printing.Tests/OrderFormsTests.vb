@@ -82,16 +82,21 @@ Public Class OrderFormsTests
         Add("订单表.订单明细表", "数量", 10, "单价", 3)
         DataTables("订单表").Save()
         DataTables("订单明细表").Save()
+        Dim w As New EvviviaHost.MainWindow()
+        w.Show()
         Forms("订单管理").Open()
         Press("订单管理", "查询")
         DoubleClickCell(Tables("订单表").Grid, "客户名称", 0)
         Assert.True(Forms("修改订单").Opened)
+        Assert.True(ShowsTable(w, "订单表") AndAlso ShowsTable(Forms("订单管理").BaseForm, "订单表"))
         Assert.Equal({False, True}, {Edits("客户名称"), Edits("客户地址")})
         o("客户地址") = "深圳南山"
         Press("修改订单", "合计")
         Assert.Contains("金额:30", Out.ToString())
         Forms("修改订单").Close() ' drops the change; the customer may be edited again
         Assert.Equal("", o("客户地址"))
+        Assert.Same(Forms("订单管理").BaseForm, Tables("订单表").Grid.FindForm())
+        Assert.True(ShowsTable(w, "订单表"))
         Forms("新增订单").Open()
         Press("新增订单", "新增")
         Assert.True(Edits("客户名称"))
@@ -114,6 +119,7 @@ Public Class OrderFormsTests
         Press("订单明细", "保存")
         Dim cmd As New SQLCommand With {.CommandText = "SELECT count(*) FROM {订单明细表}"}
         Assert.Equal(2L, cmd.ExecuteScalar())
+        w.Close()
     End Sub
 
     <Fact>

@@ -1,6 +1,5 @@
 ' Test base of the Printing application: opens a copy of apps/Printing and works its grids as a person does.
 Imports System.Drawing
-Imports System.Reflection
 Imports System.Windows.Forms
 Imports Evvivia
 
@@ -42,12 +41,7 @@ Public MustInherit Class PrintingProject
     ''' <summary>A right click on a cell, with the mouse messages the display sends.</summary>
     Protected Shared Sub RightClickCell(g As DataGridView, col As String, row As Integer)
         Dim r As Rectangle = g.GetCellDisplayRectangle(g.Columns(col).Index, row, False)
-        Dim at As IntPtr = CType((r.Top + r.Height \ 2) << 16 Or (r.Left + r.Width \ 2), IntPtr)
-        Dim wndProc As MethodInfo = GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
-        For Each msg As Integer In {&H204, &H205} ' right button down, up
-            wndProc.Invoke(g, {Message.Create(g.Handle, msg, CType(If(msg = &H204, 2, 0), IntPtr), at)})
-        Next
-        Application.DoEvents()
+        Click(g, New Point(r.Left + r.Width \ 2, r.Top + r.Height \ 2), right:=True)
     End Sub
 
     ''' <summary>The colour a cell of the grid shows near its top left corner, as painted.</summary>

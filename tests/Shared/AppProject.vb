@@ -46,12 +46,13 @@ Public MustInherit Class AppProject
         Return False
     End Function
 
-    ''' <summary>Clicks a point of a control (twice: a double-click) with the mouse messages the display sends, to the control itself.</summary>
-    Protected Shared Sub Click(c As Control, p As Drawing.Point, Optional twice As Boolean = False)
+    ''' <summary>Clicks a point of a control (twice: a double-click; right: with the right button) with the mouse messages the display sends, to the control itself.</summary>
+    Protected Shared Sub Click(c As Control, p As Drawing.Point, Optional twice As Boolean = False, Optional right As Boolean = False)
         Dim at As IntPtr = CType(p.Y << 16 Or p.X, IntPtr)
+        Dim down As Integer = If(right, &H204, &H201)
         Dim wndProc As Reflection.MethodInfo = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        For Each msg As Integer In If(twice, {&H201, &H202, &H203, &H202}, {&H201, &H202}) ' button down, up (double-click, up)
-            wndProc.Invoke(c, {Message.Create(c.Handle, msg, CType(If(msg = &H202, 0, 1), IntPtr), at)})
+        For Each msg As Integer In If(twice, {down, down + 1, down + 2, down + 1}, {down, down + 1}) ' button down, up (double-click, up)
+            wndProc.Invoke(c, {Message.Create(c.Handle, msg, CType(If(msg = down + 1, 0, If(right, 2, 1)), IntPtr), at)})
         Next
         Application.DoEvents()
     End Sub
@@ -71,6 +72,11 @@ Public MustInherit Class AppProject
         Dim r As Drawing.Rectangle = g.GetCellDisplayRectangle(g.Columns(col).Index, row, False)
         Click(g, New Drawing.Point(r.Left + r.Width \ 2, r.Top + r.Height \ 2))
     End Sub
+
+    ''' <summary>A table's rows show in a control: its grid, or a plain grid over the same rows.</summary>
+    Protected Shared Function ShowsTable(c As Control, table As String) As Boolean
+        Return Dialogs.AllControls(c).OfType(Of DataGridView)().Any(Function(g) g.DataSource Is Tables(table).View)
+    End Function
 
     ''' <summary>Lets the application go idle once, as it does after each thing a person does (Application.Idle).</summary>
     Protected Shared Sub Idle()

@@ -267,6 +267,45 @@ Public Class SystemMenuTests
     End Sub
 
     <Fact>
+    Public Sub Ticked_boxes_and_pressed_toggles_show_on_the_ribbon()
+        For Each k As String() In {({"Print", "QuickSetting", "WrapMemo"}), ({"Common", "Edit", "ListMode"})}
+            Dim v As ToolStripItem = Item(k(0), k(1), k(2)).View
+            Dim corner = Function() As Integer
+                             Using b As New Drawing.Bitmap(v.Owner.Width, v.Owner.Height)
+                                 v.Owner.DrawToBitmap(b, New Drawing.Rectangle(Drawing.Point.Empty, v.Owner.Size))
+                                 Return b.GetPixel(v.Bounds.X, v.Bounds.Y).ToArgb()
+                             End Using
+                         End Function
+            Assert.NotEqual(Drawing.SystemColors.Highlight.ToArgb(), corner())
+            v.PerformClick()
+            Assert.Equal(Drawing.SystemColors.Highlight.ToArgb(), corner())
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub Right_clicks_open_the_menu_of_the_part_clicked_each_with_items_of_its_own()
+        Dim g As DataGridView = Pick("流水账", {"收入", 1}, {"收入", 2})
+        Dim cell As Drawing.Rectangle = g.GetCellDisplayRectangle(g.Columns("收入").Index, 0, False)
+        Dim opened = Function(x As Integer, y As Integer) As RibbonMenu.ContextMenu
+                         ContextMenus.Items.ToList().ForEach(Sub(m) m.View.Close())
+                         Click(g, New Drawing.Point(x, y), right:=True)
+                         Return ContextMenus.Items.First(Function(m) m.View.Visible)
+                     End Function
+        Assert.Equal("Cell", opened(cell.X + 5, cell.Y + 5).Name)
+        SelectBlock(g, 0, "收入", 1, "收入")
+        Dim range As RibbonMenu.ContextMenu = opened(cell.X + 5, cell.Y + 5)
+        Assert.Equal("Range", range.Name)
+        Dim rows As ToolStripMenuItem = range.View.Items.OfType(Of ToolStripMenuItem)().First(Function(i) i.Text = "行")
+        Assert.True(rows.Visible)
+        rows.ShowDropDown()
+        rows.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Text = "增加行").PerformClick()
+        Assert.Equal(3, MainTable.Rows.Count)
+        Dim below As Integer = g.GetRowDisplayRectangle(2, False).Bottom + 10
+        Assert.Equal({"RowHeader", "ColHeader", "Table"}, {opened(g.RowHeadersWidth \ 2, cell.Y + 5).Name, opened(cell.X + 5, g.ColumnHeadersHeight \ 2).Name, opened(cell.X + 5, below).Name})
+        Assert.Equal("", MainTable.Sort)
+    End Sub
+
+    <Fact>
     Public Sub Help_about_and_web_items()
         Dim started As New List(Of String)
         Evvivia.Process.Shell = AddressOf started.Add

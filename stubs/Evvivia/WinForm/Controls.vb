@@ -31,10 +31,10 @@ Namespace WinForm
             End Set
         End Property
 
-        ''' <summary>The control's value: its text ("" when set to Nothing).</summary>
+        ''' <summary>The control's value: its text, Nothing while it is empty ("" when set to Nothing).</summary>
         Public Property Value As Object
             Get
-                Return BaseControl.Text
+                Return If(BaseControl.Text = "", Nothing, BaseControl.Text)
             End Get
             Set(value As Object)
                 BaseControl.Text = CStr(value)

@@ -17,10 +17,9 @@ Namespace WinForm
             Dim name As String = If(x.@Table, Form.Name & "_" & Me.Name)
             If Not Tables.Contains(name) Then Tables.Add(New Evvivia.Table(DataTables(x.@DataTable), name))
             _Table = Tables(name)
-            Dim grid As System.Windows.Forms.Control = Table.Grid
-            BaseControl.Controls.Add(grid)
-            ' The grid is the Table's own: a form that closes lets go of it rather than dispose it.
-            AddHandler Form.BaseForm.FormClosed, Sub() If grid.Parent Is BaseControl Then BaseControl.Controls.Remove(grid)
+            Table.ShowIn(BaseControl)
+            ' The grid is the Table's own: a form that closes hands it on rather than dispose it.
+            AddHandler Form.BaseForm.FormClosed, Sub() Table.Leave(BaseControl)
         End Sub
     End Class
 
