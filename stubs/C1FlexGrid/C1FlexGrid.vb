@@ -20,7 +20,6 @@ Namespace C1.Win.C1FlexGrid
             If Redraw Then MyBase.OnPaint(e)
         End Sub
 
-<<<<<<< HEAD
         ''' <summary>Mono's grid scrolls a column at a time, counting hidden columns' widths, and its bar ends before
         ''' the last columns show: after it, the bar's value picks the first visible column, its end the first from which the rest fit.</summary>
         Private Sub ScrollColumns(sender As Object, e As ScrollEventArgs)
@@ -35,7 +34,8 @@ Namespace C1.Win.C1FlexGrid
             End While
             GetType(DataGridView).GetField("first_col_index", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.SetValue(Me, shown(first).Index)
             Invalidate()
-=======
+        End Sub
+
         ''' <summary>A right click on a cell of the selected block keeps the block (Mono's grid would select that cell alone).</summary>
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             Dim hit As HitTestInfo = HitTest(e.X, e.Y)
@@ -47,7 +47,6 @@ Namespace C1.Win.C1FlexGrid
         ''' <summary>A right click on a column header opens its menu and does not sort (Mono's grid sorts on either button).</summary>
         Protected Overrides Sub OnColumnHeaderMouseClick(e As DataGridViewCellMouseEventArgs)
             If e.Button <> MouseButtons.Right Then MyBase.OnColumnHeaderMouseClick(e)
->>>>>>> i19a
         End Sub
     End Class
 
