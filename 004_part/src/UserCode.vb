@@ -219,6 +219,12 @@ Public Module UserCode
     End Sub
 
 
+    ' Each start of the project counts one more use of the trial, which 注册 shows and its 关闭 checks.
+    Public Sub AfterOpenProject(ByVal e As ProjectEventArgs)
+        Dim ncount As Integer = ProjectConfig.GetConfigValue("Count", 0)
+        ProjectConfig.SaveConfigValue("Count", ncount + 1)
+    End Sub
+
     '启动窗口-避免用户意外关闭程序导致无法使用,已经限制行数的情况下
     Public Sub AnOB10vM5SW2A44K5(ByVal e As Evvivia.ControlEventArgs)
         Dim ncount As Integer = ProjectConfig.GetConfigValue("Count", 0)

@@ -14,7 +14,7 @@ Partial Public NotInheritable Class HostProject
     Public Shared Property MainWindow As System.Windows.Forms.Form
     Private Shared ReadOnly Parts As New Dictionary(Of String, Type)(StringComparer.OrdinalIgnoreCase)
 
-    ''' <summary>Opens the project in folder: database, tables, forms, then the project events.</summary>
+    ''' <summary>Opens the project in folder: database, tables, forms, the project events, then its startup window (&lt;Project StartupForm&gt;).</summary>
     Public Shared Sub Open(folder As String)
         Close()
         ProjectPath = Path.GetFullPath(folder).TrimEnd(Path.DirectorySeparatorChar) & Path.DirectorySeparatorChar
@@ -46,6 +46,7 @@ Partial Public NotInheritable Class HostProject
         RibbonMenu.Open(Xml)
         RibbonMenu.RaiseSystemEvent("CurrentTableChanged", EventArgs.Empty)
         RaiseProjectEvent("AfterOpenProject", New ProjectEventArgs)
+        If IsOpen AndAlso Xml.@StartupForm IsNot Nothing Then Forms(Xml.@StartupForm).Open() ' the project's startup window
         If IsOpen Then StartTimers()
     End Sub
 

@@ -54,6 +54,14 @@ Public Class MainWindow
         Switcher.SelectedItem = MainTable.Name
     End Sub
 
+    ''' <summary>The forms the project opened as it opened (its startup window ...) show in front of the window.</summary>
+    Protected Overrides Sub OnShown(e As EventArgs)
+        MyBase.OnShown(e)
+        For Each f As WinForm.Form In Forms.Where(Function(v) v.Opened)
+            f.BaseForm.BringToFront()
+        Next
+    End Sub
+
     Private Sub ShowTable(t As Table)
         MainTable = t
         Caption.Text = t.Name

@@ -53,11 +53,10 @@ Public Class PrintingFormsTests
     End Sub
 
     <Fact>
-    Public Sub Registration_shows_the_id_and_the_trial_and_refuses_a_wrong_code()
-        Link("系统注册")
+    Public Sub Registration_opens_at_each_start_with_the_starts_left_and_refuses_a_wrong_code()
         Dim f As WinForm.Form = Forms("注册")
         Assert.True(f.Opened)
-        Assert.Equal({HardDiskId, "剩余试用次数:100"}, {f.Controls("TextBox1").Text, f.Controls("注册提示").Text})
+        Assert.Equal({HardDiskId, "剩余试用次数:99"}, {f.Controls("TextBox1").Text, f.Controls("注册提示").Text})
         f.Controls("TextBox2").Text = "1234"
         Press("注册", "注册")
         Assert.Equal("注册码错误,请重新输入", Dialogs.Shown.Last())
@@ -65,7 +64,22 @@ Public Class PrintingFormsTests
         ' Inside the trial, closing the form goes on with the program.
         Press("注册", "关闭")
         Assert.False(f.Opened)
+        HostProject.Open(Folder)
+        Assert.Equal("剩余试用次数:98", Forms("注册").Controls("注册提示").Text)
+        Press("注册", "关闭")
+        Link("系统注册")
+        Assert.True(Forms("注册").Opened)
     End Sub
+
+    <Fact>
+    Public Sub Closing_registration_past_the_trial_ends_the_program()
+        ProjectConfig.SaveConfigValue("Count", 100)
+        HostProject.Open(Folder)
+        Assert.Equal("当前试用已经结束,请输入注册码激活!", Forms("注册").Controls("注册提示").Text)
+        Press("注册", "关闭")
+        Assert.False(HostProject.IsOpen)
+    End Sub
+
     <Fact>
     Public Sub Ribbon_opens_forms_updates_shows_registration_and_sets_saved_order_states()
         Dim w As New EvviviaHost.MainWindow()
