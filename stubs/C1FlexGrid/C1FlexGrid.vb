@@ -15,6 +15,19 @@ Namespace C1.Win.C1FlexGrid
         Protected Overrides Sub OnPaint(e As PaintEventArgs)
             If Redraw Then MyBase.OnPaint(e)
         End Sub
+
+        ''' <summary>Return ends the edit before the current cell moves down: an edit that moves its row (a sorted view)
+        ''' rebuilds the rows, which Mono's grid does not bear in the middle of a move. The current cell follows the
+        ''' row to its place, then moves down from there.</summary>
+        Protected Overrides Function ProcessDialogKey(keyData As Keys) As Boolean
+            If keyData = Keys.Enter AndAlso IsCurrentCellInEditMode Then
+                Dim item As Object = CurrentRow.DataBoundItem, col As Integer = CurrentCell.ColumnIndex
+                If Not EndEdit() Then Return True
+                Dim at As Integer = Rows.Cast(Of DataGridViewRow)().ToList().FindIndex(Function(r) r.DataBoundItem Is item)
+                If at >= 0 AndAlso at <> CurrentCell?.RowIndex Then CurrentCell = Me(col, at)
+            End If
+            Return MyBase.ProcessDialogKey(keyData)
+        End Function
     End Class
 
     ''' <summary>The outline: a row whose Tag is an Integer is a node of that level, heading the rows below it.</summary>
@@ -25,13 +38,19 @@ Namespace C1.Win.C1FlexGrid
             Grid = g
         End Sub
 
-        ''' <summary>Expands the nodes up to level and collapses those below: a collapsed node hides the rows under it.</summary>
+        ''' <summary>Expands the nodes up to level and collapses those below: a collapsed node hides the rows under it.
+        ''' A current row that is hidden hands the current cell to the nearest shown row above it (its node).</summary>
         Public Sub Show(level As Integer)
-            Dim hiding As Integer = Integer.MaxValue
+            Dim hiding As Integer = Integer.MaxValue, shown As New List(Of Boolean)
             For Each r As DataGridViewRow In Grid.Rows
                 If TypeOf r.Tag Is Integer AndAlso CInt(r.Tag) <= hiding Then hiding = Integer.MaxValue
-                r.Visible = hiding = Integer.MaxValue
-                If TypeOf r.Tag Is Integer AndAlso CInt(r.Tag) > level AndAlso r.Visible Then hiding = CInt(r.Tag)
+                shown.Add(hiding = Integer.MaxValue)
+                If TypeOf r.Tag Is Integer AndAlso CInt(r.Tag) > level AndAlso shown.Last() Then hiding = CInt(r.Tag)
+            Next
+            Dim c As DataGridViewCell = Grid.CurrentCell
+            If c IsNot Nothing AndAlso Not shown(c.RowIndex) Then Grid.CurrentCell = Grid(c.ColumnIndex, shown.LastIndexOf(True, c.RowIndex))
+            For i As Integer = 0 To shown.Count - 1
+                Grid.Rows(i).Visible = shown(i)
             Next
         End Sub
     End Class

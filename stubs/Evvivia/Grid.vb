@@ -9,6 +9,9 @@ Partial Public Class Table
                 _Grid = New C1.Win.C1FlexGrid.C1FlexGrid With {.AllowUserToAddRows = False, .Dock = DockStyle.Fill}
                 AddButtonColumns()
                 AddCheckColumn()
+                ' A write that moves its row (a sorted view) resets the grid's rows while the grid commits it: the edit
+                ' has landed, so it ends here, before Mono's grid commits it again into the row now at that place.
+                AddHandler View.ListChanged, Sub(s, e) If e.ListChangedType = ComponentModel.ListChangedType.ItemMoved Then _Grid.CancelEdit()
                 _Grid.DataSource = View
                 AddHandler _Grid.DataBindingComplete, Sub()
                                                           _Grid.Columns("_Identify").Visible = False

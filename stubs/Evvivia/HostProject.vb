@@ -96,8 +96,22 @@ Partial Public NotInheritable Class HostProject
         Return UserCode(handler.Substring(0, i)).GetMethod(handler.Substring(i + 1))
     End Function
 
-    ''' <summary>Calls a handler (none: nothing happens); a handler that takes no argument gets none.</summary>
+    ''' <summary>Calls a handler (none: nothing happens); a handler that takes no argument gets none. As the host
+    ''' reports an error in a script, an exception of the handler is shown in a message box naming the handler and
+    ''' written to the Output window, and the program goes on.</summary>
     Public Shared Function Invoke(m As MethodInfo, ParamArray args() As Object) As Object
+        Try
+            Return Run(m, args)
+        Catch ex As Exception
+            Dim text As String = m.DeclaringType.Assembly.GetName().Name & "." & m.Name & ": " & ex.Message
+            Output.Show(text)
+            MessageBox.Show(text, ApplicationTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return Nothing
+        End Try
+    End Function
+
+    ''' <summary>Calls a handler as Invoke does, but an exception of the handler goes to the caller.</summary>
+    Friend Shared Function Run(m As MethodInfo, ParamArray args() As Object) As Object
         If m Is Nothing Then Return Nothing
         Try
             Return m.Invoke(Nothing, If(m.GetParameters().Length = 0, New Object() {}, args))

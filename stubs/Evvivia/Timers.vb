@@ -12,7 +12,7 @@ Partial Public NotInheritable Class HostProject
             AddHandler t.Tick, Sub()
                                    If MyTimers.Pause Then Return
                                    Try
-                                       Invoke(handler)
+                                       Run(handler)
                                    Catch ex As Exception
                                        Output.Show(x.@Name & ": " & ex.Message)
                                    End Try

@@ -29,7 +29,7 @@ Public Class MainWindow
         bar.Items.Add("上移", Nothing, Sub() Syscmd.Row.MoveUp())
         bar.Items.Add("下移", Nothing, Sub() Syscmd.Row.MoveDown())
         bar.Items.Add("保存", Nothing, Sub()
-                                         For Each t As Table In Tables.Where(Function(v) v Is MainTable OrElse v.Name.StartsWith(MainTable.Name & "."))
+                                         For Each t As Table In Tables.Where(Function(v) v Is MainTable OrElse v.Name.StartsWith(MainTable.Name & ".")).ToList()
                                              t.Save()
                                          Next
                                      End Sub)

@@ -158,8 +158,10 @@ Public Class DocumentsTests
         Assert.Equal(",,1.02,1.02,,1.01", Column("资料", "归属"))
         Dim visible As Func(Of String) = Function() String.Join("", g.Rows.Cast(Of DataGridViewRow)().Select(Function(r) If(r.Visible, 1, 0)))
         Assert.Equal("111111", visible())
+        g.CurrentCell = g("资料内容", 2) ' an entry: 一级 hides it, and its node becomes current
         Press("主窗口", "一级")
         Assert.Equal("110010", visible())
+        Assert.Equal(1, g.CurrentCell.RowIndex)
         Press("主窗口", "默认树")
         Assert.Equal("100000", visible())
         Press("主窗口", "全部展开")
@@ -172,6 +174,10 @@ Public Class DocumentsTests
         For Each s As String In {"甲", "乙", "丙"}
             AddEntry("商务资料", "报价单", s)
         Next
+        ' 上移 on the first row: 042's handler fails, the host shows the error and goes on.
+        g.CurrentCell = g("资料内容", 0)
+        Press("主窗口", "上移")
+        Assert.StartsWith("042_part.AY1OEqI0VysY1H8We: ", Dialogs.Shown.Last())
         g.CurrentCell = g("资料内容", 4)
         Press("主窗口", "上移")
         Assert.Equal("甲,丙,乙", String.Join(",", Tables("资料").Rows.Skip(2).Select(Function(r) r("资料内容"))))

@@ -172,9 +172,16 @@ Public Class OrdersTests
         AddRows("客户管理", "客户名称,联系电话,地址,合作中", {"甲", "123", "北京", True})
         Order("A1", "甲", {"纸", "A4", "70g", 10, #2026-12-20#})
         Dim started As String = Nothing
-        Evvivia.Process.Shell = Sub(f) started = f
+        Evvivia.Process.Shell = Sub(f)
+                                    started = f
+                                    Throw New System.ComponentModel.Win32Exception(2) ' as the system's shell, where nothing opens an .xls
+                                End Sub
+        Dim out As New StringWriter
+        Console.SetOut(out)
         ClickCell(Shown("订单管理"), "销售单", 0)
         Assert.Equal(1, Tables("订单管理").Rows(0)("销售单"))
+        Assert.Contains(started, out.ToString())
+        Assert.Empty(Dialogs.Shown)
         Assert.Equal(Path.Combine(Folder, "Reports", "销售单.xls"), HostProject.LocalPath(started))
         Dim sheet As XLS.Sheet = New XLS.Book(started).Sheets(0)
         Assert.Equal({"A1", "123", "北京", "A4", "10"}, {sheet(1, 1).Text, sheet(2, 1).Text, sheet(2, 3).Text, sheet(4, 1).Text, sheet(4, 3).Text})
@@ -257,6 +264,8 @@ Public Class OrdersTests
     <Fact>
     Public Sub Customers_are_checked_and_each_heads_a_price_column_of_the_products()
         AddRows("产品信息表", "产品分类,产品名称,产品规格", {"纸", "A4", "70g"})
+        Ribbon("订单管理", "关于")
+        RibbonTabs.SelectedTab = RibbonTabs("客户管理")
         Dim c As Row = Tables("客户管理").AddNew()
         For Each bad As String In {"产品名称", "1号", "甲-乙"}
             c("客户名称") = bad
@@ -264,7 +273,9 @@ Public Class OrdersTests
         Assert.Equal({"禁止使用程序自带 名称: 产品名称", "客户名称不能以 数字开头,请用 中文或者 字母开头", "客户名称只能包含,中文,字母,数字"}, Dialogs.Shown)
         c("客户名称") = " 甲 "
         Assert.Equal("甲", c("客户名称"))
-        Tables("客户管理").Save()
+        ' The row strip's 保存: saving a customer reloads 产品信息表 (034).
+        Window.Controls.OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "保存").PerformClick()
+        Assert.Equal(1L, DataTables("客户管理").SQLCompute("count(*)"))
         Tables("客户管理").AddNew()("客户名称") = "甲"
         Assert.Equal("数据库已存在客户   甲", Dialogs.Shown.Last())
         Tables("客户管理").Rows(1).DataRow.Delete()
@@ -294,5 +305,25 @@ Public Class OrdersTests
         Assert.Equal("A4/70g/0,A4/80g/0,A5/70g/1", String.Join(",", Tables("订单明细").Rows.Select(Function(r) r("产品名称") & "/" & r("产品规格") & "/" & r("订单数量"))))
         Assert.Equal(3L, DataTables("订单明细").SQLCompute("count(*)"))
         Assert.Empty(tree.AllNodes.Where(Function(n) n.Level = 2))
+    End Sub
+
+    <Fact>
+    Public Sub Return_in_the_sorted_lines_lands_each_edit_and_a_second_line_of_a_product_and_date_is_refused()
+        Order("A0", "甲")
+        Order("A1", "甲", {"书", "A4", "70g", 1, #2026-12-20#}, {"五金", "锤", "1kg", 1, #2026-12-20#})
+        Forms("订单明细").Open()
+        Dim t As Table = Tables("订单明细"), g As DataGridView = t.Grid
+        Dim r As Row = t.AddNew()
+        For Each cell As String() In From c In {"产品分类=五金", "产品名称=锤", "产品规格=1kg", "交货日期=2026-12-20"} Select c.Split("="c)
+            g.CurrentCell = g(cell(0), t.Rows.FindIndex(Function(x) x.DataRow.BaseRow Is r.DataRow.BaseRow))
+            g.BeginEdit(True)
+            g.EditingControl.Text = cell(1)
+            Dim enter As Message = Message.Create(g.EditingControl.Handle, &H100, CType(Keys.Enter, IntPtr), IntPtr.Zero) ' key down: Return
+            g.EditingControl.PreProcessMessage(enter)
+        Next
+        Assert.Equal("书/A4,五金/锤,五金/锤", String.Join(",", t.Rows.Select(Function(x) x("产品分类") & "/" & x("产品名称"))))
+        Assert.True(r.IsNull("交货日期"))
+        Assert.StartsWith("此订单明细已存在这个产品和日期", Dialogs.Shown.Last())
+        Assert.Equal(2, g.CurrentCell.RowIndex)
     End Sub
 End Class

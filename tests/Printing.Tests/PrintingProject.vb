@@ -50,12 +50,14 @@ Public MustInherit Class PrintingProject
         Application.DoEvents()
     End Sub
 
-    ''' <summary>The colour a cell of the grid shows near its top left corner, as painted.</summary>
+    ''' <summary>The colour a cell of the grid is painted in: the one most of its pixels show (not its text, whatever
+    ''' font draws it, nor a focus mark).</summary>
     Protected Shared Function Painted(g As DataGridView, col As String, row As Integer) As Color
         Using b As New Bitmap(g.Width, g.Height)
             g.DrawToBitmap(b, New Rectangle(Point.Empty, g.Size))
             Dim r As Rectangle = g.GetCellDisplayRectangle(g.Columns(col).Index, row, False)
-            Return b.GetPixel(r.X + 2, r.Y + 2)
+            Dim pixels = From x In Enumerable.Range(r.X, r.Width - 1) From y In Enumerable.Range(r.Y, r.Height - 1) Select b.GetPixel(x, y)
+            Return pixels.GroupBy(Function(c) c.ToArgb()).OrderByDescending(Function(c) c.Count()).First().First()
         End Using
     End Function
 
