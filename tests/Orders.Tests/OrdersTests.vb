@@ -325,5 +325,12 @@ Public Class OrdersTests
         Assert.True(r.IsNull("交货日期"))
         Assert.StartsWith("此订单明细已存在这个产品和日期", Dialogs.Shown.Last())
         Assert.Equal(2, g.CurrentCell.RowIndex)
+        ' So does Tab.
+        g.CurrentCell = g("产品分类", 0)
+        g.BeginEdit(True)
+        g.EditingControl.Text = "纸"
+        Dim tab As Message = Message.Create(g.EditingControl.Handle, &H100, CType(Keys.Tab, IntPtr), IntPtr.Zero)
+        g.EditingControl.PreProcessMessage(tab)
+        Assert.Equal("五金/锤,五金/锤,纸/A4", String.Join(",", t.Rows.Select(Function(x) x("产品分类") & "/" & x("产品名称"))))
     End Sub
 End Class
