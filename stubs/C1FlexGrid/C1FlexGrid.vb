@@ -16,17 +16,11 @@ Namespace C1.Win.C1FlexGrid
             If Redraw Then MyBase.OnPaint(e)
         End Sub
 
-        ''' <summary>An edit ends before the current cell moves: an edit that moves its row (a sorted view) rebuilds the
-        ''' rows, which Mono's grid does not bear in the middle of a move.</summary>
-        Protected Overrides Function SetCurrentCellAddressCore(columnIndex As Integer, rowIndex As Integer, setAnchorCellAddress As Boolean, validateCurrentCell As Boolean, throughMouseClick As Boolean) As Boolean
-            If IsCurrentCellInEditMode AndAlso New Drawing.Point(columnIndex, rowIndex) <> CurrentCellAddress AndAlso Not EndEdit() Then Return False
-            Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
-        End Function
-
-        ''' <summary>Return ends the edit first: the current cell follows its row to its place (a sorted view), then
-        ''' moves down from there.</summary>
+        ''' <summary>Return and Tab end the edit before the current cell moves: an edit that moves its row (a sorted view)
+        ''' rebuilds the rows, which Mono's grid does not bear in the middle of a move. The current cell follows the
+        ''' row to its place, then moves on from there.</summary>
         Protected Overrides Function ProcessDialogKey(keyData As Keys) As Boolean
-            If keyData = Keys.Enter AndAlso IsCurrentCellInEditMode Then
+            If ((keyData And Keys.KeyCode) = Keys.Enter OrElse (keyData And Keys.KeyCode) = Keys.Tab) AndAlso IsCurrentCellInEditMode Then
                 Dim item As Object = CurrentRow.DataBoundItem, col As Integer = CurrentCell.ColumnIndex
                 If Not EndEdit() Then Return True
                 Dim at As Integer = Rows.Cast(Of DataGridViewRow)().ToList().FindIndex(Function(r) r.DataBoundItem Is item)

@@ -308,29 +308,27 @@ Public Class OrdersTests
     End Sub
 
     <Fact>
-    Public Sub Return_in_the_sorted_lines_lands_each_edit_and_a_second_line_of_a_product_and_date_is_refused()
+    Public Sub Return_and_Tab_in_the_sorted_lines_land_each_edit_in_its_row_and_a_second_line_of_a_product_and_date_is_refused()
         Order("A0", "甲")
         Order("A1", "甲", {"书", "A4", "70g", 1, #2026-12-20#}, {"五金", "锤", "1kg", 1, #2026-12-20#})
         Forms("订单明细").Open()
         Dim t As Table = Tables("订单明细"), g As DataGridView = t.Grid
+        Dim edit As Action(Of String, Integer, String, Keys) = Sub(col, row, text, key)
+                                                                   g.CurrentCell = g(col, row)
+                                                                   g.BeginEdit(True)
+                                                                   g.EditingControl.Text = text
+                                                                   g.EditingControl.PreProcessMessage(Message.Create(g.EditingControl.Handle, &H100, CType(key, IntPtr), IntPtr.Zero)) ' key down
+                                                               End Sub
         Dim r As Row = t.AddNew()
         For Each cell As String() In From c In {"产品分类=五金", "产品名称=锤", "产品规格=1kg", "交货日期=2026-12-20"} Select c.Split("="c)
-            g.CurrentCell = g(cell(0), t.Rows.FindIndex(Function(x) x.DataRow.BaseRow Is r.DataRow.BaseRow))
-            g.BeginEdit(True)
-            g.EditingControl.Text = cell(1)
-            Dim enter As Message = Message.Create(g.EditingControl.Handle, &H100, CType(Keys.Enter, IntPtr), IntPtr.Zero) ' key down: Return
-            g.EditingControl.PreProcessMessage(enter)
+            edit(cell(0), t.Rows.FindIndex(Function(x) x.DataRow.BaseRow Is r.DataRow.BaseRow), cell(1), Keys.Enter)
         Next
         Assert.Equal("书/A4,五金/锤,五金/锤", String.Join(",", t.Rows.Select(Function(x) x("产品分类") & "/" & x("产品名称"))))
         Assert.True(r.IsNull("交货日期"))
         Assert.StartsWith("此订单明细已存在这个产品和日期", Dialogs.Shown.Last())
-        Assert.Equal(2, g.CurrentCell.RowIndex)
-        ' So does Tab.
-        g.CurrentCell = g("产品分类", 0)
-        g.BeginEdit(True)
-        g.EditingControl.Text = "纸"
-        Dim tab As Message = Message.Create(g.EditingControl.Handle, &H100, CType(Keys.Tab, IntPtr), IntPtr.Zero)
-        g.EditingControl.PreProcessMessage(tab)
+        ' Tab: the row goes to its place, and the current cell with it.
+        edit("产品分类", 0, "纸", Keys.Tab)
         Assert.Equal("五金/锤,五金/锤,纸/A4", String.Join(",", t.Rows.Select(Function(x) x("产品分类") & "/" & x("产品名称"))))
+        Assert.Equal(2, g.CurrentCell.RowIndex)
     End Sub
 End Class
