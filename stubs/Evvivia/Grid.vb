@@ -40,6 +40,8 @@ Partial Public Class Table
                 ' An edit in progress is cancelled when a row goes, so that it lands in no other row.
                 AddHandler DataTable.BaseTable.RowDeleting, Sub() _Grid.CancelEdit()
                 AddHandler _Grid.CurrentCellChanged, Sub() If _Grid.CurrentCell IsNot Nothing Then Position = _Grid.CurrentCell.RowIndex
+                ' Mono's grid moves its current cell without CurrentCellChanged when rows go.
+                AddHandler _Grid.RowsRemoved, Sub() If _Grid.CurrentCell IsNot Nothing Then Position = _Grid.CurrentCell.RowIndex
                 AddHandler _Grid.UserDeletingRow, Sub(s, e)
                                                       e.Cancel = True
                                                       Rows(e.Row.Index).DataRow.Delete()

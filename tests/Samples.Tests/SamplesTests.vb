@@ -37,18 +37,24 @@ Public Class SamplesTests
 
     <Fact>
     Public Sub Deleting_a_row_while_a_cell_is_edited_leaves_the_other_rows_as_they_are()
-        For Each v As Integer In {50, 120, 30}
+        For Each v As Integer In {50, 120, 30, 10}
             Add("流水账", "支出", v)
         Next
         Dim w As New EvviviaHost.MainWindow()
         w.Show()
         Dim g As DataGridView = MainTable.Grid
+        Dim command = Sub(text As String) Dialogs.AllControls(w).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = text).PerformClick()
         g.CurrentCell = g("支出", 1)
         g.BeginEdit(True)
-        Dialogs.AllControls(w).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = "删除行").PerformClick()
+        command("删除行")
         g.CurrentCell = g("收入", 0)
         Tables("流水账").Save()
-        Assert.Equal("50,30", Column("流水账", "支出"))
+        Assert.Equal("50,30,10", Column("流水账", "支出"))
+        ' The first row deleted, the row commands go on with the row shown current.
+        ClickCell(g, "支出", 0)
+        command("删除行")
+        command("下移")
+        Assert.Equal("10,30", String.Join(",", Tables("流水账").Rows.Select(Function(r) CStr(r("支出")))))
         w.Close()
     End Sub
 
