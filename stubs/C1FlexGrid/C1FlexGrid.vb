@@ -48,6 +48,18 @@ Namespace C1.Win.C1FlexGrid
         Protected Overrides Sub OnColumnHeaderMouseClick(e As DataGridViewCellMouseEventArgs)
             If e.Button <> MouseButtons.Right Then MyBase.OnColumnHeaderMouseClick(e)
         End Sub
+
+        ''' <summary>Delete raises UserDeletingRow for each selected row, as WinForms' grid does (Mono's removes them without it); a row it cancels stays (a handler may have deleted it itself).</summary>
+        Protected Overrides Function ProcessDataGridViewKey(e As KeyEventArgs) As Boolean
+            If e.KeyCode = Keys.Delete AndAlso AllowUserToDeleteRows Then
+                For Each r As DataGridViewRow In SelectedRows.Cast(Of DataGridViewRow)().ToList()
+                    Dim a As New DataGridViewRowCancelEventArgs(r)
+                    OnUserDeletingRow(a)
+                    If a.Cancel AndAlso r.DataGridView IsNot Nothing Then r.Selected = False
+                Next
+            End If
+            Return MyBase.ProcessDataGridViewKey(e)
+        End Function
     End Class
 
     ''' <summary>The outline: a row whose Tag is an Integer is a node of that level, heading the rows below it.</summary>

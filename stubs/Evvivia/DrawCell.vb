@@ -1,4 +1,5 @@
-' Stand-in for the host's DrawCell event: the grid raises it to the table's part, then as a project event, as it paints a cell.
+' Stand-in for the host's DrawCell event: the grid raises it to the table's part, then as a project event, as it paints a cell;
+' with MarkModifedCell it marks a cell changed since the last save.
 Imports System.Drawing
 
 Partial Public Class Table
@@ -15,6 +16,13 @@ Partial Public Class Table
         If Not e.Handled AndAlso (a.Style > "" OrElse a.Text <> shown) Then
             a.StartDraw()
             a.EndDraw()
+        End If
+        ' A cell whose value differs from the saved one (any cell of an added row) is framed in red.
+        Dim r As System.Data.DataRow = View(e.RowIndex).Row, col As String = ColName(e.ColumnIndex)
+        If MarkModifedCell AndAlso (r.RowState = Data.DataRowState.Added OrElse r.HasVersion(Data.DataRowVersion.Original) AndAlso Not Equals(r(col, Data.DataRowVersion.Original), r(col))) Then
+            If Not e.Handled Then e.Paint(e.ClipBounds, DataGridViewPaintParts.All)
+            e.Graphics.DrawRectangle(Pens.Red, e.CellBounds.X, e.CellBounds.Y, e.CellBounds.Width - 2, e.CellBounds.Height - 2)
+            e.Handled = True
         End If
     End Sub
 End Class

@@ -36,10 +36,14 @@ Partial Public Class Table
                 AddHandler _Grid.DataBindingComplete, Sub() StretchLastCol()
                 ' An edit in progress is cancelled when a row goes, so that it lands in no other row.
                 AddHandler DataTable.BaseTable.RowDeleting, Sub() _Grid.CancelEdit()
+                ' A saved row is drawn anew (without the marks of its changes).
+                AddHandler DataTable.BaseTable.RowChanged, Sub(s, e) If e.Action = Data.DataRowAction.Commit Then _Grid.Invalidate()
                 AddHandler _Grid.CurrentCellChanged, Sub() If _Grid.CurrentCell IsNot Nothing Then Position = _Grid.CurrentCell.RowIndex
+                ' Rows deleted above the current one move it without CurrentCellChanged.
+                AddHandler _Grid.RowsRemoved, Sub() If _Grid.CurrentCell IsNot Nothing AndAlso _Grid.CurrentCell.RowIndex <> Position Then Position = _Grid.CurrentCell.RowIndex
                 AddHandler _Grid.UserDeletingRow, Sub(s, e)
                                                       e.Cancel = True
-                                                      Rows(e.Row.Index).DataRow.Delete()
+                                                      If Editable() Then Rows(e.Row.Index).DataRow.Delete()
                                                   End Sub
                 AddHandler _Grid.DataError, Sub(s, e)
                                                 e.ThrowException = False

@@ -6,7 +6,7 @@ Public Module OO_00oOO
     Public Property Forms As New NamedSet(Of WinForm.Form)
     Public Property Functions As New FunctionSet
     Friend _MainTable As Table
-    ''' <summary>Host setting: the grid marks modified cells (the stand-in keeps the flag only).</summary>
+    ''' <summary>Host setting: the grid marks modified cells (DrawCell.vb).</summary>
     Public Property MarkModifedCell As Boolean = True
 
     ''' <summary>The table the main window shows; switching it raises MainTableChanging, then MainTableChanged.</summary>

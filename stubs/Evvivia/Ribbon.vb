@@ -41,8 +41,9 @@ Partial Public Class RibbonMenu
 
         Protected Sub New(name As String, Optional view As ToolStripItem = Nothing)
             MyBase.New(name)
-            Me.View = If(view, New ToolStripMenuItem(name))
-            AddHandler Me.View.Click, Sub() Raise("Click")
+            Me.View = If(view, If(TypeOf Me Is SplitButton, New ToolStripSplitButton(name), New ToolStripMenuItem(name)))
+            ' A split button's arrow only opens its list.
+            AddHandler Me.View.Click, Sub() If Not If(TryCast(Me.View, ToolStripSplitButton)?.DropDownButtonPressed, False) Then Raise("Click")
             AddHandler Me.View.DoubleClick, Sub() Raise("DoubleClick")
         End Sub
 
@@ -113,7 +114,7 @@ Partial Public Class RibbonMenu
 
         ''' <summary>Items of a drop-down: shown in the view's drop-down, which raises opening (then shows them) as it opens.</summary>
         Protected Function DropDown(opening As String) As ItemSet
-            Dim v As ToolStripMenuItem = DirectCast(View, ToolStripMenuItem)
+            Dim v As ToolStripDropDownItem = DirectCast(View, ToolStripDropDownItem)
             Dim items As ItemSet = Nothing
             items = New ItemSet(Sub() items.Show(v.DropDownItems))
             AddHandler v.DropDownOpening, Sub()
@@ -195,7 +196,7 @@ Partial Public Class RibbonMenu
         Public Property ArrowVisible As Boolean
     End Class
 
-    ''' <summary>A button with a drop-down: a click on it raises Click, its drop-down holds Items.</summary>
+    ''' <summary>A button with a drop-down arrow: a click on it raises Click, the arrow opens its drop-down of Items.</summary>
     Public Class SplitButton
         Inherits MenuButton
 

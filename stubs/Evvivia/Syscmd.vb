@@ -42,20 +42,20 @@ End Class
 
 ''' <summary>Row commands on the current table's current row.</summary>
 Partial Public Class SyscmdRow
-    ''' <summary>Adds a row at the end and makes it the current one.</summary>
+    ''' <summary>Adds a row at the end and makes it the current one (not while the table may not be edited).</summary>
     Public Sub AddNew()
-        CurrentTable.AddNew()
+        If CurrentTable.Editable() Then CurrentTable.AddNew()
     End Sub
 
-    ''' <summary>Deletes the current row (its table events may cancel).</summary>
+    ''' <summary>Deletes the current row (its table events may cancel; not while the table may not be edited).</summary>
     Public Sub Delete()
-        CurrentTable.Current?.DataRow.Delete()
+        If CurrentTable.Editable() Then CurrentTable.Current?.DataRow.Delete()
     End Sub
 
-    ''' <summary>Adds a row in place of the current one, which moves down.</summary>
+    ''' <summary>Adds a row in place of the current one, which moves down (not while the table may not be edited).</summary>
     Public Sub Insert()
         Dim t As Table = CurrentTable, at As Integer = t.Position
-        If t.AddNew() IsNot Nothing Then t.Reorder(t.Position, Math.Min(at, t.Position))
+        If t.Editable() AndAlso t.AddNew() IsNot Nothing Then t.Reorder(t.Position, Math.Min(at, t.Position))
     End Sub
 
     Public Sub MoveUp()

@@ -91,9 +91,9 @@ Partial Public Class Table
         Output.Show(Name & "." & member & "()")
     End Sub
 
-    ''' <summary>A cell of col may be edited: editing is allowed for all tables, this table (DataTable and Table) and the column (DataCol and Col).</summary>
-    Friend Function Editable(col As String) As Boolean
-        Return DataTables.AllowEdit AndAlso DataTable.AllowEdit AndAlso AllowEdit AndAlso DataTable.DataCols(col).AllowEdit AndAlso Cols(col).AllowEdit
+    ''' <summary>A cell of col (no col: a row) may be edited: editing is allowed for all tables, this table (DataTable and Table) and the column (DataCol and Col).</summary>
+    Friend Function Editable(Optional col As String = Nothing) As Boolean
+        Return DataTables.AllowEdit AndAlso DataTable.AllowEdit AndAlso AllowEdit AndAlso (col Is Nothing OrElse DataTable.DataCols(col).AllowEdit AndAlso Cols(col).AllowEdit)
     End Function
 End Class
 

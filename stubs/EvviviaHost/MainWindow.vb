@@ -26,7 +26,7 @@ Public Class MainWindow
             Switcher.Items.Add(t.Name)
         Next
         AddHandler Switcher.SelectedIndexChanged, Sub() ShowTable(Tables(Switcher.Text))
-        bar.Items.Add("新增行", Nothing, Sub() CurrentTable.AddNew())
+        bar.Items.Add("新增行", Nothing, Sub() Syscmd.Row.AddNew())
         bar.Items.Add("删除行", Nothing, Sub() Syscmd.Row.Delete())
         bar.Items.Add("上移", Nothing, Sub() Syscmd.Row.MoveUp())
         bar.Items.Add("下移", Nothing, Sub() Syscmd.Row.MoveDown())

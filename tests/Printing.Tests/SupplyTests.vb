@@ -116,8 +116,8 @@ Public Class SupplyTests
         Forms("添加/删除分类").Close()
         Assert.Equal({4L, 4L}, {CLng(Tables("产品分类表").Rows.Count), Saved("产品分类表")})
 
-        Forms("公司信息").Open()
-        Tables("主窗口").Current("公司名称") = "星辰印务"
+        Forms("公司信息").Open() ' the project file's one empty row: its first edit is saved
+        Assert.True(Type("主窗口", 0, "公司名称", "星辰印务"))
         Press("公司信息", "保存")
         Assert.Equal("星辰印务", New SQLCommand With {.CommandText = "SELECT 公司名称 FROM {主窗口}"}.ExecuteScalar())
 

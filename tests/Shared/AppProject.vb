@@ -63,6 +63,15 @@ Public MustInherit Class AppProject
         Application.DoEvents()
     End Sub
 
+    ''' <summary>Presses a key on a control with the key messages the display sends, to the control itself.</summary>
+    Protected Shared Sub Key(c As Control, k As Keys)
+        Dim wndProc As Reflection.MethodInfo = GetType(Control).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For Each msg As Integer In {&H100, &H101} ' key down, up
+            wndProc.Invoke(c, {Message.Create(c.Handle, msg, CType(k, IntPtr), IntPtr.Zero)})
+        Next
+        Application.DoEvents()
+    End Sub
+
     Protected Shared Sub DoubleClickRowHeader(g As DataGridView, row As Integer)
         Dim r As Drawing.Rectangle = g.GetRowDisplayRectangle(row, False)
         Click(g, New Drawing.Point(g.RowHeadersWidth \ 2, r.Top + r.Height \ 2), True)

@@ -24,7 +24,7 @@ Public Class SystemMenuTests
         RibbonTabs.SelectedTab = RibbonTabs(tab)
         Dim i As Object = RibbonTabs(tab)(group)(keys(0))
         For Each k As String In keys.Skip(1)
-            DirectCast(i.View, ToolStripMenuItem).ShowDropDown()
+            DirectCast(i.View, ToolStripDropDownItem).ShowDropDown()
             i = i.Items(k)
         Next
         Return i
@@ -78,6 +78,11 @@ Public Class SystemMenuTests
         g.CancelEdit()
         Return editing
     End Function
+
+    ''' <summary>Clicks an item of the main window's row strip (新增行, 删除行, 保存 ...).</summary>
+    Private Sub Strip(text As String)
+        Dialogs.AllControls(Window).OfType(Of ToolStrip)().First().Items.Cast(Of ToolStripItem)().First(Function(i) i.Text = text).PerformClick()
+    End Sub
 
     Private ReadOnly Property StatusText As String
         Get
@@ -192,19 +197,62 @@ Public Class SystemMenuTests
 
     <Fact>
     Public Sub Edit_switches_refuse_edits_in_all_tables_a_table_or_a_column()
-        Pick("流水账", {"收入", 1})
+        Dim g As DataGridView = Pick("流水账", {"收入", 1})
+        Dim deleteKey As Action = Sub() ' on the first row, clicked by its header
+                                      Click(g, New Drawing.Point(g.RowHeadersWidth \ 2, g.GetRowDisplayRectangle(0, False).Top + 5))
+                                      Key(g, Keys.Delete)
+                                  End Sub
         Press(ConfigBar.Items("BrowseMode"))
         Idle()
         Assert.False(CanEdit(0, "收入"))
         Assert.True(ConfigBar.Items("BrowseMode").Pressed)
+        ' Nor are rows added, inserted or deleted: the row strip, the ribbon, the Delete key.
+        Strip("新增行")
+        Press(Item("Common", "Data", "Insert"))
+        Assert.Equal(1, MainTable.Rows.Count)
+        Strip("删除行")
+        deleteKey()
+        Assert.Equal(1, MainTable.Rows.Count)
         Press(ConfigBar.Items("BrowseMode"))
         Press(Item("Table", "Table", "AllowEdit"))
         Assert.False(CanEdit(0, "收入"))
+        deleteKey()
+        Assert.Equal(1, MainTable.Rows.Count)
         Press(Item("Table", "Table", "AllowEdit"))
         Press(Item("Table", "Column", "AllowEdit"))
         Assert.False(CanEdit(0, "收入"))
         Assert.True(Type("流水账", 0, "支出", "5"))
         Assert.Equal(-4.0, MainTable.Rows(0)("余额"))
+        deleteKey()
+        Assert.Empty(MainTable.Rows)
+    End Sub
+
+    <Fact>
+    Public Sub Modified_cells_are_marked_until_saved_while_MarkModifiedCell_is_pressed()
+        If Not MarkModifedCell Then Press(Item("Other", "Setting", "MarkModifiedCell")) ' a host setting, which another test may have left off
+        Dim g As DataGridView = Pick("流水账", {"收入", 610}, {"收入", 1})
+        Strip("保存")
+        Assert.True(Type("流水账", 1, "收入", "610"))
+        g.CurrentCell = g("支出", 0)
+        Dim same As Func(Of Boolean) = Function() Drawn(g, "收入", 0).SequenceEqual(Drawn(g, "收入", 1))
+        Assert.False(same())
+        Press(Item("Other", "Setting", "MarkModifiedCell"))
+        Assert.True(same())
+        Press(Item("Other", "Setting", "MarkModifiedCell"))
+        Strip("保存")
+        Assert.True(same())
+    End Sub
+
+    <Fact>
+    Public Sub A_split_buttons_arrow_opens_its_list_whose_items_run_their_commands()
+        Dim b As ToolStripSplitButton = Item("Table", "Table", "AddTable").View
+        Dim arrow As New Drawing.Point(b.Bounds.Right - 4, b.Bounds.Y + b.Height \ 2)
+        For i As Integer = 0 To 3
+            Click(b.Owner, arrow)
+            Assert.True(b.DropDown.Visible)
+            b.DropDownItems(i).PerformClick()
+        Next
+        Assert.Equal({"AddDataTable", "AddTemporaryTable", "OuterTableManager", "QueryManager"}, Out.ToString().Split({vbLf, vbCr}, StringSplitOptions.RemoveEmptyEntries).Select(Function(s) s.Replace("Syscmd.Table.", "")))
     End Sub
 
     <Fact>
