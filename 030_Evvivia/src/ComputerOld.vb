@@ -166,7 +166,9 @@ Public Module SysInfo
             If dpiX = 0 Then
                 ' IntPtr.Zero gives a Graphics for the whole desktop, so this is the display
                 ' DPI, not the DPI of any one form.
-                dpiX = System.Drawing.Graphics.FromHwnd(IntPtr.Zero).DpiX
+                Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromHwnd(IntPtr.Zero)
+                    dpiX = g.DpiX
+                End Using
             End If
 
             Return dpiX
@@ -178,7 +180,9 @@ Public Module SysInfo
             Dim dpiY As Single = 0
 
             If dpiY = 0 Then
-                dpiY = System.Drawing.Graphics.FromHwnd(IntPtr.Zero).DpiY
+                Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromHwnd(IntPtr.Zero)
+                    dpiY = g.DpiY
+                End Using
             End If
 
             Return dpiY

@@ -106,14 +106,13 @@ Public Class LineControl
                 ' The band's edges sit at a horizontal distance of t/2·d/h and a vertical distance
                 ' of t/2·d/w from the diagonal. For example, with 100×30 and thickness 4, d≈104.4,
                 ' offsetY≈6.96 and offsetX≈2.09, which gives the points (7,0), (100,28), (100,30),
-                ' (93,30), (0,2), (0,0). A zero height or width makes an offset infinite, and CInt
-                ' then throws OverflowException.
+                ' (93,30), (0,2), (0,0). A zero height or width counts as 1, so no offset is infinite.
                 diagonalLength = (Me.ClientSize.Height ^ 2 +
                                   Me.ClientSize.Width ^ 2) ^ 0.5
                 offsetY = (Me.Thickness / 2) * diagonalLength /
-                                                Me.ClientSize.Height
+                                                Math.Max(1, Me.ClientSize.Height)
                 offsetX = (Me.Thickness / 2) * diagonalLength /
-                                                Me.ClientSize.Width
+                                                Math.Max(1, Me.ClientSize.Width)
                 ' Create points that define line.
                 Dim points(5) As Point
                 points(0) = New Point(CInt(offsetY), 0)
@@ -138,9 +137,9 @@ Public Class LineControl
                 diagonalLength = (Me.ClientSize.Height ^ 2 +
                                   Me.ClientSize.Width ^ 2) ^ 0.5
                 offsetY = (Me.Thickness / 2) * diagonalLength /
-                                                Me.ClientSize.Height
+                                                Math.Max(1, Me.ClientSize.Height)
                 offsetX = (Me.Thickness / 2) * diagonalLength /
-                                                Me.ClientSize.Width
+                                                Math.Max(1, Me.ClientSize.Width)
                 ' Create points that define line.
                 Dim points(5) As Point
                 ' This mirrors the descending case, running from bottom-left to top-right.
@@ -185,6 +184,9 @@ Public Class LineControl
         ' The region limits both painting and mouse hits to the band. It is rebuilt on every
         ' paint, so it follows changes in size, thickness and direction.
         Me.Region = New Region(regionPath)
+        pen.Dispose()
+        brush.Dispose()
+        regionPath.Dispose()
 
     End Sub
 

@@ -33,9 +33,9 @@ Friend Module Verification
   ''' <param name="name">验证的代码段名称</param>
   Public Function CheckCodeName(ByVal name As String) As Boolean
     ' An empty string fails because the class must match at least one character. Nothing makes
-    ' Regex.IsMatch throw ArgumentNullException. The pattern constrains the first character, and
-    ' '.*$' covers the rest of the line.
-    If Not System.Text.RegularExpressions.Regex.IsMatch(name, "^[a-zA-Z_\u0001-\u2100].*$") Then
+    ' Regex.IsMatch throw ArgumentNullException. The first character is a letter or underscore,
+    ' the rest letters, digits or underscores.
+    If Not System.Text.RegularExpressions.Regex.IsMatch(name, "^[\p{L}_]\w*$") Then
       Return False
     End If
     Return True
@@ -68,7 +68,7 @@ Friend Module Verification
     ' matches neither branch and passes, and so does an all-space name once it is trimmed.
     If ignoreSpace Then name = name.Trim()
     '名称中不能有特殊字符
-    If Regex.IsMatch(name, "[/*\\\[\]{}:;""'-+=?]|^\s+") Then Return False
+    If Regex.IsMatch(name, "[/*\\\[\]{}:;""'\-+=?]|^\s+") Then Return False
     Return True
   End Function
 
@@ -82,12 +82,11 @@ Friend Module Verification
     ' existName never equals the trimmed name.
     If ignoreSpace Then name = name.Trim()
     '名称中不能有特殊字符
-    If Regex.IsMatch(name, "[/*\\\[\]{}:;""'-+=?]|^\s+") Then Return False
-    ' Once the character check passes, the result is True only when name equals existName with
-    ' case ignored ("abc" against "ABC" passes). Any other name returns False.
+    If Regex.IsMatch(name, "[/*\\\[\]{}:;""'\-+=?]|^\s+") Then Return False
+    ' Once the character check passes, the name is valid, whether kept (case ignored) or new.
     If name = existName Then Return True
     If StringComparer.OrdinalIgnoreCase.Compare(name, existName) = 0 Then Return True
-    Return False
+    Return True
   End Function
 
   ''' <summary>
@@ -116,7 +115,7 @@ Friend Module Verification
   ''' 检查控件自定义名称的合法性
   ''' </summary>
   Public Function IsControlAliasValid(ByVal name As String, ByVal existName As String) As Boolean
-    ' After trimming, this passes only when the alias equals existName with case ignored.
+    ' Aliases are trimmed before the check, so surrounding spaces never fail it.
     Return CheckDataNameValid(name, existName, True)
   End Function
 
@@ -145,8 +144,7 @@ Friend Module Verification
   ''' 检查均衡布局单元格名称是否合法
   ''' </summary>
   Public Function IsBalanceCellNameValid(ByVal name As String, ByVal existName As String) As Boolean
-    ' Same rule as the alias overload: the name is trimmed, then must equal existName with case
-    ' ignored.
+    ' Same rule as the alias overload: the name is trimmed before the check.
     Return CheckDataNameValid(name, existName, True)
   End Function
 

@@ -59,7 +59,6 @@ Partial Public Class frmCamera
 
         ' Connect the video source in vdx.iDevice to the capture window
         ' This either returns 0 for failure or non-zero on success
-        SendMessage(hHwnd, WM_CAP_DRIVER_CONNECT, iDevice, 0)
         ' Only a non-zero result means the driver connected, so the preview settings are sent only
         ' then.
         If SendMessage(hHwnd, WM_CAP_DRIVER_CONNECT, iDevice, 0) <> 0 Then

@@ -161,6 +161,7 @@ Public Module UserCode
     End Sub
 
     Public Sub Click_163a3b1c(ByVal e As RibbonToggleButtonEventArgs)
+        If GlobalProperties.CurrentTable Is Nothing Then Exit Sub
         If GlobalProperties.CurrentTable.RecordGridVisible Then
             GlobalProperties.CurrentTable.CloseRecordGrid()
         Else

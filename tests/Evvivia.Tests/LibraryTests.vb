@@ -164,6 +164,9 @@ Public Class LibraryTests
         Next
         bmp = Paint(lines(4))
         Assert.InRange(Enumerable.Range(0, 100).Count(Function(x) dark(x, 15)), 30, 90)
+        ' A diagonal line dragged down to no height still paints.
+        lines(2).Height = 0
+        lines(2).DrawToBitmap(New Bitmap(1, 1), New Rectangle(0, 0, 1, 1))
         form.Close()
     End Sub
 
