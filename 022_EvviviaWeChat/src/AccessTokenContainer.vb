@@ -341,10 +341,13 @@ Friend NotInheritable Class AccessTokenContainer
                 End If
 
                 ' For an expired row, the stored token is first checked with the platform. It is
-                ' refreshed with the stored refresh_token only when that check fails.
+                ' refreshed with the stored refresh_token only when that check fails; otherwise the
+                ' stored token is used, keeping its expiry so that the next call checks it again.
                 If dtExpireTime < Date.Now Then
                     If WeChatAccessTokenController.CheckOauth2AccessToken(e_type, s_id, s_secret, CStr(dr("access_token")), s_openid) = False Then
                         token = WeChatAccessTokenController.RefreshOauth2AccessToken(e_type, s_id, s_secret, CStr(dr("refresh_token")))
+                    Else
+                        token = New AccessToken With {.access_token = CStr(dr("access_token")), .expires_in = CInt(dr("expires_in")), .ExpireTime = dtExpireTime, .refresh_token = CStr(dr("refresh_token")), .openid = s_openid}
                     End If
                     If token Is Nothing OrElse token.CheckError() Then
                         Return Nothing

@@ -46,7 +46,7 @@ Public MustInherit Class WeChatController
         End If
 
         If e_AccessToken Is Nothing OrElse e_AccessToken.CheckError Then
-            Throw New Exception(e_AccessToken.errmsg)
+            Throw New Exception(If(e_AccessToken Is Nothing, "无法获取Oauth2接口凭据！", e_AccessToken.errmsg))
         End If
         Return e_AccessToken
     End Function

@@ -46,6 +46,14 @@ Public Class TokenDatabaseTests
                 Dim users = WeChatControllerManager.GetController(Of MPWeChatUserController)(ApiType.MP, ControllerTypeEnum.User, info)
                 Assert.Equal("openiddb", CType(users.GetOauth2UserInfo("codedb"), MPGetUserResult).nickname)
                 Assert.Equal("openiddb", CType(users.GetOauth2UserInfo("codedb", "openiddb"), MPGetUserResult).nickname)
+                ' A row another program keeps, in the last three minutes of its token: the platform still takes that token.
+                server.Tokens("OAkept") = Date.Now.AddMinutes(2)
+                Dim kept As DataRow = t.AddNew()
+                For Each c In {("TokenType", CObj(1)), ("PubNoType", 1), ("ID", "wxdb"), ("Secret", "secretdb"), ("openid", "keptid"), ("access_token", "OAkept"), ("refresh_token", "RTkept"), ("expires_in", 7200), ("ExpireTime", Date.Now.AddMinutes(-1))}
+                    kept(c.Item1) = c.Item2
+                Next
+                t.Save()
+                Assert.Equal("keptid", CType(users.GetOauth2UserInfo("codekept", "keptid"), MPGetUserResult).nickname)
                 ' A wrong secret gets no token: the call goes out without one.
                 info.DeveloperSecret = "wrong"
                 Assert.Equal(40014, CInt(WeChatControllerManager.GetController(Of WeChatCommonController)(ApiType.MP, ControllerTypeEnum.Common, info).GetCallbackIP().errcode))
