@@ -284,14 +284,15 @@ Public Class MPRequestEventQualificationVerifyFail
 
     Public Property FailTime As Long
 
-    Public Property FailReason As Long
+    Public Property FailReason As String
 
     Protected Overrides Sub SetXml(xmlDoc As System.Xml.XmlDocument)
         MyBase.SetXml(xmlDoc)
-        ' Both values pass through CInt before widening to Long. Each must therefore be
-        ' numeric text within Integer range, at most 2147483647, or the conversion throws.
+        ' FailTime passes through CInt before widening to Long. It must therefore be numeric
+        ' text within Integer range, at most 2147483647, or the conversion throws. FailReason is
+        ' the reason's text.
         FailTime = CInt(xmlDoc.DocumentElement("FailTime").InnerText)
-        FailReason = CInt(xmlDoc.DocumentElement("FailReason").InnerText)
+        FailReason = xmlDoc.DocumentElement("FailReason").InnerText
     End Sub
 
     Public Overrides Function ToString() As String

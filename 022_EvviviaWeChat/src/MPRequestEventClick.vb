@@ -13,7 +13,7 @@ Public Class MPRequestEventClick
     End Property
 
     Public Overrides Function ToString() As String
-        Return "接收到Click事件，值：" & [Event]
+        Return "接收到Click事件，值：" & EventKey
 
     End Function
 End Class

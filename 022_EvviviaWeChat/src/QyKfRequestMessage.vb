@@ -51,13 +51,15 @@ Public Class QyKfRequestMessage
                 End If
                 ' Each Item must have MsgType. A missing Event is passed as an empty string.
                 kfitem = KfRequestItemFactory.GetKfRequestItem(nodes(i).SelectSingleNode("MsgType").InnerText, ev)
+                ' An item of a type the factory does not know is left out; the others are kept.
+                If kfitem Is Nothing Then Continue For
                 ' Each item parses its own OuterXml, so the Item node becomes its document
                 ' element.
                 kfitem.FromXml(nodes(i).OuterXml)
                 Me.Item.Add(kfitem)
             Next
-            ' The batch takes its timestamp from the first item.
-            Me.CreateTime = Me.Item(0).CreateTime
+            ' The batch takes its timestamp from the first item kept.
+            If Me.Item.Count > 0 Then Me.CreateTime = Me.Item(0).CreateTime
             Me.FromUserName = "sys"
         End If
     End Sub

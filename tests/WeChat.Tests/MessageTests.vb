@@ -23,6 +23,13 @@ Public Class MessageTests
         Dim location = CType(RequestEntityFactory.GetRequestEntityByXml(1, Xml("location", "<Location_X>23.13</Location_X><Location_Y>113.26</Location_Y><Scale>15</Scale><Label><![CDATA[Guangzhou]]></Label><MsgId>43</MsgId>"), Nothing), MPRequestLocation)
         Assert.Equal(113.26, location.Location_Y)
         Assert.IsType(Of MPRequestEventSubscribe)(RequestEntityFactory.GetRequestEntityByXml(1, Xml("event", "<Event><![CDATA[subscribe]]></Event>"), Nothing))
+        Dim failed = CType(RequestEntityFactory.GetRequestEntityByXml(1, Xml("event", "<Event><![CDATA[qualification_verify_fail]]></Event><FailTime>1700000000</FailTime><FailReason><![CDATA[licence unreadable]]></FailReason>"), Nothing), MPRequestEventQualificationVerifyFail)
+        Assert.Equal("licence unreadable", failed.FailReason)
+        ' A customer-service batch keeps the items of the types it knows.
+        Dim item = "<Item><FromUserName><![CDATA[li]]></FromUserName><CreateTime>1700000000</CreateTime><MsgType><![CDATA[{0}]]></MsgType>{1}<MsgId>{2}</MsgId><Receiver><Type><![CDATA[kf]]></Type><Id><![CDATA[wang]]></Id></Receiver></Item>"
+        Dim batch = CType(RequestEntityFactory.GetRequestEntityByXml(2, "<xml><ToUserName><![CDATA[corp1]]></ToUserName><AgentType><![CDATA[kf_internal]]></AgentType><ItemCount>2</ItemCount><PackageId>9</PackageId>" &
+            String.Format(item, "location", "<Location_X>23.13</Location_X><Location_Y>113.26</Location_Y><Scale>15</Scale><Label><![CDATA[Guangzhou]]></Label>", 50) & String.Format(item, "text", "<Content><![CDATA[Ticket 7?]]></Content>", 51) & "</xml>", Nothing), QyKfRequestMessage)
+        Assert.Equal("Ticket 7?", CType(batch.Item.Single(), KfRequestItemText).Content)
         Dim image = CType(RequestEntityFactory.GetRequestEntityByXml(2, Xml("image", "<PicUrl><![CDATA[http://p/1.jpg]]></PicUrl><MediaId><![CDATA[m1]]></MediaId><MsgId>44</MsgId><AgentID>7</AgentID>"), Nothing), QYRequestImage)
         Assert.Equal({"http://p/1.jpg", "m1"}, {image.PicUrl, image.MediaId})
 
