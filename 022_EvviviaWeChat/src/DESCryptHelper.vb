@@ -25,7 +25,7 @@ Friend Class DesCryptHelper
                 End Using
             End Using
         Catch ex As Exception
-            Return ex.Message
+            Return Nothing
         End Try
     End Function
 
@@ -48,7 +48,7 @@ Friend Class DesCryptHelper
                 End Using
             End Using
         Catch ex As Exception
-            Return ex.Message
+            Return Nothing
         End Try
 
     End Function

@@ -53,6 +53,9 @@ Public Class MessageTests
         End Using
         Assert.True(Signature.Verify("Token", "1700000000", "abc", expected))
         Assert.False(Signature.Verify("Token", "1700000001", "abc", expected))
+        ' A stored value reads back; text that was never stored so reads as Nothing, not as an error message.
+        Assert.Equal("secret-1", Signature.DecryptString(Signature.EncryptString("secret-1")))
+        Assert.Null(Signature.DecryptString("secret-1"))
 
         ' The enterprise platform checks a callback URL with an encrypted echo text.
         Dim key As String = "abcdefghijklmnopqrstuvwxyz0123456789ABCDEFG"
