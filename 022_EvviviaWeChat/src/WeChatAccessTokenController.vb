@@ -33,7 +33,7 @@ Public NotInheritable Class WeChatAccessTokenController
     Public Shared Function GetNewJsApiTicket(ByVal e_type As ApiType, ByVal s_id As String, ByVal s_secret As String, Optional ByVal s_access_token As String = Nothing) As JsapiTicket
         ' The container is called with b_initJsapiTicket False, a path that never reaches
         ' GetNewJsApiTicket, so the two methods do not recurse.
-        s_access_token = IIf(String.IsNullOrEmpty(s_access_token), AccessTokenContainer.AccessToken(e_type, s_id, s_secret, False).access_token, s_access_token)
+        s_access_token = If(String.IsNullOrEmpty(s_access_token), AccessTokenContainer.AccessToken(e_type, s_id, s_secret, False).access_token, s_access_token)
         Dim jstoken = WeChatAccessTokenApi.GetWeChatAccessTokenApi(e_type, s_id, s_secret).GetNewJsApiTicket(s_access_token)
         If jstoken.errcode <> ReturnCode.请求成功 Then
             '再获取一次，防止网络等原因导致获取失败

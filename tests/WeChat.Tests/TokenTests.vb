@@ -18,13 +18,17 @@ Public Class TokenTests
         Assert.Equal(1, Server.TokenRequests)
         Dim ticket = WeChatAccessTokenController.GetJsApiTicket(ApiType.MP, info.DeveloperID, info.DeveloperSecret)
         Assert.Equal(ticket.ticket, WeChatAccessTokenController.GetJsApiTicket(ApiType.MP, info.DeveloperID, info.DeveloperSecret).ticket)
+        ' A ticket asked for first is fetched with the one token fetched for it.
+        Dim other = Account()
+        Assert.NotNull(WeChatAccessTokenController.GetJsApiTicket(ApiType.MP, other.DeveloperID, other.DeveloperSecret).ticket)
+        Assert.Equal(2, Server.TokenRequests)
 
         ' A token that lives less than three minutes is fetched again for each call.
         Server.TokenLife = 170
         Dim qy = Controller(Of WeChatCommonController)(ApiType.QY, ControllerTypeEnum.Common)
         qy.GetCallbackIP()
         qy.GetCallbackIP()
-        Assert.Equal(3, Server.TokenRequests)
+        Assert.Equal(4, Server.TokenRequests)
     End Sub
 
     <Fact>
