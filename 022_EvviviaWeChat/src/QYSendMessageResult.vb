@@ -12,10 +12,10 @@ Public Class QYSendMessageResult
     ''' <summary>
     ''' 非法的部门ID
     ''' </summary>
-    Public Property invalidparty As Integer
+    Public Property invalidparty As String
     ''' <summary>
     ''' 非法的标签ID
     ''' </summary>
-    Public Property invalidtag As Integer
+    Public Property invalidtag As String
 
 End Class

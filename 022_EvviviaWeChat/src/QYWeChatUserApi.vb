@@ -507,9 +507,9 @@ Friend Class QYWeChatUserApi
     ''' 获取用户所在标签列表
     ''' </summary>
     ''' <param name="s_access_token"></param>
-    ''' <param name="i_userid"></param>
+    ''' <param name="s_userid"></param>
     ''' <returns></returns>
-    Public Overrides Function GetUserTagList(ByVal s_access_token As String, ByVal i_userid As Integer) As MmsgResult
+    Public Overrides Function GetUserTagList(ByVal s_access_token As String, ByVal s_userid As String) As MmsgResult
         ' Always throws. This method cannot be used on this class.
         Throw New NotImplementedException("企业客服没有此用法！")
     End Function

@@ -202,7 +202,7 @@ Public Class MPWeChatMediaController
         ' The result is held as Object, so item, item_count, errcode and errmsg resolve by late
         ' binding on the type the API returns.
         Dim restult__ As Object = mediaApi__.BatchGetMaterials(AccessToken, e_type, offset, count)
-        If b_isall Then
+        If b_isall AndAlso restult__.Success Then
             Dim temp__ As Object
             Do
                 offset += permitsize

@@ -21,7 +21,7 @@ Friend MustInherit Class WeChatUserApi
     Public MustOverride Function GetTagUserList(ByVal s_access_token As String, ByVal i_tagid As Integer, Optional ByVal s_nextopenid As String = Nothing) As MmsgResult
     Public MustOverride Function AddTagUsers(ByVal s_access_token As String, ByVal i_tagid As Integer, ByVal l_useridlist As Generic.List(Of String), Optional ByVal l_deptidlist As Generic.List(Of Integer) = Nothing) As MmsgResult
     Public MustOverride Function DeleteTagUsers(ByVal s_access_token As String, ByVal i_tagid As Integer, ByVal l_useridlist As Generic.List(Of String), Optional ByVal l_deptidlist As Generic.List(Of Integer) = Nothing) As MmsgResult
-    Public MustOverride Function GetUserTagList(ByVal s_access_token As String, ByVal i_userid As Integer) As MmsgResult
+    Public MustOverride Function GetUserTagList(ByVal s_access_token As String, ByVal s_userid As String) As MmsgResult
 
     Protected Sub New()
 
@@ -152,10 +152,10 @@ Friend Class MPWeChatUserApi
         Return ConvertHelper.FromJson(Of MmsgResult)(result)
     End Function
 
-    Public Overrides Function GetUserTagList(ByVal s_access_token As String, ByVal i_userid As Integer) As MmsgResult
+    Public Overrides Function GetUserTagList(ByVal s_access_token As String, ByVal s_userid As String) As MmsgResult
         Dim uri = String.Format("https://api.weixin.qq.com/cgi-bin/tags/getidlist?access_token={0}", s_access_token)
         ' The value is sent under the openid key.
-        Dim jsonstring = ConvertHelper.ToJson(New With {.openid = i_userid})
+        Dim jsonstring = ConvertHelper.ToJson(New With {.openid = s_userid})
         Dim result = RequestUtility.HttpPost(uri, jsonstring)
         Return ConvertHelper.FromJson(Of MmsgGetMpUserTagsResult)(result)
     End Function
