@@ -347,9 +347,9 @@ Public Sub AdpFTALgvciY75GiX(ByVal e As Evvivia.ControlEventArgs)
                 r = OO_00oOO.DataTables("dayrpt").DataRows(i).Item("rptdate")
                 rptid = OO_00oOO.DataTables("dayrpt").DataRows(i).Item("_Identify")
                 '联动成功客户数
-                _bldcs = OO_00oOO.DataTables("rptdetail").Compute("Sum(ldcs)", "ldshop='" & shop & "' and lddate='" & r & "'")
+                _bldcs = OO_00oOO.DataTables("rptdetail").Compute("Sum(ldcs)", "ldshop='" & Replace(shop, "'", "''") & "' and lddate='" & r & "'")
                 '联动成单客户数
-                _bldcd = OO_00oOO.DataTables("rptdetail").Compute("Sum(ldcd)", "ldshop='" & shop & "' and lddate='" & r & "'")
+                _bldcd = OO_00oOO.DataTables("rptdetail").Compute("Sum(ldcd)", "ldshop='" & Replace(shop, "'", "''") & "' and lddate='" & r & "'")
                 ' boss, rw and hbrw are matched by report id instead: the detail rows whose rptid
                 ' equals this report's _Identify, counted per cdlx. For example, a report with
                 ' _Identify 12 and detail rows typed 任务, 任务 and 合并任务 gets rw = 2, hbrw = 1, boss =
