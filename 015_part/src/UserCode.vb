@@ -12,7 +12,7 @@ Public Module UserCode
                     e.DataRow("余额") = e.DataRow("收入") - e.DataRow("支出")
                     DR = e.DataRow
                 End If
-                Dim Rows As List(Of Evvivia.DataRow) = e.DataTable.Select("[_SortKey] >= " & DR("_SortKey"))
+                Dim Rows As List(Of Evvivia.DataRow) = e.DataTable.Select("[_SortKey] >= " & DR("_SortKey"), "[_SortKey]")
                 ' Starts at 1 because Rows(0) is the base row, whose balance is already set.
                 For i As Integer = 1 To Rows.Count - 1
                     Rows(i)("余额") = Rows(i - 1)("余额") + Rows(i)("收入") - Rows(i)("支出")
