@@ -26,9 +26,10 @@ Public Module UserCode
 		Select Case e.DataCol.Name
 			Case "附件"
 				Dim mypath As String = ProjectConfig.GetConfigValue("mypath", "wu")
-				' "wu" means mypath is not configured yet.
-				If mypath="wu" Then
+				' "wu" means mypath is not configured yet, "" that it was cleared: nothing is attached.
+				If mypath="wu" OrElse mypath="" Then
 					Forms("路径").Open()
+					e.Cancel = True
 				Else
 					e.DataCol.DefaultFolder = mypath
 					' Date and 备忘事项 are joined with no separator to name the attachment subfolder.

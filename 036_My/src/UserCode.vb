@@ -28,14 +28,15 @@ Public Module UserCode
     'Table事件:在准备添加新附件时发生
     Sub BeforeAttachFile(e As BeforeAttachFileEvents)
         ' "wu" is returned when "mypath" is unset and serves as the not-configured marker checked
-        ' below.
+        ' below; "" is a path cleared.
         Dim Path As String = ProjectConfig.GetConfigValue("mypath", "wu")
         '当前数据行
         Dim Drrow As Evvivia.DataRow = e.DataRow
         e.DataCol.DefaultFolder = Path
-        ' With no root configured, open the path form and leave SubFolder unset.
-        If Path = "wu" Then
+        ' With no root configured, open the path form and attach nothing.
+        If Path = "wu" OrElse Path = "" Then
             Forms("路径").open()
+            e.Cancel = True
         Else
             '授设置详细添加路径
             '获取添加的列

@@ -88,9 +88,9 @@ If cnt1 IsNot Nothing AndAlso cnt3 IsNot Nothing AndAlso cnt2 IsNot Nothing Then
           End If
 
 
-      ' The new number is the count of existing children plus one, two digits wide: with three
-      ' entries under "1.02" the new entry becomes "1.02.04".
-      Dim num As Integer = OO_00oOO.DataTables("资料").Compute("count(归属)", "归属 = '" & fl1 & "'") + 1
+      ' The new number follows the highest existing child, two digits wide: with "1.02.01" and
+      ' "1.02.03" under "1.02" (1.02.02 deleted) the new entry becomes "1.02.04".
+      Dim num As Integer = Val(Microsoft.VisualBasic.Right(OO_00oOO.DataTables("资料").Compute("Max(编号)", "归属 = '" & fl1 & "'") & "", 2)) + 1
       Dim fl As String = fl1 & "." & Format(num, "00").ToString
       Dim row1 = OO_00oOO.Tables("资料").AddNew
       row1.Item("编号") = fl
@@ -253,10 +253,11 @@ Public Sub ASwBLzUwvE7DX4uJH(ByVal e As Evvivia.ControlEventArgs)
         Dim b As String = Microsoft.VisualBasic.Right(foldername, c - a - 1)  'b即为文件夹名
         Dim path As String
         path = ProjectConfig.GetConfigValue("mypath", "wu")
-        ' "wu" means no storage folder is saved yet; the path form opens and nothing is copied.
-        If path = "wu" Then
+        ' "wu" means no storage folder is saved yet, "" that it was cleared; the path form opens and
+        ' nothing is copied. Nor is anything copied while no row is current.
+        If path = "wu" OrElse path = "" Then
             OO_00oOO.Forms("路径").Open()
-        Else
+        ElseIf row IsNot Nothing Then
             Dim c1 As String
             ' The copy goes under storage folder\一级\二级\资料内容\folder name, so entries sharing those
             ' values share a directory.
@@ -287,6 +288,7 @@ Dim r1 As Row
 Dim r0 As Row
 Dim ind As Integer
 r0 = OO_00oOO.Tables("资料").Current
+If r0 Is Nothing OrElse r0.Index() = OO_00oOO.Tables("资料").Rows.Count - 1 Then Exit Sub
 ind = r0.Index()
 r1 = OO_00oOO.Tables("资料").Rows(ind + 1)
 
@@ -333,8 +335,9 @@ Public Sub AqQAiXSWOiGC4wKL7(ByVal e As Evvivia.FormEventArgs)
   Dim fm As WinForm.FileManager
   Dim path As String
   path = ProjectConfig.GetConfigValue("mypath", "you")
-  ' "you" is the unset marker here, unlike "wu" elsewhere; either one means the same missing key.
-  If path = "you" Then
+  ' "you" is the unset marker here, unlike "wu" elsewhere; either one means the same missing key,
+  ' and "" a path cleared.
+  If path = "you" OrElse path = "" Then
     OO_00oOO.Forms("路径").Open()
   Else
     ' Attachments of this column are resolved against the saved storage folder.
@@ -353,7 +356,7 @@ Public Sub A13b4c9cDawDSfNqd(ByVal e As Evvivia.FormEventArgs)
 Dim fm As WinForm.FileManager
   Dim path As String
   path = ProjectConfig.GetConfigValue("mypath", "you")
-  If path = "you" Then
+  If path = "you" OrElse path = "" Then
    OO_00oOO.Forms("路径").Open()
   Else
     OO_00oOO.DataTables("备忘录").DataCols("附件").DefaultFolder = path
@@ -445,6 +448,7 @@ Dim r1 As Row
 Dim r0 As Row
 Dim ind As Integer
 r0 = OO_00oOO.Tables("资料").Current
+If r0 Is Nothing OrElse r0.Index() = 0 Then Exit Sub
 ind = r0.Index()
 r1 = OO_00oOO.Tables("资料").Rows(ind - 1)
 

@@ -178,6 +178,11 @@ Public Class DocumentsTests
         Assert.Equal("100000", visible())
         Press("主窗口", "全部展开")
         Assert.Equal("111111", visible())
+        ' A new entry after a deleted one takes the next number, not the deleted one's.
+        g.CurrentCell = g("资料内容", 2)
+        Press("主窗口", "删除资料")
+        AddEntry("商务资料", "报价单", "丁")
+        Assert.Equal("1,1.02,1.02.02,1.01,1.01.01,1.02.03", Column("资料", "编号"))
     End Sub
 
     <Fact>
@@ -186,10 +191,12 @@ Public Class DocumentsTests
         For Each s As String In {"甲", "乙", "丙"}
             AddEntry("商务资料", "报价单", s)
         Next
-        ' 上移 on the first row: 042's handler fails, the host shows the error and goes on.
+        ' 上移 on the first row and 下移 on the last do nothing.
         g.CurrentCell = g("资料内容", 0)
         Press("主窗口", "上移")
-        Assert.StartsWith("042_part.AY1OEqI0VysY1H8We: ", Dialogs.Shown.Last())
+        g.CurrentCell = g("资料内容", 4)
+        Press("主窗口", "下移")
+        Assert.Empty(Dialogs.Shown)
         g.CurrentCell = g("资料内容", 4)
         Press("主窗口", "上移")
         Assert.Equal("甲,丙,乙", String.Join(",", Tables("资料").Rows.Skip(2).Select(Function(r) r("资料内容"))))
@@ -222,9 +229,10 @@ Public Class DocumentsTests
         IO.File.WriteAllText(file, "x")
         Dim g As DataGridView = Shown("资料")
         AddEntry("商务资料", "报价单", "甲")
-        ' Without a stored path the attachment asks for one.
+        ' Without a stored path the attachment asks for one and opens no file dialog.
         ClickCell(g, "影像", 2)
         Assert.True(Forms("路径").Opened)
+        Assert.Empty(Dialogs.Shown)
         Forms("路径").Close()
         Dim dir As String = Store()
         ClickCell(g, "影像", 1) ' a node row has no 归属: locked
@@ -257,6 +265,10 @@ Public Class DocumentsTests
         AddFile("备忘录附件")
         Assert.StartsWith("备忘录\", CStr(r("附件")))
         Assert.True(IO.File.Exists(Path.Combine(dir, CStr(r("附件")).Replace("\"c, Path.DirectorySeparatorChar))))
+        ProjectConfig.SaveConfigValue("mypath", "") ' as 清除路径 leaves it: attaching asks for the path again
+        Dialogs.Reset()
+        AddFile("备忘录附件")
+        Assert.Empty(Dialogs.Shown)
         Tables("备忘录").AddNew()
         g.CurrentCell = g("标记", 1)
         g.BeginEdit(True)
