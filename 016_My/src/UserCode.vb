@@ -7,9 +7,8 @@ Public Module UserCode
     Public Sub ValidateEdit(ByVal e As ValidateEditEventArgs)
         If e.Col.Name = "联系电话" Then
             Dim text As String = e.Text
-            ' The 11-digit alternative is unanchored, so any text containing eleven digits in a
-            ' row passes; the other forms must match the whole text.
-            Dim rx As Regex = New Regex("((\d{11})|^((\d{7,8})|(\d{4}|\d{3})-(\d{7,8})|(\d{4}|\d{3})-(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1})|(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1}))$)")
+            ' Each form, the 11-digit one too, must match the whole text.
+            Dim rx As Regex = New Regex("^((\d{11})|((\d{7,8})|(\d{4}|\d{3})-(\d{7,8})|(\d{4}|\d{3})-(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1})|(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1})))$")
 
 
             If Not rx.IsMatch(text) Then
@@ -38,7 +37,8 @@ Public Module UserCode
     End Sub
 
     Public Sub DataColChanged(ByVal e As DataColEventArgs)
-        e.DataRow("折扣") = 1
+        ' An empty discount is 1; one entered is kept.
+        If e.DataRow.IsNull("折扣") Then e.DataRow("折扣") = 1
     End Sub
     Public Sub DataRowAdded(ByVal e As DataRowEventArgs)
         '自动生成客户ID

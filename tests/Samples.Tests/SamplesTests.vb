@@ -78,10 +78,10 @@ Public Class SamplesTests
         Assert.Equal(head & "01", r("客户ID"))
         Assert.Equal(head & "02", t.AddNew()("客户ID"))
         r("客户名称") = "甲"
+        r("折扣") = 0.9
         Assert.True(Type("客户", 0, "联系电话", "0755-12345678"))
         Assert.Equal("0755-12345678", r("联系电话"))
-        r("折扣") = 0.9
-        Assert.Equal(1.0, r("折扣"))
+        Assert.Equal(0.9, r("折扣"))
         DoubleClickRowHeader(Shown("客户"), 0)
         Assert.True(Forms("修改客户").Opened)
     End Sub
