@@ -9,7 +9,7 @@ Public Module UserCode
         If e.IsFocusCell AndAlso e.Col.Name = "县市" Then
             '给县市设置的下拉列表框
             '只显示相同省份的县市
-            e.Col.ComboList = DataTables("行政区域").GetComboListString("县市", "[省] = '" & e.Row("省") & "'", "")
+            e.Col.ComboList = DataTables("行政区域").GetComboListString("县市", "[省] = '" & Replace(e.Row("省"), "'", "''") & "'", "")
         End If
     End Sub
 
@@ -21,7 +21,7 @@ Public Module UserCode
 
             '根据省份与城市的信息，查找出区号与邮编
             Dim dr As Evvivia.DataRow
-            Dim sFilter As String = "[省] = '" & e.DataRow("省") & "' And [县市] = '" & e.DataRow("县市") & "'"
+            Dim sFilter As String = "[省] = '" & Replace(e.DataRow("省"), "'", "''") & "' And [县市] = '" & Replace(e.DataRow("县市"), "'", "''") & "'"
             dr = DataTables("行政区域").Find(sFilter, "", 0)
             If Not dr Is Nothing Then
                 e.DataRow("区号") = dr("区号")
