@@ -22,7 +22,7 @@ Public Module UserCode
     End Sub
 
     Public Sub MainTableChanged()
-        If MainTable.Name <> "级联列表" Then
+        If MainTable.Name = "级联列表" Then
             Tables("级联列表").Cols("省").ComboList = DataTables("行政区域").GetComboListString("省")
         End If
     End Sub

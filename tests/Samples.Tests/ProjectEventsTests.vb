@@ -25,13 +25,12 @@ Public Class ProjectEventsTests
         MarkModifedCell = True ' as the ribbon's toggle turns it on
         MainTable = Tables("员工")
         Assert.True(MarkModifedCell)
-        Assert.Equal("广东|湖南", Tables("级联列表").Cols("省").ComboList)
         MainTable = Tables("统计表1")
         Assert.False(MarkModifedCell)
         Forms("返回").Open()
         DataTables("行政区域").AddNew()("省") = "四川"
         MainTable = Tables("级联列表")
         Assert.False(Forms("返回").Opened)
-        Assert.Equal("广东|湖南", Tables("级联列表").Cols("省").ComboList)
+        Assert.Equal("广东|湖南|四川", Tables("级联列表").Cols("省").ComboList)
     End Sub
 End Class
