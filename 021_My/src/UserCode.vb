@@ -11,7 +11,7 @@ Public Module UserCode
                 Dim row1 As Evvivia.DataRow, rows As List(Of Evvivia.DataRow)
                 Dim row As Evvivia.DataRow = e.DataRow
                 '获取被更新行之前出现的一行
-                row1 = e.DataTable.Find("[_SortKey] < " & row("_SortKey") & " And [产品] = '" & row("产品") & "'", "[_SortKey] Desc", 0)
+                row1 = e.DataTable.Find("[_SortKey] < " & row("_SortKey") & " And [产品] = '" & Replace(row("产品"), "'", "''") & "'", "[_SortKey] Desc", 0)
                 If row1 Is Nothing Then
                     '如果第一行是新增的，则给它赋初值
                     row("库存") = row("入库") - row("出库")
@@ -20,7 +20,7 @@ Public Module UserCode
                     row1 = row
                 End If
                 '获取与被更新行产品名称相同的所有数据行
-                rows = e.DataTable.Select("[_SortKey] >= " & row1("_SortKey") & " And [产品] = '" & row1("产品") & "'")
+                rows = e.DataTable.Select("[_SortKey] >= " & row1("_SortKey") & " And [产品] = '" & Replace(row1("产品"), "'", "''") & "'", "[_SortKey]")
                 '根据与被更新行产品名称相同的行的顺序，依次计算库存
                 For i As Integer = 1 To rows.Count - 1
                     ' Each balance builds on the row before it, so rows are processed in order;
@@ -41,7 +41,7 @@ Public Module UserCode
         '获取移动后处于新位置的数据行
         Dim row As Evvivia.Row = e.Table.Rows(e.NewIndex)
         '组合一个筛选条件
-        Dim filter As String = "[_SortKey] >= " & minSortKey & " And [产品] = '" & row("产品") & "'"
+        Dim filter As String = "[_SortKey] >= " & minSortKey & " And [产品] = '" & Replace(row("产品"), "'", "''") & "'"
         '手动引发数据列更改事件
         e.Table.DataTable.DataCols("入库").RaiseDataColChanged(filter)
     End Sub
