@@ -196,7 +196,7 @@ Public Module UserCode
         Dim paper As String = e.Form.Controls("ComboBox1").text
         Dim strFilter As String
         If paper > "" Then
-            strFilter = strFilter & IIf(strFilter > "", " and  ", "") & " 纸张名称 like '%" & paper & "%'"
+            strFilter = strFilter & IIf(strFilter > "", " and  ", "") & " 纸张名称 like '%" & Replace(paper, "'", "''") & "%'"
         End If
 
         us.Tables("纸张设置").Filter = strFilter
@@ -292,7 +292,7 @@ Public Module UserCode
         StartDate = e.Form.Controls("开始日期").text
         EndtDate = e.Form.Controls("结束日期").text
         If paper > "" Then
-            str.Add("客户名称 like '%" & paper & "%'")
+            str.Add("客户名称 like '%" & Replace(paper, "'", "''") & "%'")
         End If
 
         If StartDate > "" Then
@@ -1234,7 +1234,7 @@ Public Module UserCode
         StartDate = e.Form.Controls("开始日期").text
         EndtDate = e.Form.Controls("结束日期").text
         If paper > "" Then
-            str.Add("供货商家 like '%" & paper & "%'")
+            str.Add("供货商家 like '%" & Replace(paper, "'", "''") & "%'")
         End If
 
         If StartDate > "" Then
@@ -1288,7 +1288,7 @@ Public Module UserCode
         StartDate = e.Form.Controls("开始日期").text
         EndtDate = e.Form.Controls("结束日期").text
         If paper > "" Then
-            str.Add("客户名称 like '%" & paper & "%'")
+            str.Add("客户名称 like '%" & Replace(paper, "'", "''") & "%'")
         End If
 
         If StartDate > "" Then
@@ -1697,7 +1697,7 @@ Public Module UserCode
 
 
             For r = 1 To sheet.Rows.Count - 1
-                Dim dr As Evvivia.DataRow = t.DataTable.Find("客户名称 = '" & sheet(r, 0).Text & "'", "", 0)      '第一列为关键列
+                Dim dr As Evvivia.DataRow = t.DataTable.Find("客户名称 = '" & Replace(sheet(r, 0).Text, "'", "''") & "'", "", 0)      '第一列为关键列
                 If dr Is Nothing Then
                     dr = t.DataTable.AddNew(1)
                     newCount += 1
@@ -1933,7 +1933,7 @@ Public Module UserCode
         StartDate = e.Form.Controls("开始日期").text
         EndtDate = e.Form.Controls("结束日期").text
         If paper > "" Then
-            str.Add("供货商家 like '%" & paper & "%'")
+            str.Add("供货商家 like '%" & Replace(paper, "'", "''") & "%'")
         End If
 
         If StartDate > "" Then
@@ -2350,7 +2350,7 @@ Public Module UserCode
         Dim paper As String = e.Form.Controls("ComboBox1").text
         Dim strFilter As String
         If paper > "" Then
-            strFilter = strFilter & IIf(strFilter > "", " and  ", "") & " 商家名称 like '%" & paper & "%'"
+            strFilter = strFilter & IIf(strFilter > "", " and  ", "") & " 商家名称 like '%" & Replace(paper, "'", "''") & "%'"
         End If
         us.Tables("供货商家").Filter = strFilter
 
@@ -2403,7 +2403,7 @@ Public Module UserCode
         StartDate = e.Form.Controls("开始日期").text
         EndtDate = e.Form.Controls("结束日期").text
         If paper > "" Then
-            str.Add("客户名称 like '%" & paper & "%'")
+            str.Add("客户名称 like '%" & Replace(paper, "'", "''") & "%'")
         End If
 
         If StartDate > "" Then
@@ -2546,7 +2546,7 @@ Public Module UserCode
         Dim 客户名称 As String = e.Form.Controls("ComboBox1").text
         Dim strFilter As String
         If 客户名称 > "" Then
-            strFilter = strFilter & IIf(strFilter > "", " and  ", "") & " 客户名称 like '%" & 客户名称 & "%'"
+            strFilter = strFilter & IIf(strFilter > "", " and  ", "") & " 客户名称 like '%" & Replace(客户名称, "'", "''") & "%'"
         End If
         Us.tables("客户表").Filter = strFilter
     End Sub

@@ -217,7 +217,8 @@ Public Class PrintingFormsTests
         Dim o As Row = Tables("订单表").Current
         Press("新增订单", "添加明细")
         Assert.Equal("客户名称不能为空!", Dialogs.Shown.Last())
-        For Each c As String() In {({"客户名称", "星辰广告"}), ({"联系人", "李明"}), ({"手机", "13800138000"}), ({"提货方式", "自提"})}
+        Dim fill As String()() = {({"客户名称", "星辰广告"}), ({"联系人", "李明"}), ({"手机", "13800138000"}), ({"提货方式", "自提"})}
+        For Each c As String() In fill
             o(c(0)) = c(1)
         Next
         Press("新增订单", "添加明细")
@@ -249,6 +250,19 @@ Public Class PrintingFormsTests
         Press("订单管理", "删除订单")
         Assert.Equal("订单编号 " & o("订单编号") & " 已审核 , 不能删除!", Dialogs.Shown.Last())
         Assert.Equal(1L, count("订单表"))
+
+        ' A line saved in 新增订单 and deleted there is gone from the database too.
+        Link("新增订单")
+        Press("新增订单", "新增")
+        For Each c As String() In fill
+            Tables("订单表").Current(c(0)) = c(1)
+        Next
+        Press("新增订单", "添加明细")
+        Press("新增订单", "直接保存")
+        Assert.Equal(1L, count("订单明细表"))
+        Dialogs.Answer("Yes")
+        Press("新增订单", "删除明细")
+        Assert.Equal(0L, count("订单明细表"))
     End Sub
     <Fact>
     Public Sub Printing_an_order_fills_the_template_and_previews_it()
