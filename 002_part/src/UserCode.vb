@@ -50,21 +50,31 @@ Public Module UserCode
                 e.DataRow("纸张ID") = newRow("纸张ID")
             End If
         End If
-        If e.DataCol.Name = "纸张名称" OrElse e.DataCol.Name = "纸张ID" OrElse e.DataCol.Name = "数量" Then
+        ' A paper name sets 纸张ID, whose change counts the line in stock.
+        If e.DataCol.Name = "纸张ID" OrElse e.DataCol.Name = "数量" Then
             '添加库存表
+            ' A changed quantity adds its difference; a changed 纸张ID moves the whole quantity.
+            Dim qty As Double = e.DataRow("数量") - IIf(e.DataCol.Name = "数量", e.OldValue, 0)
 
-            If e.DataRow("纸张名称") <> Nothing AndAlso e.DataRow("数量") <> Nothing Then
+            If e.DataRow("纸张名称") <> Nothing AndAlso qty <> 0 Then
                 '查询纸张名称
                 Dim daytoday As DateTime
                 daytoday = Date.Today
                 Dim row As DataRow
+                If e.DataCol.Name = "纸张ID" AndAlso e.OldValue <> "" Then
+                    row = DataTables("产品库存表").Find("纸张ID = '" & e.OldValue & "'")
+                    If Not row Is Nothing Then
+                        row("数量") = row("数量") - qty
+                        row.Save()
+                    End If
+                End If
                 ' Stock holds one row per 纸张ID; a match adds to its quantity, otherwise a new
                 ' stock row is created.
                 row = DataTables("产品库存表").Find("纸张ID = '" & e.DataRow("纸张ID") & "'")
 
                 If Not row Is Nothing Then
                     '相加
-                    row("数量") = row("数量") + e.DataRow("数量")
+                    row("数量") = row("数量") + qty
                     row("规格") = e.DataRow("规格")
                     row("单位") = e.DataRow("单位")
                     row("日期") = daytoday
@@ -76,7 +86,7 @@ Public Module UserCode
                     row1("纸张ID") = e.DataRow("纸张ID")
                     row1("规格") = e.DataRow("规格")
                     row1("单位") = e.DataRow("单位")
-                    row1("数量") = 0 + e.DataRow("数量")
+                    row1("数量") = 0 + qty
                     row1("日期") = daytoday
                     row1.Save()
 

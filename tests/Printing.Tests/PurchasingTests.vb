@@ -44,6 +44,13 @@ Public Class PurchasingTests
         ' A changed price changes the amount and the header's total.
         Assert.True(Type(lines, 0, "采购单价", "6"))
         Assert.Equal({CObj(120.0), 120.0}, {l("金额"), head("合计金额")})
+        ' A changed quantity adds its difference; another paper takes the line's quantity along.
+        Assert.True(Type(lines, 0, "数量", "30"))
+        Assert.Equal(130.0, stock("数量"))
+        Assert.True(Type(lines, 0, "纸张名称", "200g铜版纸"))
+        Assert.Equal({CObj(100.0), 30.0}, {stock("数量"), DataTables("产品库存表").Find("纸张ID = '0002'")("数量")})
+        Assert.True(Type(lines, 0, "纸张名称", "157g铜版纸"))
+        Assert.Equal(130.0, stock("数量"))
 
         ' A paper not yet set up is added to 纸张设置 and gets a stock row of its own.
         Dim l2 As Row = Add(lines, "纸张名称", "哑银不干胶", "数量", 5)
