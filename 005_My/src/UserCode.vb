@@ -23,7 +23,8 @@ Public Module UserCode
             str = str.Replace(vbLf, "").Replace(vbCr, ";").Replace(ChrW(&HFF0C), ",")
 
 
-            Dim A() As String = str.Split(";")
+            ' The empty record after a closing line break is skipped.
+            Dim A() As String = str.Split({";"c}, StringSplitOptions.RemoveEmptyEntries)
 
             For I = 0 To A.Length - 1
 

@@ -14,7 +14,7 @@ Public Class StartTests
         Tables("纸张设置").Save()
         Dim file As String = Path.Combine(Folder, "Attachments", "addtable.txt")
         Directory.CreateDirectory(Path.GetDirectoryName(file))
-        IO.File.WriteAllText(file, "工序表/工序名称(String，20)|工时(Double)|完工(Boolean)" & vbCrLf & "纸张设置/备注(备注)|克重(Integer)|到货日期(DateTime)")
+        IO.File.WriteAllText(file, "工序表/工序名称(String，20)|工时(Double)|完工(Boolean)" & vbCrLf & "纸张设置/备注(备注)|克重(Integer)|到货日期(DateTime)" & vbCrLf)
         Dim w As New EvviviaHost.MainWindow()
         w.Show()
         Item(w, "更新表结构").PerformClick()
