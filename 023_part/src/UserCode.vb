@@ -9,7 +9,7 @@ Public Module UserCode
             Dim message = e.Text
             ' Accepts 11 digits, or 7–8 digits with an optional hyphenated 3–4 digit area code and
             ' 1–4 digit extension.
-            Dim regex = New Regex("((\d{11})|^((\d{7,8})|(\d{4}|\d{3})-(\d{7,8})|(\d{4}|\d{3})-(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1})|(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1}))$)")
+            Dim regex = New Regex("^((\d{11})|((\d{7,8})|(\d{4}|\d{3})-(\d{7,8})|(\d{4}|\d{3})-(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1})|(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1})))$")
             '电话格式不相同！
 
             If regex.IsMatch(message) = False Then

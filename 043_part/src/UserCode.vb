@@ -11,8 +11,8 @@ Public Module UserCode
         If e.Col.Name = "联系电话" Then
             Dim str As String
             str = e.Text
-            ' Any eleven consecutive digits match, since that branch has no anchors.
-            Dim r As New System.Text.RegularExpressions.Regex("((\d{11})|^((\d{7,8})|(\d{4}|\d{3})-(\d{7,8})|(\d{4}|\d{3})-(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1})|(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1}))$)")
+            ' Eleven digits, or 7–8 digits with an optional hyphenated 3–4 digit area code and 1–4 digit extension.
+            Dim r As New System.Text.RegularExpressions.Regex("^((\d{11})|((\d{7,8})|(\d{4}|\d{3})-(\d{7,8})|(\d{4}|\d{3})-(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1})|(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1})))$")
             If r.IsMatch(str) = False Then
                 MsgBox("号码有误")
                 e.Cancel = True

@@ -29,6 +29,7 @@ Public Class QuoteSupplierTests
         r("商家名称") = "华艺纸业"
         Assert.False(Type("供货商家", 0, "电话", "12345"))
         Assert.Equal("号码有误", Dialogs.Shown.Last())
+        Assert.False(Type("供货商家", 0, "电话", "138001380001"))
         Assert.True(Type("供货商家", 0, "电话", "0755-12345678"))
         Assert.Equal("0755-12345678", r("电话"))
         t.Rows(1)("商家名称") = "华艺纸业"
