@@ -45,23 +45,23 @@ Public Module UserCode
 
         Select Case e.DataCol.Name
             Case "纸价", "定律", "克重", "吨价", "规格", "印数", "损耗"
-                ' Example: 定律 2, 克重 100, 吨价 5000, 规格 4, 印数 1000, 损耗 1.05 gives 525. 规格 must be
-                ' nonzero.
-                e.DataRow("纸价") = e.DataRow("定律") * e.DataRow("克重") / 1000 * e.DataRow("吨价") / 500 / e.DataRow("规格") * e.DataRow("印数") * e.DataRow("损耗")
+                ' Example: 定律 2, 克重 100, 吨价 5000, 规格 4, 印数 1000, 损耗 1.05 gives 525. An empty
+                ' 规格 leaves 纸价 as it is.
+                If e.DataRow("规格") <> 0 Then e.DataRow("纸价") = e.DataRow("定律") * e.DataRow("克重") / 1000 * e.DataRow("吨价") / 500 / e.DataRow("规格") * e.DataRow("印数") * e.DataRow("损耗")
         End Select
 
 
         Select Case e.DataCol.Name
             Case "开机费", "千印价", "值", "印数"
-                ' Example: 开机费 200, 印数 10000, 值 2, 千印价 30 gives 350. 值 must be nonzero.
-                e.DataRow("印费") = e.DataRow("开机费") + e.DataRow("印数") / e.DataRow("值") / 1000 * e.DataRow("千印价")
+                ' Example: 开机费 200, 印数 10000, 值 2, 千印价 30 gives 350. An empty 值 leaves 印费 as it is.
+                If e.DataRow("值") <> 0 Then e.DataRow("印费") = e.DataRow("开机费") + e.DataRow("印数") / e.DataRow("值") / 1000 * e.DataRow("千印价")
         End Select
 
         Select Case e.DataCol.Name
             Case "纸价", "开机费", "千印价", "值", "印数"
                 ' Recomputes the printing fee inline instead of reading 印费, so this formula and
                 ' the 印费 formula must change together.
-                e.DataRow("印刷费合计") = e.DataRow("纸价") + e.DataRow("开机费") + e.DataRow("印数") / e.DataRow("值") / 1000 * e.DataRow("千印价")
+                If e.DataRow("值") <> 0 Then e.DataRow("印刷费合计") = e.DataRow("纸价") + e.DataRow("开机费") + e.DataRow("印数") / e.DataRow("值") / 1000 * e.DataRow("千印价")
         End Select
 
 

@@ -18,6 +18,9 @@ Public Class QuoteSupplierTests
             q(CStr(c(0))) = c(1)
         Next
         Assert.Equal({525.0, 350.0, 875.0}, {"纸价", "印费", "印刷费合计"}.Select(Function(c) Math.Round(CDbl(q(c)), 6)))
+        ' A quote priced before its 开度 is chosen has no prices yet.
+        Dim q2 As Row = Add("印刷报价表", "开幅", "正度", "纸张名称", "100g双胶纸", "吨价", 5000, "损耗", 1.05, "印数", 10000)
+        Assert.Equal({0.0, 0.0, 0.0}, {"纸价", "印费", "印刷费合计"}.Select(Function(c) CDbl(q2(c))))
     End Sub
 
     <Fact>
