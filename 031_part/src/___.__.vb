@@ -6,8 +6,8 @@ Public Module UserCode
     Public Sub PrepareEdit(ByVal e As RowColEventArgs)
         Select Case e.Col.Name
             Case "制版类型", "制版费用"
-                If e.Row("需要制版") = True Then
-                    ' When plate-making is required, plate type and fee cannot be edited by hand.
+                If e.Row("需要制版") = False Then
+                    ' Plate type and fee are edited only on a line that needs plate-making.
                     e.Cancel = True
                 End If
         End Select
@@ -105,10 +105,18 @@ Public Module UserCode
     End Sub
     '在行提交数据库之前触发此事件。主要是控制库存，当一行提交数据库时，查找出对应的行减少库存数量
     Public Sub BeforeSaveDataRow(ByVal e As DataRowEventArgs)
+        ' A line saved before first gives back what that save took, so stock is reduced by the
+        ' line only once.
+        If e.DataRow.OriginalIsNull("纸张名称") = False And e.DataRow.OriginalIsNull("数量") = False Then
+            Dim dr As DataRow = DataTables("产品库存表").Find("纸张ID = '" & e.DataRow.OriginalValue("纸张ID") & "'", "", 0)
+            If dr IsNot Nothing Then
+                dr("数量") = dr("数量") + e.DataRow.OriginalValue("数量")
+                dr.Save()
+            End If
+        End If
         If e.DataRow.IsNull("纸张名称") = False And e.DataRow.IsNull("数量") = False Then
             Dim nowdate As Date = Date.Today
-            ' Stock is matched by paper ID and reduced by this line's quantity each time the row
-            ' is saved.
+            ' Stock is matched by paper ID and reduced by this line's quantity.
             Dim dr As DataRow = DataTables("产品库存表").Find("纸张ID = '" & e.DataRow("纸张ID") & "'", "", 0)
             If dr IsNot Nothing Then
                 dr("数量") = dr("数量") - e.DataRow("数量")
@@ -173,10 +181,12 @@ Public Module UserCode
     Public Sub DataRowDeleting(ByVal e As DataRowEventArgs)
         '删除时给库存添加回来
         Dim nowdate As Date = Date.Today
-        ' Deleting a line returns its quantity to the matching stock row.
-        Dim dr As DataRow = DataTables("产品库存表").Find("纸张ID = '" & e.DataRow("纸张ID") & "'", "", 0)
+        ' Deleting a line returns what its last save took to the matching stock row; a line never
+        ' saved took nothing.
+        If e.DataRow.OriginalIsNull("纸张名称") Or e.DataRow.OriginalIsNull("数量") Then Exit Sub
+        Dim dr As DataRow = DataTables("产品库存表").Find("纸张ID = '" & e.DataRow.OriginalValue("纸张ID") & "'", "", 0)
         If dr IsNot Nothing Then
-            dr("数量") = dr("数量") + e.DataRow("数量")
+            dr("数量") = dr("数量") + e.DataRow.OriginalValue("数量")
             dr("日期") = nowdate
             '提交数据库
             dr.Save()

@@ -60,15 +60,19 @@ Public Class OrderTests
         Assert.Equal({CObj(0.3), 20.0, "华艺制版", 150.0, 200.0}, {Math.Round(CDbl(l("后期价格")), 6), l("工艺成本"), l("制版厂家"), l("制版成本"), l("制版费用")})
         Assert.Equal({430.0, 270.0, 160.0}, {"金额", "成本总价", "利润"}.Select(Function(c) Math.Round(CDbl(l(c)), 6)))
 
-        ' Plate fields are locked while 需要制版 is ticked.
-        Assert.NotNull(Offered(lines, 0, "制版费用"))
-        l("需要制版") = True
-        Assert.Null(Offered(lines, 0, "制版类型"))
+        ' Plate fields open only while 需要制版 is ticked.
         Assert.Null(Offered(lines, 0, "制版费用"))
+        l("需要制版") = True
+        Assert.NotNull(Offered(lines, 0, "制版类型"))
+        Assert.NotNull(Offered(lines, 0, "制版费用"))
 
         ' Saving a line takes its quantity from stock.
         Tables(lines).Save()
         Assert.Equal(400.0, stock("数量"))
+        ' Saved again after a change, it takes only the change.
+        l("数量") = 150
+        Tables(lines).Save()
+        Assert.Equal(350.0, stock("数量"))
 
         ' A paper not yet set up joins 纸张设置 with its category's specs.
         Dim l2 As Row = Add(lines, "产品类别", "不干胶", "纸张名称", "哑银不干胶")
@@ -76,7 +80,9 @@ Public Class OrderTests
         Assert.Equal({"0003", "A4|A3", "张"}, {l2("纸张ID"), l2("产品规格"), l2("单位")})
         Assert.Equal("不干胶", DataTables("纸张设置").Find("纸张ID = '0003'")("产品类别"))
 
-        ' Deleting a line puts its quantity back.
+        ' A line deleted before it was ever saved took nothing; deleting a saved one puts its quantity back.
+        Add(lines, "纸张名称", "157g铜版纸", "数量", 50).DataRow.Delete()
+        Assert.Equal(350.0, stock("数量"))
         l.DataRow.Delete()
         Assert.Equal(500.0, stock("数量"))
 
