@@ -60,7 +60,7 @@ Public Module UserCode
                 '在新数值不等于空的情况下 进行查找
                 Dim str As New List(Of String)
                 For i = 0 To CheckColumns.Length - 1
-                    str.Add(CheckColumns(i) & "='" & e.DataRow(CheckColumns(i)) & "'")
+                    str.Add(CheckColumns(i) & "='" & Replace(e.DataRow(CheckColumns(i)), "'", "''") & "'")
                 Next
                 ' The date literal is wrapped in # or in quotes depending on the SourceType of
                 ' connection "dd"; for any other type no date condition is added.

@@ -155,6 +155,14 @@ Public Class OrdersTests
         r2("交货日期") = #2026-12-20#
         Assert.True(r2.IsNull("交货日期"))
         Assert.StartsWith("此订单明细已存在这个产品和日期", Dialogs.Shown.Last())
+        Dialogs.Reset()
+        For i As Integer = 1 To 2 ' a name with a quote, twice
+            r2 = Tables("订单明细").AddNew()
+            r2("产品分类") = "纸" : r2("产品名称") = "5'A4" : r2("产品规格") = "70g"
+            Type("订单明细", Tables("订单明细").Rows.Count - 1, "交货日期", "2026-12-20")
+        Next
+        Assert.True(r2.IsNull("交货日期"))
+        Assert.StartsWith("此订单明细已存在这个产品和日期", Dialogs.Shown.Single())
         Dim g As DataGridView = Shown("订单明细")
         Tables("订单明细").ShowCheckBox = True
         ClickCell(g, "产品名称", 0)
