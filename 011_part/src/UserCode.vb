@@ -102,14 +102,15 @@ Public Module UserCode
                 D.Add(dr("订单号"), "")
             End If
 
-            If rowsInfo.ContainsKey(dr("明细键")) Then Continue For
-            rowsInfo.Add(dr("明细键"), "")
+            If Not rowsInfo.ContainsKey(dr("明细键")) Then
+                rowsInfo.Add(dr("明细键"), "")
+            End If
 
             '然后就可以删除相关数据，记住，如果不想触发该表的删除后逻辑，就要用SQL删除方法
             '如果行已经保存，则需要调用SQL删除方法
             If dr.RowState <> DataRowState.Added Then
-                ' This removes every saved record with the same 明细键, not only the current row.
-                DataTables("出入库").SQLDeleteFor("明细键='" & Replace(CStr(dr("明细键")), "'", "''") & "'")
+                ' This removes only this row's saved record, not the others with the same 明细键.
+                DataTables("出入库").SQLDeleteFor("_Identify=" & dr("_Identify"))
             End If
             '最后删除该行
             dr.Delete()

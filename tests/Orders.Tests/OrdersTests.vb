@@ -121,6 +121,7 @@ Public Class OrdersTests
         r("产品分类") = "纸" : r("产品名称") = "A4" : r("产品规格") = "70g" : r("交货日期") = #2026-12-20#
         QAT.Items("Save").View.PerformClick()
         Assert.Equal(1L, DataTables("订单明细").SQLCompute("count(*)"))
+        Assert.Equal(0L, Saved("订单管理", "入库记数", "")) ' synced, though the lines total 0
     End Sub
 
     <Fact>
@@ -249,6 +250,23 @@ Public Class OrdersTests
         Ribbon("出入库", "保存").PerformClick()
         Assert.Equal({12.0, 3.0}, {Saved("订单明细", "已入库", "产品名称='A4'"), Saved("订单明细", "已入库", "产品名称='A5'")})
         Assert.Equal({87L, 0L}, {Saved("订单管理", "入库记数", ""), Saved("订单管理", "入库", "")})
+    End Sub
+
+    <Fact>
+    Public Sub Stock_delete_removes_the_selected_records_only_and_recounts_the_line()
+        Order("A1", "甲", {"纸", "A4", "70g", 10, #2026-12-20#})
+        Dim key As String = Tables("订单明细").Rows(0)("明细键")
+        AddRows("出入库", "订单号,明细键,操作类型,操作数量", {"A1", key, "入库", 3}, {"A1", key, "入库", 4}, {"A1", key, "入库", 5})
+        Dim delete As ToolStripItem = Ribbon("出入库", "删除")
+        Idle()
+        Dim g As DataGridView = Tables("出入库").Grid
+        g.CurrentCell = g("操作数量", 0)
+        g("操作数量", 1).Selected = True
+        delete.PerformClick()
+        Assert.Equal("你确定要删除吗?", Dialogs.Shown.Last())
+        Assert.Equal(5.0, Tables("出入库").Rows.Single()("操作数量"))
+        Assert.Equal(1L, DataTables("出入库").SQLCompute("count(*)"))
+        Assert.Equal(5.0, Saved("订单明细", "已入库", ""))
     End Sub
 
     <Fact>
