@@ -52,7 +52,7 @@ Public Module UserCode
         If e.DataCol.Name = "客户名称" Then
             ' Trim first so surrounding spaces can neither dodge the reserved names nor end up in
             ' the column name.
-            e.NewValue = e.NewValue.Trim()
+            e.NewValue = Trim(e.NewValue)
             ' Option Compare Text makes these comparisons case-insensitive.
             Select Case e.NewValue
                 ' These names belong to the fixed product columns.
@@ -65,7 +65,7 @@ Public Module UserCode
                     If e.OldValue = e.NewValue Then
                         Return
                     End If
-                    If Char.IsNumber(e.NewValue(0)) Then
+                    If e.NewValue <> "" AndAlso Char.IsNumber(e.NewValue(0)) Then
                         MessageBox.Show("客户名称不能以 数字开头,请用 中文或者 字母开头")
                         e.Cancel = True
                         Return
@@ -78,7 +78,7 @@ Public Module UserCode
                             End If
                         Next
 
-                        If e.NewValue Is Nothing Then
+                        If e.NewValue = "" Then
                             MessageBox.Show("不要直接清空客户名称,请删除或者直接改名")
                             e.Cancel = True
                             Return
@@ -116,11 +116,27 @@ Public Module UserCode
 
         Dim Da As New Evvivia.ADOXBuilder("dd")
         Da.Open()
-        Da.Tables("产品信息表").AddColumn(e.DataRow.Item("客户名称"), ADOXType.IntNum, 16) '添加列 默认值0
-        Da.Close()
+        Try
+            Da.Tables("产品信息表").AddColumn(e.DataRow.Item("客户名称"), ADOXType.IntNum, 16) '添加列 默认值0
+        Finally
+            Da.Close()
+        End Try
 
         ' An empty condition sets the new column to 0 in every product row.
         Evvivia.DataTables("产品信息表").SQLReplaceFor(e.DataRow.Item("客户名称"), 0, "", False)
+        ' A renamed customer's quantities move from its old column to the new one, and the old column goes.
+        If Not e.DataRow.OriginalIsNull("客户名称") Then
+            Dim cmd As New SQLCommand
+            cmd.ConnectionName = "dd"
+            cmd.CommandText = "update {产品信息表} set [" & e.DataRow.Item("客户名称") & "] = [" & e.DataRow.OriginalValue("客户名称") & "]"
+            cmd.ExecuteNonQuery()
+            Da.Open()
+            Try
+                Da.Tables("产品信息表").DeleteColumn(e.DataRow.OriginalValue("客户名称"))
+            Finally
+                Da.Close()
+            End Try
+        End If
         DataTables.Unload("产品信息表")
         DataTables.Load("产品信息表")
         '更改列信息

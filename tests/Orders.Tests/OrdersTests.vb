@@ -369,8 +369,14 @@ Public Class OrdersTests
         CType(Forms("产品选择").Controls("TreeView1"), WinForm.TreeView).AllNodes(0).Checked = True
         Press("产品选择", "确定")
         Assert.Equal(7.0, Tables("订单明细").Rows(0)("产品单价"))
-        Tables("客户管理").Rows(0).DataRow.Delete()
+        Type("客户管理", 0, "客户名称", "")
+        Assert.Equal({"不要直接清空客户名称,请删除或者直接改名", "甲"}, {Dialogs.Shown.Last(), Tables("客户管理").Rows(0)("客户名称")})
+        Type("客户管理", 0, "客户名称", "乙") ' renamed and saved: its prices go with it
+        Tables("客户管理").Save()
         Assert.False(DataTables("产品信息表").DataCols.Contains("甲"))
+        Assert.Equal(7L, Saved("产品信息表", "乙", ""))
+        Tables("客户管理").Rows(0).DataRow.Delete()
+        Assert.False(DataTables("产品信息表").DataCols.Contains("乙"))
     End Sub
 
     <Fact>
