@@ -33,7 +33,7 @@ Public Module UserCode
         For Each r As Row In Tables("订单明细").Rows
             ' Products already on this order are dropped, so the tree only offers ones not yet
             ' added.
-            dt.DeleteFor("产品分类='" & r("产品分类") & "' and 产品名称='" & r("产品名称") & "' and 产品规格='" & r("产品规格") & "'")
+            dt.DeleteFor("产品分类='" & Replace(r("产品分类"), "'", "''") & "' and 产品名称='" & Replace(r("产品名称"), "'", "''") & "' and 产品规格='" & Replace(r("产品规格"), "'", "''") & "'")
         Next
 
         If dt.DataRows.Count = 0 Then
@@ -89,7 +89,7 @@ Public Module UserCode
                 r(cols(l)) = parts(l)
             Next
 
-            Dim row = reader.Find("产品分类='" & r("产品分类") & "' and 产品名称='" & r("产品名称") & "' and 产品规格='" & r("产品规格") & "'")
+            Dim row = reader.Find("产品分类='" & Replace(r("产品分类"), "'", "''") & "' and 产品名称='" & Replace(r("产品名称"), "'", "''") & "' and 产品规格='" & Replace(r("产品规格"), "'", "''") & "'")
 
             If row Is Nothing Then Continue For
 
