@@ -121,6 +121,7 @@ Public Class OrdersTests
         r("产品分类") = "纸" : r("产品名称") = "A4" : r("产品规格") = "70g" : r("交货日期") = #2026-12-20#
         QAT.Items("Save").View.PerformClick()
         Assert.Equal(1L, DataTables("订单明细").SQLCompute("count(*)"))
+        Assert.Equal(0L, Saved("订单管理", "入库记数", "")) ' synced, though the lines total 0
     End Sub
 
     <Fact>
@@ -155,6 +156,14 @@ Public Class OrdersTests
         r2("交货日期") = #2026-12-20#
         Assert.True(r2.IsNull("交货日期"))
         Assert.StartsWith("此订单明细已存在这个产品和日期", Dialogs.Shown.Last())
+        Dialogs.Reset()
+        For i As Integer = 1 To 2 ' a name with a quote, twice
+            r2 = Tables("订单明细").AddNew()
+            r2("产品分类") = "纸" : r2("产品名称") = "5'A4" : r2("产品规格") = "70g"
+            Type("订单明细", Tables("订单明细").Rows.Count - 1, "交货日期", "2026-12-20")
+        Next
+        Assert.True(r2.IsNull("交货日期"))
+        Assert.StartsWith("此订单明细已存在这个产品和日期", Dialogs.Shown.Single())
         Dim g As DataGridView = Shown("订单明细")
         Tables("订单明细").ShowCheckBox = True
         ClickCell(g, "产品名称", 0)
@@ -241,6 +250,23 @@ Public Class OrdersTests
         Ribbon("出入库", "保存").PerformClick()
         Assert.Equal({12.0, 3.0}, {Saved("订单明细", "已入库", "产品名称='A4'"), Saved("订单明细", "已入库", "产品名称='A5'")})
         Assert.Equal({87L, 0L}, {Saved("订单管理", "入库记数", ""), Saved("订单管理", "入库", "")})
+    End Sub
+
+    <Fact>
+    Public Sub Stock_delete_removes_the_selected_records_only_and_recounts_the_line()
+        Order("A1", "甲", {"纸", "A4", "70g", 10, #2026-12-20#})
+        Dim key As String = Tables("订单明细").Rows(0)("明细键")
+        AddRows("出入库", "订单号,明细键,操作类型,操作数量", {"A1", key, "入库", 3}, {"A1", key, "入库", 4}, {"A1", key, "入库", 5})
+        Dim delete As ToolStripItem = Ribbon("出入库", "删除")
+        Idle()
+        Dim g As DataGridView = Tables("出入库").Grid
+        g.CurrentCell = g("操作数量", 0)
+        g("操作数量", 1).Selected = True
+        delete.PerformClick()
+        Assert.Equal("你确定要删除吗?", Dialogs.Shown.Last())
+        Assert.Equal(5.0, Tables("出入库").Rows.Single()("操作数量"))
+        Assert.Equal(1L, DataTables("出入库").SQLCompute("count(*)"))
+        Assert.Equal(5.0, Saved("订单明细", "已入库", ""))
     End Sub
 
     <Fact>
@@ -343,8 +369,14 @@ Public Class OrdersTests
         CType(Forms("产品选择").Controls("TreeView1"), WinForm.TreeView).AllNodes(0).Checked = True
         Press("产品选择", "确定")
         Assert.Equal(7.0, Tables("订单明细").Rows(0)("产品单价"))
-        Tables("客户管理").Rows(0).DataRow.Delete()
+        Type("客户管理", 0, "客户名称", "")
+        Assert.Equal({"不要直接清空客户名称,请删除或者直接改名", "甲"}, {Dialogs.Shown.Last(), Tables("客户管理").Rows(0)("客户名称")})
+        Type("客户管理", 0, "客户名称", "乙") ' renamed and saved: its prices go with it
+        Tables("客户管理").Save()
         Assert.False(DataTables("产品信息表").DataCols.Contains("甲"))
+        Assert.Equal(7L, Saved("产品信息表", "乙", ""))
+        Tables("客户管理").Rows(0).DataRow.Delete()
+        Assert.False(DataTables("产品信息表").DataCols.Contains("乙"))
     End Sub
 
     <Fact>
