@@ -5,9 +5,8 @@ Partial Public Class Table
   ''' </summary>
   Default Public ReadOnly Property ImportMapping(ByVal mappingname As String) As ImportMappingInfo
     Get
-      ' Default property, so table(name) reads here. CType throws InvalidCastException if the
-      ' stored item is of another type.
-      Return CType(Me._ImportMappings(mappingname), ImportMappingInfo)
+      ' Default property, so table(name) reads here.
+      Return Me._ImportMappings(mappingname)
     End Get
   End Property
 
