@@ -178,14 +178,14 @@ Public Class LineControl
 
         End Select
 
-        Dim brush As New Pen(Color.Transparent)
+        Dim transparentPen As New Pen(Color.Transparent)
         ' Create region for line.
-        e.Graphics.DrawPath(brush, regionPath)
+        e.Graphics.DrawPath(transparentPen, regionPath)
         ' The region limits both painting and mouse hits to the band. It is rebuilt on every
         ' paint, so it follows changes in size, thickness and direction.
         Me.Region = New Region(regionPath)
         pen.Dispose()
-        brush.Dispose()
+        transparentPen.Dispose()
         regionPath.Dispose()
 
     End Sub

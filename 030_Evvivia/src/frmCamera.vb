@@ -105,11 +105,11 @@ Partial Public Class frmCamera
     ''' <summary>
     ''' Releases the capture driver whenever the dialog closes, including after OK.
     ''' </summary>
-    Private Sub Form1_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+    Private Sub frmCamera_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ClosePreviewWindow()
     End Sub
 
-    Private Sub Form1_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub frmCamera_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         OpenPreviewWindow()
     End Sub
 
@@ -157,7 +157,7 @@ Partial Public Class frmCamera
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 
-    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnProperty.Click
+    Private Sub btnProperty_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnProperty.Click
         ' Opens the driver's own video format dialog. btnProperty is only enabled while a driver
         ' is connected.
         SendMessage(Me.hHwnd, WM_CAP_DLG_VIDEOFORMAT, 0, 0)
