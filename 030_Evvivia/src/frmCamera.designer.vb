@@ -96,7 +96,7 @@ Partial Class frmCamera
         Me.Controls.Add(Me.picCapture)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "ｏ　ｏ　０"
+        Me.Name = "frmCamera"
         Me.ShowIcon = False
         Me.Text = "照相机"
         CType(Me.picCapture, System.ComponentModel.ISupportInitialize).EndInit()

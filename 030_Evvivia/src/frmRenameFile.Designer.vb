@@ -101,7 +101,7 @@ Partial Public Class frmRenameFile
         Me.Controls.Add(Me.Label1)
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "ｏ　ｏ　０"
+        Me.Name = "frmRenameFile"
         Me.ShowIcon = False
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterScreen
