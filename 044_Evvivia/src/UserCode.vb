@@ -2041,11 +2041,11 @@ Public Module UserCode
             If cmdSortAndFilter.Pressed Then cmdSortAndFilter.Pressed = False
             ' Jumps over the line that presses the button. Both condition branches above fall
             ' through to that line.
-            GoTo L1
+            GoTo SortAndFilterDone
         End If
         '有筛选或排序条件,设置筛选/排序按钮为True
         If cmdSortAndFilter.Pressed = False Then cmdSortAndFilter.Pressed = True
-L1:
+SortAndFilterDone:
         If cmdFilter Is Nothing Then cmdFilter = DirectCast(GlobalProperties.RibbonTabs("Common").Groups("SortAndFilter").Items("Filter"), RibbonMenu.MenuButton)
         ' The ribbon Filter menu builds items from the current cell's value, so it is disabled
         ' without a current row or a selected column.
