@@ -321,7 +321,7 @@ Public Module UserCode
         ' Layout: the name with issue, a colon and the product version, then a blank line,
         ' then the runtime version. Environment.Version gives the common language runtime
         ' version, which reads 4.0.30319.x on any .NET Framework 4.x.
-        Dim msg As String = "Evvivia" & GlobalProperties.IssueName() & ": " & System.Windows.Forms.Application.ProductVersion.ToString()
+        Dim msg As String = "Evvivia" & GlobalProperties.IssueName() & ": " & System.Windows.Forms.Application.ProductVersion
         msg &= vbCrLf & vbCrLf
         msg = msg & ".NET Framework: " & System.Environment.Version.ToString()
         System.Windows.Forms.MessageBox.Show(msg, "版本", System.Windows.Forms.MessageBoxButtons.OK)
