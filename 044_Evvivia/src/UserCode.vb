@@ -2276,7 +2276,6 @@ SortAndFilterDone:
             GlobalProperties.RibbonTabs("Common").Groups("QuickStatistic").Items("ToggleMergeMode").Visible = False
         End If
 
-        Dim cm1 As RibbonMenu.ContextMenu = GlobalProperties.ContextMenus.Items("Cell")
         Dim cm As RibbonMenu.ContextMenu = GlobalProperties.ContextMenus.Items("Range")
 
         ' The Range menu is filled from Cell menu commands only while it is empty, so a
