@@ -321,7 +321,7 @@ Public Module UserCode
         ' Layout: the name with issue, a colon and the product version, then a blank line,
         ' then the runtime version. Environment.Version gives the common language runtime
         ' version, which reads 4.0.30319.x on any .NET Framework 4.x.
-        Dim msg As String = "Evvivia" & GlobalProperties.IssueName() & ": " & System.Windows.Forms.Application.ProductVersion.ToString()
+        Dim msg As String = "Evvivia" & GlobalProperties.IssueName() & ": " & System.Windows.Forms.Application.ProductVersion
         msg &= vbCrLf & vbCrLf
         msg = msg & ".NET Framework: " & System.Environment.Version.ToString()
         System.Windows.Forms.MessageBox.Show(msg, "版本", System.Windows.Forms.MessageBoxButtons.OK)
@@ -2041,11 +2041,11 @@ Public Module UserCode
             If cmdSortAndFilter.Pressed Then cmdSortAndFilter.Pressed = False
             ' Jumps over the line that presses the button. Both condition branches above fall
             ' through to that line.
-            GoTo L1
+            GoTo SortAndFilterDone
         End If
         '有筛选或排序条件,设置筛选/排序按钮为True
         If cmdSortAndFilter.Pressed = False Then cmdSortAndFilter.Pressed = True
-L1:
+SortAndFilterDone:
         If cmdFilter Is Nothing Then cmdFilter = DirectCast(GlobalProperties.RibbonTabs("Common").Groups("SortAndFilter").Items("Filter"), RibbonMenu.MenuButton)
         ' The ribbon Filter menu builds items from the current cell's value, so it is disabled
         ' without a current row or a selected column.
@@ -2276,7 +2276,6 @@ L1:
             GlobalProperties.RibbonTabs("Common").Groups("QuickStatistic").Items("ToggleMergeMode").Visible = False
         End If
 
-        Dim cm1 As RibbonMenu.ContextMenu = GlobalProperties.ContextMenus.Items("Cell")
         Dim cm As RibbonMenu.ContextMenu = GlobalProperties.ContextMenus.Items("Range")
 
         ' The Range menu is filled from Cell menu commands only while it is empty, so a
