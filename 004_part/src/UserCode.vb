@@ -284,26 +284,26 @@ Public Module UserCode
 
     '订单明细查询窗口
     Public Sub Ar7vGMuof2wYhzAhv(ByVal e As Evvivia.ControlEventArgs)
-        Dim paper As String
+        Dim customer As String
         Dim StartDate As String
-        Dim EndtDate As String
-        Dim str As List(Of String) = New List(Of String)()
-        paper = e.Form.Controls("ComboBox1").text
+        Dim EndDate As String
+        Dim conditions As List(Of String) = New List(Of String)()
+        customer = e.Form.Controls("ComboBox1").text
         StartDate = e.Form.Controls("开始日期").text
-        EndtDate = e.Form.Controls("结束日期").text
-        If paper > "" Then
-            str.Add("客户名称 like '%" & Replace(paper, "'", "''") & "%'")
+        EndDate = e.Form.Controls("结束日期").text
+        If customer > "" Then
+            conditions.Add("客户名称 like '%" & Replace(customer, "'", "''") & "%'")
         End If
 
         If StartDate > "" Then
-            str.Add("订单日期 >=  #" & StartDate & "# ")
+            conditions.Add("订单日期 >=  #" & StartDate & "# ")
         End If
 
-        If EndtDate > "" Then
-            str.Add("订单日期 <=  #" & EndtDate & "# ")
+        If EndDate > "" Then
+            conditions.Add("订单日期 <=  #" & EndDate & "# ")
         End If
 
-        us.Tables("订单明细查询表").Filter = String.Join(" and ", str.ToArray())
+        us.Tables("订单明细查询表").Filter = String.Join(" and ", conditions.ToArray())
         e.Form.Controls("Label7").Text = us.Tables("订单明细查询表").Compute("Sum(金额)")
         e.Form.Controls("Label8").Text = us.Tables("订单明细查询表").Compute("Sum(成本总价)")
         e.Form.Controls("Label9").Text = us.Tables("订单明细查询表").Compute("Sum(利润)")
@@ -903,8 +903,8 @@ Public Module UserCode
         us.Tables("订单表").AllowEdit = False
         Dim StartDate As WinForm.DateTimePicker = e.Form.Controls("开始日期")
         StartDate.Value = Date.Today
-        Dim EndtDate As WinForm.DateTimePicker = e.Form.Controls("结束日期")
-        EndtDate.Value = Date.Today
+        Dim EndDate As WinForm.DateTimePicker = e.Form.Controls("结束日期")
+        EndDate.Value = Date.Today
 
     End Sub
 
@@ -1226,26 +1226,26 @@ Public Module UserCode
     '产品采购查询
     Public Sub AE0Sk7uGZU6dG3dC4(ByVal e As Evvivia.ControlEventArgs)
 
-        Dim paper As String
+        Dim supplier As String
         Dim StartDate As String
-        Dim EndtDate As String
-        Dim str As List(Of String) = New List(Of String)()
-        paper = e.Form.Controls("ComboBox1").text
+        Dim EndDate As String
+        Dim conditions As List(Of String) = New List(Of String)()
+        supplier = e.Form.Controls("ComboBox1").text
         StartDate = e.Form.Controls("开始日期").text
-        EndtDate = e.Form.Controls("结束日期").text
-        If paper > "" Then
-            str.Add("供货商家 like '%" & Replace(paper, "'", "''") & "%'")
+        EndDate = e.Form.Controls("结束日期").text
+        If supplier > "" Then
+            conditions.Add("供货商家 like '%" & Replace(supplier, "'", "''") & "%'")
         End If
 
         If StartDate > "" Then
-            str.Add("采购日期 >=  #" & StartDate & "# ")
+            conditions.Add("采购日期 >=  #" & StartDate & "# ")
         End If
 
-        If EndtDate > "" Then
-            str.Add("采购日期 <=  #" & EndtDate & "# ")
+        If EndDate > "" Then
+            conditions.Add("采购日期 <=  #" & EndDate & "# ")
         End If
 
-        us.Tables("产品采购明细查询表").Filter = String.Join(" and ", str.ToArray())
+        us.Tables("产品采购明细查询表").Filter = String.Join(" and ", conditions.ToArray())
         e.Form.Controls("Label7").Text = us.Tables("产品采购明细查询表").Compute("Sum(金额)")
 
     End Sub
@@ -1279,26 +1279,26 @@ Public Module UserCode
 
     '订单查询
     Public Sub AN01qOr1jalw6B5wq(ByVal e As Evvivia.ControlEventArgs)
-        Dim paper As String
+        Dim customer As String
         Dim StartDate As String
-        Dim EndtDate As String
-        Dim str As List(Of String) = New List(Of String)()
+        Dim EndDate As String
+        Dim conditions As List(Of String) = New List(Of String)()
 
-        paper = e.Form.Controls("客户名称").text
+        customer = e.Form.Controls("客户名称").text
         StartDate = e.Form.Controls("开始日期").text
-        EndtDate = e.Form.Controls("结束日期").text
-        If paper > "" Then
-            str.Add("客户名称 like '%" & Replace(paper, "'", "''") & "%'")
+        EndDate = e.Form.Controls("结束日期").text
+        If customer > "" Then
+            conditions.Add("客户名称 like '%" & Replace(customer, "'", "''") & "%'")
         End If
 
         If StartDate > "" Then
-            str.Add("订单日期 >=  #" & StartDate & "# ")
+            conditions.Add("订单日期 >=  #" & StartDate & "# ")
         End If
 
-        If EndtDate > "" Then
-            str.Add("订单日期 <=  #" & EndtDate & "# ")
+        If EndDate > "" Then
+            conditions.Add("订单日期 <=  #" & EndDate & "# ")
         End If
-        us.Tables("订单明细查询表").Filter = String.Join(" and ", str.ToArray())
+        us.Tables("订单明细查询表").Filter = String.Join(" and ", conditions.ToArray())
         e.Form.Controls("Label7").Text = us.Tables("订单明细查询表").Compute("Sum(金额)")
         e.Form.Controls("Label8").Text = us.Tables("订单明细查询表").Compute("Sum(成本总价)")
         e.Form.Controls("Label9").Text = us.Tables("订单明细查询表").Compute("Sum(利润)")
@@ -1925,26 +1925,26 @@ Public Module UserCode
 
     '采购订单查询
     Public Sub AapX6vHTafA6lOduZ(ByVal e As Evvivia.ControlEventArgs)
-        Dim paper As String
+        Dim supplier As String
         Dim StartDate As String
-        Dim EndtDate As String
-        Dim str As List(Of String) = New List(Of String)()
-        paper = e.Form.Controls("ComboBox1").text
+        Dim EndDate As String
+        Dim conditions As List(Of String) = New List(Of String)()
+        supplier = e.Form.Controls("ComboBox1").text
         StartDate = e.Form.Controls("开始日期").text
-        EndtDate = e.Form.Controls("结束日期").text
-        If paper > "" Then
-            str.Add("供货商家 like '%" & Replace(paper, "'", "''") & "%'")
+        EndDate = e.Form.Controls("结束日期").text
+        If supplier > "" Then
+            conditions.Add("供货商家 like '%" & Replace(supplier, "'", "''") & "%'")
         End If
 
         If StartDate > "" Then
-            str.Add("采购日期 >=  #" & StartDate & "# ")
+            conditions.Add("采购日期 >=  #" & StartDate & "# ")
         End If
 
-        If EndtDate > "" Then
-            str.Add("采购日期 <=  #" & EndtDate & "# ")
+        If EndDate > "" Then
+            conditions.Add("采购日期 <=  #" & EndDate & "# ")
         End If
 
-        us.Tables("产品采购表").Filter = String.Join(" and ", str.ToArray())
+        us.Tables("产品采购表").Filter = String.Join(" and ", conditions.ToArray())
 
 
     End Sub
@@ -2347,10 +2347,10 @@ Public Module UserCode
 
     Public Sub Az74uF8Gco4ruFHEZ(ByVal e As Evvivia.ControlEventArgs)
         us.Tables("供货商家").ApplyFilter = False
-        Dim paper As String = e.Form.Controls("ComboBox1").text
+        Dim supplier As String = e.Form.Controls("ComboBox1").text
         Dim strFilter As String
-        If paper > "" Then
-            strFilter = strFilter & IIf(strFilter > "", " and  ", "") & " 商家名称 like '%" & Replace(paper, "'", "''") & "%'"
+        If supplier > "" Then
+            strFilter = strFilter & IIf(strFilter > "", " and  ", "") & " 商家名称 like '%" & Replace(supplier, "'", "''") & "%'"
         End If
         us.Tables("供货商家").Filter = strFilter
 
@@ -2373,10 +2373,10 @@ Public Module UserCode
         e.Form.Controls("Label7").Text = e.Form.Controls("Table1").Table.Compute("Sum(金额)")
         e.Form.Controls("Label8").Text = e.Form.Controls("Table1").Table.Compute("Sum(成本总价)")
         e.Form.Controls("Label9").Text = e.Form.Controls("Table1").Table.Compute("Sum(利润)")
-        Dim kssj As Evvivia.WinForm.DateTimePicker = e.Form.Controls("开始日期")
-        kssj.Value = Date.Today
-        Dim jssj As Evvivia.WinForm.DateTimePicker = e.Form.Controls("结束日期")
-        jssj.Value = Date.Today
+        Dim StartDate As Evvivia.WinForm.DateTimePicker = e.Form.Controls("开始日期")
+        StartDate.Value = Date.Today
+        Dim EndDate As Evvivia.WinForm.DateTimePicker = e.Form.Controls("结束日期")
+        EndDate.Value = Date.Today
 
     End Sub
 
@@ -2395,27 +2395,27 @@ Public Module UserCode
 
     End Sub
     Public Sub AwwakbZ3VlBGptOLG(ByVal e As Evvivia.ControlEventArgs)
-        Dim paper As String
+        Dim customer As String
         Dim StartDate As String
-        Dim EndtDate As String
-        Dim str As List(Of String) = New List(Of String)()
-        paper = e.Form.Controls("客户名称").text
+        Dim EndDate As String
+        Dim conditions As List(Of String) = New List(Of String)()
+        customer = e.Form.Controls("客户名称").text
         StartDate = e.Form.Controls("开始日期").text
-        EndtDate = e.Form.Controls("结束日期").text
-        If paper > "" Then
-            str.Add("客户名称 like '%" & Replace(paper, "'", "''") & "%'")
+        EndDate = e.Form.Controls("结束日期").text
+        If customer > "" Then
+            conditions.Add("客户名称 like '%" & Replace(customer, "'", "''") & "%'")
         End If
 
         If StartDate > "" Then
-            str.Add("订单日期 >=  #" & StartDate & "# ")
+            conditions.Add("订单日期 >=  #" & StartDate & "# ")
         End If
 
 
-        If EndtDate > "" Then
-            str.Add("订单日期 <=  #" & EndtDate & "# ")
+        If EndDate > "" Then
+            conditions.Add("订单日期 <=  #" & EndDate & "# ")
         End If
 
-        us.Tables("订单表").Filter = String.Join(" and ", str.ToArray())
+        us.Tables("订单表").Filter = String.Join(" and ", conditions.ToArray())
 
     End Sub
     '客户信息删除
