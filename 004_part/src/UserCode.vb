@@ -431,9 +431,9 @@ Public Module UserCode
 
     '导出为excel
     Public Sub AwFu0nMbdtKnTxbZo(ByVal e As Evvivia.ControlEventArgs)
-        Dim ff() As String = {"商家编号", "商家名称", "联系人", "电话", "手机", "QQ", "微信", "电子邮箱", "地址", "主要经营"}
-        Dim cc() As String = {"商家编号", "商家名称", "联系人", "电话", "手机", "QQ", "微信", "电子邮箱", "地址", "主要经营"}
-        Dim ss() As Integer = {100, 210, 80, 120, 120, 110, 120, 100, 120, 260}
+        Dim fields() As String = {"商家编号", "商家名称", "联系人", "电话", "手机", "QQ", "微信", "电子邮箱", "地址", "主要经营"}
+        Dim captions() As String = {"商家编号", "商家名称", "联系人", "电话", "手机", "QQ", "微信", "电子邮箱", "地址", "主要经营"}
+        Dim widths() As Integer = {100, 210, 80, 120, 120, 110, 120, 100, 120, 260}
         Dim t As Evvivia.Table
         t = us.Tables("供货商家")
         Dim book As New Evvivia.XLS.Book()
@@ -443,16 +443,16 @@ Public Module UserCode
         styleDate.Format = "yyyy-MM-dd"
         Dim c, r As Integer
 
-        For c = 0 To ff.Length - 1
-            sheet(0, c).Value = cc(c)       '第一行为表头
-            sheet.Cols(c).Width = ss(c)
-            If t.Cols(ff(c)).IsDate() Then
+        For c = 0 To fields.Length - 1
+            sheet(0, c).Value = captions(c)       '第一行为表头
+            sheet.Cols(c).Width = widths(c)
+            If t.Cols(fields(c)).IsDate() Then
                 sheet.Cols(c).Style = styleDate
             End If
         Next
         For r = 0 To t.Rows.Count - 1       '数据从第二行开始
-            For c = 0 To ff.Length - 1
-                sheet(r + 1, c).Value = t.Rows(r)(ff(c))
+            For c = 0 To fields.Length - 1
+                sheet(r + 1, c).Value = t.Rows(r)(fields(c))
             Next
         Next
         Dim sd As New System.Windows.Forms.SaveFileDialog
@@ -1476,9 +1476,9 @@ Public Module UserCode
     Public Sub AuekFQ7A7k5bvfL0g(ByVal e As Evvivia.ControlEventArgs)
         Dim t As Evvivia.Table = Us.Tables("订单明细查询表")
         '设置列名
-        Dim ff() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "订单金额", "订单日期"}
-        Dim cc() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价(纸价)", "印色(双面)", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "订单金额", "订单日期"}
-        Dim ss() As Integer = {180, 100, 60, 80, 120, 180, 80, 80, 80, 80, 80, 80, 180, 80, 80, 80, 80, 120}
+        Dim fields() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "订单金额", "订单日期"}
+        Dim captions() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价(纸价)", "印色(双面)", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "订单金额", "订单日期"}
+        Dim widths() As Integer = {180, 100, 60, 80, 120, 180, 80, 80, 80, 80, 80, 80, 180, 80, 80, 80, 80, 120}
 
         Dim book As New Evvivia.XLS.Book()
         Dim sheet As Evvivia.XLS.Sheet = book.Sheets(0)
@@ -1488,16 +1488,16 @@ Public Module UserCode
 
         Dim c, r As Integer
 
-        For c = 0 To ff.Length - 1
-            sheet(0, c).Value = cc(c)       '第一行为表头
-            sheet.Cols(c).Width = ss(c)
-            If t.Cols(ff(c)).IsDate() Then
+        For c = 0 To fields.Length - 1
+            sheet(0, c).Value = captions(c)       '第一行为表头
+            sheet.Cols(c).Width = widths(c)
+            If t.Cols(fields(c)).IsDate() Then
                 sheet.Cols(c).Style = styleDate
             End If
         Next
         For r = 0 To t.Rows.Count - 1       '数据从第二行开始
-            For c = 0 To ff.Length - 1
-                sheet(r + 1, c).Value = t.Rows(r)(ff(c))
+            For c = 0 To fields.Length - 1
+                sheet(r + 1, c).Value = t.Rows(r)(fields(c))
             Next
         Next
         Dim sd As New System.Windows.Forms.SaveFileDialog
@@ -1857,9 +1857,9 @@ Public Module UserCode
     End Sub
     '客户表导出
     Public Sub AusrBBv2lRJU40wn0(ByVal e As Evvivia.ControlEventArgs)
-        Dim ff() As String = {"客户ID", "客户名称", "联系人", "联系电话", "手机", "QQ", "微信", "电子邮箱", "客户地址"}
-        Dim cc() As String = {"客户ID", "客户名称", "联系人", "联系电话", "手机", "QQ", "微信", "电子邮箱", "客户地址"}
-        Dim ss() As Integer = {100, 210, 80, 120, 120, 110, 120, 160, 260}
+        Dim fields() As String = {"客户ID", "客户名称", "联系人", "联系电话", "手机", "QQ", "微信", "电子邮箱", "客户地址"}
+        Dim captions() As String = {"客户ID", "客户名称", "联系人", "联系电话", "手机", "QQ", "微信", "电子邮箱", "客户地址"}
+        Dim widths() As Integer = {100, 210, 80, 120, 120, 110, 120, 160, 260}
         Dim t As Evvivia.Table
         t = us.Tables("客户表")
         Dim book As New Evvivia.XLS.Book()
@@ -1869,16 +1869,16 @@ Public Module UserCode
         styleDate.Format = "yyyy-MM-dd"
         Dim c, r As Integer
 
-        For c = 0 To ff.Length - 1
-            sheet(0, c).Value = cc(c)       '第一行为表头
-            sheet.Cols(c).Width = ss(c)
-            If t.Cols(ff(c)).IsDate() Then
+        For c = 0 To fields.Length - 1
+            sheet(0, c).Value = captions(c)       '第一行为表头
+            sheet.Cols(c).Width = widths(c)
+            If t.Cols(fields(c)).IsDate() Then
                 sheet.Cols(c).Style = styleDate
             End If
         Next
         For r = 0 To t.Rows.Count - 1       '数据从第二行开始
-            For c = 0 To ff.Length - 1
-                sheet(r + 1, c).Value = t.Rows(r)(ff(c))
+            For c = 0 To fields.Length - 1
+                sheet(r + 1, c).Value = t.Rows(r)(fields(c))
             Next
         Next
         Dim sd As New System.Windows.Forms.SaveFileDialog
@@ -1967,9 +1967,9 @@ Public Module UserCode
         '设置列名
 
 
-        Dim ff() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "金额", "订单日期"}
-        Dim cc() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色(双面)", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "金额", "订单日期"}
-        Dim ss() As Integer = {180, 100, 60, 80, 120, 180, 80, 80, 80, 80, 80, 80, 180, 80, 80, 80, 80, 120}
+        Dim fields() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "金额", "订单日期"}
+        Dim captions() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色(双面)", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "金额", "订单日期"}
+        Dim widths() As Integer = {180, 100, 60, 80, 120, 180, 80, 80, 80, 80, 80, 80, 180, 80, 80, 80, 80, 120}
 
 
         Dim book As New Evvivia.XLS.Book()
@@ -1982,16 +1982,16 @@ Public Module UserCode
 
         Dim c, r As Integer
 
-        For c = 0 To ff.Length - 1
-            sheet(0, c).Value = cc(c)       '第一行为表头
-            sheet.Cols(c).Width = ss(c)
-            If t.Cols(ff(c)).IsDate() Then
+        For c = 0 To fields.Length - 1
+            sheet(0, c).Value = captions(c)       '第一行为表头
+            sheet.Cols(c).Width = widths(c)
+            If t.Cols(fields(c)).IsDate() Then
                 sheet.Cols(c).Style = styleDate
             End If
         Next
         For r = 0 To t.Rows.Count - 1       '数据从第二行开始
-            For c = 0 To ff.Length - 1
-                sheet(r + 1, c).Value = t.Rows(r)(ff(c))
+            For c = 0 To fields.Length - 1
+                sheet(r + 1, c).Value = t.Rows(r)(fields(c))
             Next
         Next
         Dim sd As New System.Windows.Forms.SaveFileDialog
@@ -2026,9 +2026,9 @@ Public Module UserCode
         Dim t As Evvivia.Table = us.Tables("订单明细查询表")
 
 
-        Dim ff() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "金额", "订单日期"}
-        Dim cc() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价(纸价)", "印色(双面)", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "订单金额", "订单日期"}
-        Dim ss() As Integer = {180, 100, 60, 80, 120, 180, 80, 80, 80, 80, 80, 80, 180, 80, 80, 80, 80, 120}
+        Dim fields() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "金额", "订单日期"}
+        Dim captions() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价(纸价)", "印色(双面)", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "订单金额", "订单日期"}
+        Dim widths() As Integer = {180, 100, 60, 80, 120, 180, 80, 80, 80, 80, 80, 80, 180, 80, 80, 80, 80, 120}
 
         Dim book As New Evvivia.XLS.Book()
 
@@ -2040,16 +2040,16 @@ Public Module UserCode
 
         Dim c, r As Integer
 
-        For c = 0 To ff.Length - 1
-            sheet(0, c).Value = cc(c)       '第一行为表头
-            sheet.Cols(c).Width = ss(c)
-            If t.Cols(ff(c)).IsDate() Then
+        For c = 0 To fields.Length - 1
+            sheet(0, c).Value = captions(c)       '第一行为表头
+            sheet.Cols(c).Width = widths(c)
+            If t.Cols(fields(c)).IsDate() Then
                 sheet.Cols(c).Style = styleDate
             End If
         Next
         For r = 0 To t.Rows.Count - 1       '数据从第二行开始
-            For c = 0 To ff.Length - 1
-                sheet(r + 1, c).Value = t.Rows(r)(ff(c))
+            For c = 0 To fields.Length - 1
+                sheet(r + 1, c).Value = t.Rows(r)(fields(c))
             Next
         Next
         Dim sd As New System.Windows.Forms.SaveFileDialog
@@ -2471,9 +2471,9 @@ Public Module UserCode
     Public Sub AoUd8zYLXgQSVoKG2(ByVal e As Evvivia.ControlEventArgs)
         Dim t As Evvivia.Table = Us.Tables("订单表")
 
-        Dim ff() As String = {"订单编号", "客户名称", "金额", "订单日期"}
-        Dim cc() As String = {"订单编号", "客户名称", "金额", "订单日期"}
-        Dim ss() As Integer = {100, 260, 80, 120}
+        Dim fields() As String = {"订单编号", "客户名称", "金额", "订单日期"}
+        Dim captions() As String = {"订单编号", "客户名称", "金额", "订单日期"}
+        Dim widths() As Integer = {100, 260, 80, 120}
 
         Dim book As New Evvivia.XLS.Book()
 
@@ -2485,16 +2485,16 @@ Public Module UserCode
 
         Dim c, r As Integer
 
-        For c = 0 To ff.Length - 1
-            sheet(0, c).Value = cc(c)       '第一行为表头
-            sheet.Cols(c).Width = ss(c)
-            If t.Cols(ff(c)).IsDate() Then
+        For c = 0 To fields.Length - 1
+            sheet(0, c).Value = captions(c)       '第一行为表头
+            sheet.Cols(c).Width = widths(c)
+            If t.Cols(fields(c)).IsDate() Then
                 sheet.Cols(c).Style = styleDate
             End If
         Next
         For r = 0 To t.Rows.Count - 1       '数据从第二行开始
-            For c = 0 To ff.Length - 1
-                sheet(r + 1, c).Value = t.Rows(r)(ff(c))
+            For c = 0 To fields.Length - 1
+                sheet(r + 1, c).Value = t.Rows(r)(fields(c))
             Next
         Next
         Dim sd As New System.Windows.Forms.SaveFileDialog
