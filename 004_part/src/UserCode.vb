@@ -335,9 +335,9 @@ Public Module UserCode
 
 
     Public Sub AHUZJIy8Fh6m7BZXo(ByVal e As Evvivia.ControlEventArgs)
-        Dim ur As Evvivia.Row
-        ur = us.Tables("订单表").Current
-        If ur Is Nothing Then
+        Dim r As Evvivia.Row
+        r = us.Tables("订单表").Current
+        If r Is Nothing Then
             Exit Sub        'Exit Sub将立刻退出存储过程
         End If
         If MessageBox.Show("确认要删除当前订单?", "请确认", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
@@ -563,12 +563,12 @@ Public Module UserCode
         Dim strBm As String
         Dim TreeView As WinForm.TreeView = e.Form.Controls("TreeView1")
         TreeView.Nodes.Clear()
-        Dim u As List(Of String) = us.DataTables("授权表").SQLGetValues("用户组", "", "")
-        For Each t In u
-            If t = "" Then
+        Dim groups As List(Of String) = us.DataTables("授权表").SQLGetValues("用户组", "", "")
+        For Each groupName In groups
+            If groupName = "" Then
                 Continue For
             End If
-            Dim groupnode As WinForm.TreeNode = TreeView.Nodes.Add(t)
+            Dim groupnode As WinForm.TreeNode = TreeView.Nodes.Add(groupName)
 
             strBm = "'"
             For Each Table As Evvivia.DataTable In us.DataTables
@@ -752,8 +752,8 @@ Public Module UserCode
                 Exit Sub
             End If
         Next
-        Dim Row1 As Row = us.Tables("订单表.订单明细表").Current
-        If Row1 Is Nothing Then
+        Dim detail As Row = us.Tables("订单表.订单明细表").Current
+        If detail Is Nothing Then
             Exit Sub
         End If
         Dim ls1(1), aa1 As String
@@ -1038,8 +1038,8 @@ Public Module UserCode
     End Sub
 
     Public Sub AmxGZLe9Zn1QHJjc2(ByVal e As Evvivia.ControlEventArgs)
-        Dim li As DialogResult = MessageBox.Show("升级前请先保存相关数据,以免造成数据丢失", "重要提醒", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-        If li = Windows.Forms.DialogResult.Yes Then
+        Dim answer As DialogResult = MessageBox.Show("升级前请先保存相关数据,以免造成数据丢失", "重要提醒", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+        If answer = Windows.Forms.DialogResult.Yes Then
             Syscmd.Project.Update(True, False)
         End If
         e.Form.Close()
@@ -1177,8 +1177,8 @@ Public Module UserCode
             End If
         Next
 
-        Dim Row1 As Row = us.Tables("订单表.订单明细表").Current
-        If Row1 Is Nothing Then
+        Dim detail As Row = us.Tables("订单表.订单明细表").Current
+        If detail Is Nothing Then
             Exit Sub
         End If
         Dim ls1(1), aa1 As String
@@ -1427,8 +1427,8 @@ Public Module UserCode
             End If
         Next
 
-        Dim Row1 As Row = us.Tables("订单表.订单明细表").Current
-        If Row1 Is Nothing Then
+        Dim detail As Row = us.Tables("订单表.订单明细表").Current
+        If detail Is Nothing Then
             Exit Sub
         End If
         Dim ls1(1), aa1 As String
@@ -1824,8 +1824,8 @@ Public Module UserCode
             If r.IsNull("客户名称") Then
                 MessageBox.Show("已经新增订单,请填入客户相关信息!")
             ElseIf us.DataTables("订单表").HasChanges Then
-                Dim li As DialogResult = MessageBox.Show("订单信息已被修改!,是否保存?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                If li = Windows.Forms.DialogResult.Yes Then
+                Dim answer As DialogResult = MessageBox.Show("订单信息已被修改!,是否保存?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+                If answer = Windows.Forms.DialogResult.Yes Then
                     Us.DataTables("订单表").Save()
                     MessageBox.Show("保存成功!", "提醒")
                 End If
@@ -2160,7 +2160,7 @@ Public Module UserCode
 
             Dim cols As New Dictionary(Of String, String)
             cols.Clear()
-            Dim h As Integer = 0
+            Dim tableRows As Integer = 0
 
             '查找数据库中已有的行,
             '将现有的行与表中的列名加入字典
@@ -2169,11 +2169,11 @@ Public Module UserCode
                     cols.Add(datarow.Item("lm"), "1")
                 End If
                 If datarow.IsNull("lm") Then
-                    h = h + 1
+                    tableRows = tableRows + 1
                 End If
             Next
             '将现有用户组，没有用户的值添加到授权表
-            If h = 0 Then
+            If tableRows = 0 Then
                 Dim dr As Evvivia.DataRow = us.DataTables("授权表").AddNew(1)
                 dr.Item("用户组") = e.Node.ParentNode.Name
                 dr.Item("bm") = tableName
@@ -2204,11 +2204,11 @@ Public Module UserCode
 
 
             '循环列表，后台批量保存到服务器
-            Dim Sqlcommand As New SQLCommand              '新建SQL语句
-            Sqlcommand.ConnectionName = "Dingdan"                                                            '设置数据库连接
+            Dim sc As New SQLCommand              '新建SQL语句
+            sc.ConnectionName = "Dingdan"                                                            '设置数据库连接
             For Each col As String In AddColsname
-                Sqlcommand.CommandText = "Insert Into 授权表 (用户组,bm,lm,不可见,不可编辑) Values " & col
-                Sqlcommand.ExecuteScalar()                                            '执行SQL命令
+                sc.CommandText = "Insert Into 授权表 (用户组,bm,lm,不可见,不可编辑) Values " & col
+                sc.ExecuteScalar()                                            '执行SQL命令
             Next
 
 
@@ -2232,7 +2232,7 @@ Public Module UserCode
     '列名的双击
     Public Sub ATOJzIf0RogJ8OsxQ(ByVal e As Evvivia.TreeNodeEditEventArgs)
 
-        Dim MyFather As String = e.Node.Name       '结点名称
+        Dim oldName As String = e.Node.Name       '结点名称
         '遍历所有结点,将新结点的值与所有结点名进行比较,相同时，取消操作，退成原文本
         Dim nd As Evvivia.WinForm.TreeNode
         For Each nd In e.Sender.Nodes
@@ -2246,7 +2246,7 @@ Public Module UserCode
 
         '退入数据库授权表
         '将值更新到授权表
-        us.DataTables("授权表").SQLReplaceFor("用户组", e.NewText, "用户组='" & Replace(MyFather, "'", "''") & "'", False)
+        us.DataTables("授权表").SQLReplaceFor("用户组", e.NewText, "用户组='" & Replace(oldName, "'", "''") & "'", False)
         e.Node.Name = e.NewText
 
     End Sub
@@ -2262,8 +2262,8 @@ Public Module UserCode
     '退出系统
     Public Sub AWYcPprqn8itebKQh(ByVal e As Evvivia.ControlEventArgs)
 
-        Dim li As DialogResult = MessageBox.Show("确定要退出系统 ?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-        If li = Windows.Forms.DialogResult.Yes Then
+        Dim answer As DialogResult = MessageBox.Show("确定要退出系统 ?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+        If answer = Windows.Forms.DialogResult.Yes Then
             us.DataTables.Save()
             Syscmd.Project.Exit()
         Else
@@ -2609,8 +2609,8 @@ Public Module UserCode
                 MessageBox.Show("产品类别不能为空!", "提醒")
             Else
                 If us.DataTables("产品分类表").HasChanges Then
-                    Dim li As DialogResult = MessageBox.Show("产品信息已被修改!,是否保存?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                    If li = Windows.Forms.DialogResult.Yes Then
+                    Dim answer As DialogResult = MessageBox.Show("产品信息已被修改!,是否保存?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+                    If answer = Windows.Forms.DialogResult.Yes Then
                         Us.DataTables("产品分类表").Save()
                     End If
                 End If
@@ -2635,8 +2635,8 @@ Public Module UserCode
                 MessageBox.Show("已经新增一行,请填入客户信息!")
             Else
                 If Us.DataTables("客户表").HasChanges Then
-                    Dim li As DialogResult = MessageBox.Show("客户信息已被修改!,是否保存?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                    If li = Windows.Forms.DialogResult.Yes Then
+                    Dim answer As DialogResult = MessageBox.Show("客户信息已被修改!,是否保存?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+                    If answer = Windows.Forms.DialogResult.Yes Then
                         Us.DataTables("客户表").Save()
                     End If
                 End If
