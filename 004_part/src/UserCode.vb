@@ -284,26 +284,26 @@ Public Module UserCode
 
     '订单明细查询窗口
     Public Sub Ar7vGMuof2wYhzAhv(ByVal e As Evvivia.ControlEventArgs)
-        Dim paper As String
+        Dim customer As String
         Dim StartDate As String
-        Dim EndtDate As String
-        Dim str As List(Of String) = New List(Of String)()
-        paper = e.Form.Controls("ComboBox1").text
+        Dim EndDate As String
+        Dim conditions As List(Of String) = New List(Of String)()
+        customer = e.Form.Controls("ComboBox1").text
         StartDate = e.Form.Controls("开始日期").text
-        EndtDate = e.Form.Controls("结束日期").text
-        If paper > "" Then
-            str.Add("客户名称 like '%" & Replace(paper, "'", "''") & "%'")
+        EndDate = e.Form.Controls("结束日期").text
+        If customer > "" Then
+            conditions.Add("客户名称 like '%" & Replace(customer, "'", "''") & "%'")
         End If
 
         If StartDate > "" Then
-            str.Add("订单日期 >=  #" & StartDate & "# ")
+            conditions.Add("订单日期 >=  #" & StartDate & "# ")
         End If
 
-        If EndtDate > "" Then
-            str.Add("订单日期 <=  #" & EndtDate & "# ")
+        If EndDate > "" Then
+            conditions.Add("订单日期 <=  #" & EndDate & "# ")
         End If
 
-        us.Tables("订单明细查询表").Filter = String.Join(" and ", str.ToArray())
+        us.Tables("订单明细查询表").Filter = String.Join(" and ", conditions.ToArray())
         e.Form.Controls("Label7").Text = us.Tables("订单明细查询表").Compute("Sum(金额)")
         e.Form.Controls("Label8").Text = us.Tables("订单明细查询表").Compute("Sum(成本总价)")
         e.Form.Controls("Label9").Text = us.Tables("订单明细查询表").Compute("Sum(利润)")
@@ -335,9 +335,9 @@ Public Module UserCode
 
 
     Public Sub AHUZJIy8Fh6m7BZXo(ByVal e As Evvivia.ControlEventArgs)
-        Dim ur As Evvivia.Row
-        ur = us.Tables("订单表").Current
-        If ur Is Nothing Then
+        Dim r As Evvivia.Row
+        r = us.Tables("订单表").Current
+        If r Is Nothing Then
             Exit Sub        'Exit Sub将立刻退出存储过程
         End If
         If MessageBox.Show("确认要删除当前订单?", "请确认", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
@@ -431,9 +431,9 @@ Public Module UserCode
 
     '导出为excel
     Public Sub AwFu0nMbdtKnTxbZo(ByVal e As Evvivia.ControlEventArgs)
-        Dim ff() As String = {"商家编号", "商家名称", "联系人", "电话", "手机", "QQ", "微信", "电子邮箱", "地址", "主要经营"}
-        Dim cc() As String = {"商家编号", "商家名称", "联系人", "电话", "手机", "QQ", "微信", "电子邮箱", "地址", "主要经营"}
-        Dim ss() As Integer = {100, 210, 80, 120, 120, 110, 120, 100, 120, 260}
+        Dim fields() As String = {"商家编号", "商家名称", "联系人", "电话", "手机", "QQ", "微信", "电子邮箱", "地址", "主要经营"}
+        Dim captions() As String = {"商家编号", "商家名称", "联系人", "电话", "手机", "QQ", "微信", "电子邮箱", "地址", "主要经营"}
+        Dim widths() As Integer = {100, 210, 80, 120, 120, 110, 120, 100, 120, 260}
         Dim t As Evvivia.Table
         t = us.Tables("供货商家")
         Dim book As New Evvivia.XLS.Book()
@@ -443,16 +443,16 @@ Public Module UserCode
         styleDate.Format = "yyyy-MM-dd"
         Dim c, r As Integer
 
-        For c = 0 To ff.Length - 1
-            sheet(0, c).Value = cc(c)       '第一行为表头
-            sheet.Cols(c).Width = ss(c)
-            If t.Cols(ff(c)).IsDate() Then
+        For c = 0 To fields.Length - 1
+            sheet(0, c).Value = captions(c)       '第一行为表头
+            sheet.Cols(c).Width = widths(c)
+            If t.Cols(fields(c)).IsDate() Then
                 sheet.Cols(c).Style = styleDate
             End If
         Next
         For r = 0 To t.Rows.Count - 1       '数据从第二行开始
-            For c = 0 To ff.Length - 1
-                sheet(r + 1, c).Value = t.Rows(r)(ff(c))
+            For c = 0 To fields.Length - 1
+                sheet(r + 1, c).Value = t.Rows(r)(fields(c))
             Next
         Next
         Dim sd As New System.Windows.Forms.SaveFileDialog
@@ -563,12 +563,12 @@ Public Module UserCode
         Dim strBm As String
         Dim TreeView As WinForm.TreeView = e.Form.Controls("TreeView1")
         TreeView.Nodes.Clear()
-        Dim u As List(Of String) = us.DataTables("授权表").SQLGetValues("用户组", "", "")
-        For Each t In u
-            If t = "" Then
+        Dim groups As List(Of String) = us.DataTables("授权表").SQLGetValues("用户组", "", "")
+        For Each groupName In groups
+            If groupName = "" Then
                 Continue For
             End If
-            Dim groupnode As WinForm.TreeNode = TreeView.Nodes.Add(t)
+            Dim groupnode As WinForm.TreeNode = TreeView.Nodes.Add(groupName)
 
             strBm = "'"
             For Each Table As Evvivia.DataTable In us.DataTables
@@ -752,8 +752,8 @@ Public Module UserCode
                 Exit Sub
             End If
         Next
-        Dim Row1 As Row = us.Tables("订单表.订单明细表").Current
-        If Row1 Is Nothing Then
+        Dim detail As Row = us.Tables("订单表.订单明细表").Current
+        If detail Is Nothing Then
             Exit Sub
         End If
         Dim ls1(1), aa1 As String
@@ -903,8 +903,8 @@ Public Module UserCode
         us.Tables("订单表").AllowEdit = False
         Dim StartDate As WinForm.DateTimePicker = e.Form.Controls("开始日期")
         StartDate.Value = Date.Today
-        Dim EndtDate As WinForm.DateTimePicker = e.Form.Controls("结束日期")
-        EndtDate.Value = Date.Today
+        Dim EndDate As WinForm.DateTimePicker = e.Form.Controls("结束日期")
+        EndDate.Value = Date.Today
 
     End Sub
 
@@ -1038,8 +1038,8 @@ Public Module UserCode
     End Sub
 
     Public Sub AmxGZLe9Zn1QHJjc2(ByVal e As Evvivia.ControlEventArgs)
-        Dim li As DialogResult = MessageBox.Show("升级前请先保存相关数据,以免造成数据丢失", "重要提醒", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-        If li = Windows.Forms.DialogResult.Yes Then
+        Dim answer As DialogResult = MessageBox.Show("升级前请先保存相关数据,以免造成数据丢失", "重要提醒", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+        If answer = Windows.Forms.DialogResult.Yes Then
             Syscmd.Project.Update(True, False)
         End If
         e.Form.Close()
@@ -1177,8 +1177,8 @@ Public Module UserCode
             End If
         Next
 
-        Dim Row1 As Row = us.Tables("订单表.订单明细表").Current
-        If Row1 Is Nothing Then
+        Dim detail As Row = us.Tables("订单表.订单明细表").Current
+        If detail Is Nothing Then
             Exit Sub
         End If
         Dim ls1(1), aa1 As String
@@ -1226,26 +1226,26 @@ Public Module UserCode
     '产品采购查询
     Public Sub AE0Sk7uGZU6dG3dC4(ByVal e As Evvivia.ControlEventArgs)
 
-        Dim paper As String
+        Dim supplier As String
         Dim StartDate As String
-        Dim EndtDate As String
-        Dim str As List(Of String) = New List(Of String)()
-        paper = e.Form.Controls("ComboBox1").text
+        Dim EndDate As String
+        Dim conditions As List(Of String) = New List(Of String)()
+        supplier = e.Form.Controls("ComboBox1").text
         StartDate = e.Form.Controls("开始日期").text
-        EndtDate = e.Form.Controls("结束日期").text
-        If paper > "" Then
-            str.Add("供货商家 like '%" & Replace(paper, "'", "''") & "%'")
+        EndDate = e.Form.Controls("结束日期").text
+        If supplier > "" Then
+            conditions.Add("供货商家 like '%" & Replace(supplier, "'", "''") & "%'")
         End If
 
         If StartDate > "" Then
-            str.Add("采购日期 >=  #" & StartDate & "# ")
+            conditions.Add("采购日期 >=  #" & StartDate & "# ")
         End If
 
-        If EndtDate > "" Then
-            str.Add("采购日期 <=  #" & EndtDate & "# ")
+        If EndDate > "" Then
+            conditions.Add("采购日期 <=  #" & EndDate & "# ")
         End If
 
-        us.Tables("产品采购明细查询表").Filter = String.Join(" and ", str.ToArray())
+        us.Tables("产品采购明细查询表").Filter = String.Join(" and ", conditions.ToArray())
         e.Form.Controls("Label7").Text = us.Tables("产品采购明细查询表").Compute("Sum(金额)")
 
     End Sub
@@ -1279,26 +1279,26 @@ Public Module UserCode
 
     '订单查询
     Public Sub AN01qOr1jalw6B5wq(ByVal e As Evvivia.ControlEventArgs)
-        Dim paper As String
+        Dim customer As String
         Dim StartDate As String
-        Dim EndtDate As String
-        Dim str As List(Of String) = New List(Of String)()
+        Dim EndDate As String
+        Dim conditions As List(Of String) = New List(Of String)()
 
-        paper = e.Form.Controls("客户名称").text
+        customer = e.Form.Controls("客户名称").text
         StartDate = e.Form.Controls("开始日期").text
-        EndtDate = e.Form.Controls("结束日期").text
-        If paper > "" Then
-            str.Add("客户名称 like '%" & Replace(paper, "'", "''") & "%'")
+        EndDate = e.Form.Controls("结束日期").text
+        If customer > "" Then
+            conditions.Add("客户名称 like '%" & Replace(customer, "'", "''") & "%'")
         End If
 
         If StartDate > "" Then
-            str.Add("订单日期 >=  #" & StartDate & "# ")
+            conditions.Add("订单日期 >=  #" & StartDate & "# ")
         End If
 
-        If EndtDate > "" Then
-            str.Add("订单日期 <=  #" & EndtDate & "# ")
+        If EndDate > "" Then
+            conditions.Add("订单日期 <=  #" & EndDate & "# ")
         End If
-        us.Tables("订单明细查询表").Filter = String.Join(" and ", str.ToArray())
+        us.Tables("订单明细查询表").Filter = String.Join(" and ", conditions.ToArray())
         e.Form.Controls("Label7").Text = us.Tables("订单明细查询表").Compute("Sum(金额)")
         e.Form.Controls("Label8").Text = us.Tables("订单明细查询表").Compute("Sum(成本总价)")
         e.Form.Controls("Label9").Text = us.Tables("订单明细查询表").Compute("Sum(利润)")
@@ -1427,8 +1427,8 @@ Public Module UserCode
             End If
         Next
 
-        Dim Row1 As Row = us.Tables("订单表.订单明细表").Current
-        If Row1 Is Nothing Then
+        Dim detail As Row = us.Tables("订单表.订单明细表").Current
+        If detail Is Nothing Then
             Exit Sub
         End If
         Dim ls1(1), aa1 As String
@@ -1476,9 +1476,9 @@ Public Module UserCode
     Public Sub AuekFQ7A7k5bvfL0g(ByVal e As Evvivia.ControlEventArgs)
         Dim t As Evvivia.Table = Us.Tables("订单明细查询表")
         '设置列名
-        Dim ff() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "订单金额", "订单日期"}
-        Dim cc() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价(纸价)", "印色(双面)", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "订单金额", "订单日期"}
-        Dim ss() As Integer = {180, 100, 60, 80, 120, 180, 80, 80, 80, 80, 80, 80, 180, 80, 80, 80, 80, 120}
+        Dim fields() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "订单金额", "订单日期"}
+        Dim captions() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价(纸价)", "印色(双面)", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "订单金额", "订单日期"}
+        Dim widths() As Integer = {180, 100, 60, 80, 120, 180, 80, 80, 80, 80, 80, 80, 180, 80, 80, 80, 80, 120}
 
         Dim book As New Evvivia.XLS.Book()
         Dim sheet As Evvivia.XLS.Sheet = book.Sheets(0)
@@ -1488,16 +1488,16 @@ Public Module UserCode
 
         Dim c, r As Integer
 
-        For c = 0 To ff.Length - 1
-            sheet(0, c).Value = cc(c)       '第一行为表头
-            sheet.Cols(c).Width = ss(c)
-            If t.Cols(ff(c)).IsDate() Then
+        For c = 0 To fields.Length - 1
+            sheet(0, c).Value = captions(c)       '第一行为表头
+            sheet.Cols(c).Width = widths(c)
+            If t.Cols(fields(c)).IsDate() Then
                 sheet.Cols(c).Style = styleDate
             End If
         Next
         For r = 0 To t.Rows.Count - 1       '数据从第二行开始
-            For c = 0 To ff.Length - 1
-                sheet(r + 1, c).Value = t.Rows(r)(ff(c))
+            For c = 0 To fields.Length - 1
+                sheet(r + 1, c).Value = t.Rows(r)(fields(c))
             Next
         Next
         Dim sd As New System.Windows.Forms.SaveFileDialog
@@ -1824,8 +1824,8 @@ Public Module UserCode
             If r.IsNull("客户名称") Then
                 MessageBox.Show("已经新增订单,请填入客户相关信息!")
             ElseIf us.DataTables("订单表").HasChanges Then
-                Dim li As DialogResult = MessageBox.Show("订单信息已被修改!,是否保存?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                If li = Windows.Forms.DialogResult.Yes Then
+                Dim answer As DialogResult = MessageBox.Show("订单信息已被修改!,是否保存?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+                If answer = Windows.Forms.DialogResult.Yes Then
                     Us.DataTables("订单表").Save()
                     MessageBox.Show("保存成功!", "提醒")
                 End If
@@ -1857,9 +1857,9 @@ Public Module UserCode
     End Sub
     '客户表导出
     Public Sub AusrBBv2lRJU40wn0(ByVal e As Evvivia.ControlEventArgs)
-        Dim ff() As String = {"客户ID", "客户名称", "联系人", "联系电话", "手机", "QQ", "微信", "电子邮箱", "客户地址"}
-        Dim cc() As String = {"客户ID", "客户名称", "联系人", "联系电话", "手机", "QQ", "微信", "电子邮箱", "客户地址"}
-        Dim ss() As Integer = {100, 210, 80, 120, 120, 110, 120, 160, 260}
+        Dim fields() As String = {"客户ID", "客户名称", "联系人", "联系电话", "手机", "QQ", "微信", "电子邮箱", "客户地址"}
+        Dim captions() As String = {"客户ID", "客户名称", "联系人", "联系电话", "手机", "QQ", "微信", "电子邮箱", "客户地址"}
+        Dim widths() As Integer = {100, 210, 80, 120, 120, 110, 120, 160, 260}
         Dim t As Evvivia.Table
         t = us.Tables("客户表")
         Dim book As New Evvivia.XLS.Book()
@@ -1869,16 +1869,16 @@ Public Module UserCode
         styleDate.Format = "yyyy-MM-dd"
         Dim c, r As Integer
 
-        For c = 0 To ff.Length - 1
-            sheet(0, c).Value = cc(c)       '第一行为表头
-            sheet.Cols(c).Width = ss(c)
-            If t.Cols(ff(c)).IsDate() Then
+        For c = 0 To fields.Length - 1
+            sheet(0, c).Value = captions(c)       '第一行为表头
+            sheet.Cols(c).Width = widths(c)
+            If t.Cols(fields(c)).IsDate() Then
                 sheet.Cols(c).Style = styleDate
             End If
         Next
         For r = 0 To t.Rows.Count - 1       '数据从第二行开始
-            For c = 0 To ff.Length - 1
-                sheet(r + 1, c).Value = t.Rows(r)(ff(c))
+            For c = 0 To fields.Length - 1
+                sheet(r + 1, c).Value = t.Rows(r)(fields(c))
             Next
         Next
         Dim sd As New System.Windows.Forms.SaveFileDialog
@@ -1925,26 +1925,26 @@ Public Module UserCode
 
     '采购订单查询
     Public Sub AapX6vHTafA6lOduZ(ByVal e As Evvivia.ControlEventArgs)
-        Dim paper As String
+        Dim supplier As String
         Dim StartDate As String
-        Dim EndtDate As String
-        Dim str As List(Of String) = New List(Of String)()
-        paper = e.Form.Controls("ComboBox1").text
+        Dim EndDate As String
+        Dim conditions As List(Of String) = New List(Of String)()
+        supplier = e.Form.Controls("ComboBox1").text
         StartDate = e.Form.Controls("开始日期").text
-        EndtDate = e.Form.Controls("结束日期").text
-        If paper > "" Then
-            str.Add("供货商家 like '%" & Replace(paper, "'", "''") & "%'")
+        EndDate = e.Form.Controls("结束日期").text
+        If supplier > "" Then
+            conditions.Add("供货商家 like '%" & Replace(supplier, "'", "''") & "%'")
         End If
 
         If StartDate > "" Then
-            str.Add("采购日期 >=  #" & StartDate & "# ")
+            conditions.Add("采购日期 >=  #" & StartDate & "# ")
         End If
 
-        If EndtDate > "" Then
-            str.Add("采购日期 <=  #" & EndtDate & "# ")
+        If EndDate > "" Then
+            conditions.Add("采购日期 <=  #" & EndDate & "# ")
         End If
 
-        us.Tables("产品采购表").Filter = String.Join(" and ", str.ToArray())
+        us.Tables("产品采购表").Filter = String.Join(" and ", conditions.ToArray())
 
 
     End Sub
@@ -1967,9 +1967,9 @@ Public Module UserCode
         '设置列名
 
 
-        Dim ff() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "金额", "订单日期"}
-        Dim cc() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色(双面)", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "金额", "订单日期"}
-        Dim ss() As Integer = {180, 100, 60, 80, 120, 180, 80, 80, 80, 80, 80, 80, 180, 80, 80, 80, 80, 120}
+        Dim fields() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "金额", "订单日期"}
+        Dim captions() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色(双面)", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "金额", "订单日期"}
+        Dim widths() As Integer = {180, 100, 60, 80, 120, 180, 80, 80, 80, 80, 80, 80, 180, 80, 80, 80, 80, 120}
 
 
         Dim book As New Evvivia.XLS.Book()
@@ -1982,16 +1982,16 @@ Public Module UserCode
 
         Dim c, r As Integer
 
-        For c = 0 To ff.Length - 1
-            sheet(0, c).Value = cc(c)       '第一行为表头
-            sheet.Cols(c).Width = ss(c)
-            If t.Cols(ff(c)).IsDate() Then
+        For c = 0 To fields.Length - 1
+            sheet(0, c).Value = captions(c)       '第一行为表头
+            sheet.Cols(c).Width = widths(c)
+            If t.Cols(fields(c)).IsDate() Then
                 sheet.Cols(c).Style = styleDate
             End If
         Next
         For r = 0 To t.Rows.Count - 1       '数据从第二行开始
-            For c = 0 To ff.Length - 1
-                sheet(r + 1, c).Value = t.Rows(r)(ff(c))
+            For c = 0 To fields.Length - 1
+                sheet(r + 1, c).Value = t.Rows(r)(fields(c))
             Next
         Next
         Dim sd As New System.Windows.Forms.SaveFileDialog
@@ -2026,9 +2026,9 @@ Public Module UserCode
         Dim t As Evvivia.Table = us.Tables("订单明细查询表")
 
 
-        Dim ff() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "金额", "订单日期"}
-        Dim cc() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价(纸价)", "印色(双面)", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "订单金额", "订单日期"}
-        Dim ss() As Integer = {180, 100, 60, 80, 120, 180, 80, 80, 80, 80, 80, 80, 180, 80, 80, 80, 80, 120}
+        Dim fields() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价", "印色", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "金额", "订单日期"}
+        Dim captions() As String = {"客户名称", "订单编号", "产品编号", "产品类别", "印品名称", "纸张名称", "产品规格", "数量", "单位", "单价(纸价)", "印色(双面)", "印色单价", "制版类型", "制版费用", "工艺名称", "后期价格", "订单金额", "订单日期"}
+        Dim widths() As Integer = {180, 100, 60, 80, 120, 180, 80, 80, 80, 80, 80, 80, 180, 80, 80, 80, 80, 120}
 
         Dim book As New Evvivia.XLS.Book()
 
@@ -2040,16 +2040,16 @@ Public Module UserCode
 
         Dim c, r As Integer
 
-        For c = 0 To ff.Length - 1
-            sheet(0, c).Value = cc(c)       '第一行为表头
-            sheet.Cols(c).Width = ss(c)
-            If t.Cols(ff(c)).IsDate() Then
+        For c = 0 To fields.Length - 1
+            sheet(0, c).Value = captions(c)       '第一行为表头
+            sheet.Cols(c).Width = widths(c)
+            If t.Cols(fields(c)).IsDate() Then
                 sheet.Cols(c).Style = styleDate
             End If
         Next
         For r = 0 To t.Rows.Count - 1       '数据从第二行开始
-            For c = 0 To ff.Length - 1
-                sheet(r + 1, c).Value = t.Rows(r)(ff(c))
+            For c = 0 To fields.Length - 1
+                sheet(r + 1, c).Value = t.Rows(r)(fields(c))
             Next
         Next
         Dim sd As New System.Windows.Forms.SaveFileDialog
@@ -2160,7 +2160,7 @@ Public Module UserCode
 
             Dim cols As New Dictionary(Of String, String)
             cols.Clear()
-            Dim h As Integer = 0
+            Dim tableRows As Integer = 0
 
             '查找数据库中已有的行,
             '将现有的行与表中的列名加入字典
@@ -2169,11 +2169,11 @@ Public Module UserCode
                     cols.Add(datarow.Item("lm"), "1")
                 End If
                 If datarow.IsNull("lm") Then
-                    h = h + 1
+                    tableRows = tableRows + 1
                 End If
             Next
             '将现有用户组，没有用户的值添加到授权表
-            If h = 0 Then
+            If tableRows = 0 Then
                 Dim dr As Evvivia.DataRow = us.DataTables("授权表").AddNew(1)
                 dr.Item("用户组") = e.Node.ParentNode.Name
                 dr.Item("bm") = tableName
@@ -2204,11 +2204,11 @@ Public Module UserCode
 
 
             '循环列表，后台批量保存到服务器
-            Dim Sqlcommand As New SQLCommand              '新建SQL语句
-            Sqlcommand.ConnectionName = "Dingdan"                                                            '设置数据库连接
+            Dim sc As New SQLCommand              '新建SQL语句
+            sc.ConnectionName = "Dingdan"                                                            '设置数据库连接
             For Each col As String In AddColsname
-                Sqlcommand.CommandText = "Insert Into 授权表 (用户组,bm,lm,不可见,不可编辑) Values " & col
-                Sqlcommand.ExecuteScalar()                                            '执行SQL命令
+                sc.CommandText = "Insert Into 授权表 (用户组,bm,lm,不可见,不可编辑) Values " & col
+                sc.ExecuteScalar()                                            '执行SQL命令
             Next
 
 
@@ -2232,7 +2232,7 @@ Public Module UserCode
     '列名的双击
     Public Sub ATOJzIf0RogJ8OsxQ(ByVal e As Evvivia.TreeNodeEditEventArgs)
 
-        Dim MyFather As String = e.Node.Name       '结点名称
+        Dim oldName As String = e.Node.Name       '结点名称
         '遍历所有结点,将新结点的值与所有结点名进行比较,相同时，取消操作，退成原文本
         Dim nd As Evvivia.WinForm.TreeNode
         For Each nd In e.Sender.Nodes
@@ -2246,7 +2246,7 @@ Public Module UserCode
 
         '退入数据库授权表
         '将值更新到授权表
-        us.DataTables("授权表").SQLReplaceFor("用户组", e.NewText, "用户组='" & Replace(MyFather, "'", "''") & "'", False)
+        us.DataTables("授权表").SQLReplaceFor("用户组", e.NewText, "用户组='" & Replace(oldName, "'", "''") & "'", False)
         e.Node.Name = e.NewText
 
     End Sub
@@ -2262,8 +2262,8 @@ Public Module UserCode
     '退出系统
     Public Sub AWYcPprqn8itebKQh(ByVal e As Evvivia.ControlEventArgs)
 
-        Dim li As DialogResult = MessageBox.Show("确定要退出系统 ?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-        If li = Windows.Forms.DialogResult.Yes Then
+        Dim answer As DialogResult = MessageBox.Show("确定要退出系统 ?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+        If answer = Windows.Forms.DialogResult.Yes Then
             us.DataTables.Save()
             Syscmd.Project.Exit()
         Else
@@ -2347,10 +2347,10 @@ Public Module UserCode
 
     Public Sub Az74uF8Gco4ruFHEZ(ByVal e As Evvivia.ControlEventArgs)
         us.Tables("供货商家").ApplyFilter = False
-        Dim paper As String = e.Form.Controls("ComboBox1").text
+        Dim supplier As String = e.Form.Controls("ComboBox1").text
         Dim strFilter As String
-        If paper > "" Then
-            strFilter = strFilter & IIf(strFilter > "", " and  ", "") & " 商家名称 like '%" & Replace(paper, "'", "''") & "%'"
+        If supplier > "" Then
+            strFilter = strFilter & IIf(strFilter > "", " and  ", "") & " 商家名称 like '%" & Replace(supplier, "'", "''") & "%'"
         End If
         us.Tables("供货商家").Filter = strFilter
 
@@ -2373,10 +2373,10 @@ Public Module UserCode
         e.Form.Controls("Label7").Text = e.Form.Controls("Table1").Table.Compute("Sum(金额)")
         e.Form.Controls("Label8").Text = e.Form.Controls("Table1").Table.Compute("Sum(成本总价)")
         e.Form.Controls("Label9").Text = e.Form.Controls("Table1").Table.Compute("Sum(利润)")
-        Dim kssj As Evvivia.WinForm.DateTimePicker = e.Form.Controls("开始日期")
-        kssj.Value = Date.Today
-        Dim jssj As Evvivia.WinForm.DateTimePicker = e.Form.Controls("结束日期")
-        jssj.Value = Date.Today
+        Dim StartDate As Evvivia.WinForm.DateTimePicker = e.Form.Controls("开始日期")
+        StartDate.Value = Date.Today
+        Dim EndDate As Evvivia.WinForm.DateTimePicker = e.Form.Controls("结束日期")
+        EndDate.Value = Date.Today
 
     End Sub
 
@@ -2395,27 +2395,27 @@ Public Module UserCode
 
     End Sub
     Public Sub AwwakbZ3VlBGptOLG(ByVal e As Evvivia.ControlEventArgs)
-        Dim paper As String
+        Dim customer As String
         Dim StartDate As String
-        Dim EndtDate As String
-        Dim str As List(Of String) = New List(Of String)()
-        paper = e.Form.Controls("客户名称").text
+        Dim EndDate As String
+        Dim conditions As List(Of String) = New List(Of String)()
+        customer = e.Form.Controls("客户名称").text
         StartDate = e.Form.Controls("开始日期").text
-        EndtDate = e.Form.Controls("结束日期").text
-        If paper > "" Then
-            str.Add("客户名称 like '%" & Replace(paper, "'", "''") & "%'")
+        EndDate = e.Form.Controls("结束日期").text
+        If customer > "" Then
+            conditions.Add("客户名称 like '%" & Replace(customer, "'", "''") & "%'")
         End If
 
         If StartDate > "" Then
-            str.Add("订单日期 >=  #" & StartDate & "# ")
+            conditions.Add("订单日期 >=  #" & StartDate & "# ")
         End If
 
 
-        If EndtDate > "" Then
-            str.Add("订单日期 <=  #" & EndtDate & "# ")
+        If EndDate > "" Then
+            conditions.Add("订单日期 <=  #" & EndDate & "# ")
         End If
 
-        us.Tables("订单表").Filter = String.Join(" and ", str.ToArray())
+        us.Tables("订单表").Filter = String.Join(" and ", conditions.ToArray())
 
     End Sub
     '客户信息删除
@@ -2471,9 +2471,9 @@ Public Module UserCode
     Public Sub AoUd8zYLXgQSVoKG2(ByVal e As Evvivia.ControlEventArgs)
         Dim t As Evvivia.Table = Us.Tables("订单表")
 
-        Dim ff() As String = {"订单编号", "客户名称", "金额", "订单日期"}
-        Dim cc() As String = {"订单编号", "客户名称", "金额", "订单日期"}
-        Dim ss() As Integer = {100, 260, 80, 120}
+        Dim fields() As String = {"订单编号", "客户名称", "金额", "订单日期"}
+        Dim captions() As String = {"订单编号", "客户名称", "金额", "订单日期"}
+        Dim widths() As Integer = {100, 260, 80, 120}
 
         Dim book As New Evvivia.XLS.Book()
 
@@ -2485,16 +2485,16 @@ Public Module UserCode
 
         Dim c, r As Integer
 
-        For c = 0 To ff.Length - 1
-            sheet(0, c).Value = cc(c)       '第一行为表头
-            sheet.Cols(c).Width = ss(c)
-            If t.Cols(ff(c)).IsDate() Then
+        For c = 0 To fields.Length - 1
+            sheet(0, c).Value = captions(c)       '第一行为表头
+            sheet.Cols(c).Width = widths(c)
+            If t.Cols(fields(c)).IsDate() Then
                 sheet.Cols(c).Style = styleDate
             End If
         Next
         For r = 0 To t.Rows.Count - 1       '数据从第二行开始
-            For c = 0 To ff.Length - 1
-                sheet(r + 1, c).Value = t.Rows(r)(ff(c))
+            For c = 0 To fields.Length - 1
+                sheet(r + 1, c).Value = t.Rows(r)(fields(c))
             Next
         Next
         Dim sd As New System.Windows.Forms.SaveFileDialog
@@ -2609,8 +2609,8 @@ Public Module UserCode
                 MessageBox.Show("产品类别不能为空!", "提醒")
             Else
                 If us.DataTables("产品分类表").HasChanges Then
-                    Dim li As DialogResult = MessageBox.Show("产品信息已被修改!,是否保存?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                    If li = Windows.Forms.DialogResult.Yes Then
+                    Dim answer As DialogResult = MessageBox.Show("产品信息已被修改!,是否保存?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+                    If answer = Windows.Forms.DialogResult.Yes Then
                         Us.DataTables("产品分类表").Save()
                     End If
                 End If
@@ -2635,8 +2635,8 @@ Public Module UserCode
                 MessageBox.Show("已经新增一行,请填入客户信息!")
             Else
                 If Us.DataTables("客户表").HasChanges Then
-                    Dim li As DialogResult = MessageBox.Show("客户信息已被修改!,是否保存?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
-                    If li = Windows.Forms.DialogResult.Yes Then
+                    Dim answer As DialogResult = MessageBox.Show("客户信息已被修改!,是否保存?", "提示", MessageBoxButtons.YesNo, MessageBoxIcon.Question)
+                    If answer = Windows.Forms.DialogResult.Yes Then
                         Us.DataTables("客户表").Save()
                     End If
                 End If
