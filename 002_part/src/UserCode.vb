@@ -130,13 +130,13 @@ Public Module UserCode
 
             ' The two-digit counters of one day compare correctly as text, so Max returns the
             ' day's highest batch number.
-            Dim maxOrderNum As String = e.DataTable.Compute("Max(批号)", "批号 like '" & strDate & "*'")
+            Dim maxBatchNo As String = e.DataTable.Compute("Max(批号)", "批号 like '" & strDate & "*'")
 
             Dim i As System.Int32
-            If maxOrderNum > "" Then
+            If maxBatchNo > "" Then
                 ' "P" plus six date digits fills indexes 0 to 6, so the counter sits at index 7; a
                 ' highest counter of 05 gives 06.
-                i = CInt(maxOrderNum.Substring(7, 2)) + 1
+                i = CInt(maxBatchNo.Substring(7, 2)) + 1
             Else
                 i = 1
             End If
