@@ -9,12 +9,12 @@ Public Module UserCode
     ''' </summary>
     Public Function AtqT1QMo3prx7K5YW(ByVal Args() As Object)
 
-        Dim Excelfile As String = ProjectPath + "\Attachments\addtable.txt"
+        Dim schemaFile As String = ProjectPath + "\Attachments\addtable.txt"
         ' The file is deleted only after every record is handled, so an exception leaves it for
         ' the next run.
-        If FileSys.FileExists(Excelfile) Then
+        If FileSys.FileExists(schemaFile) Then
 
-            Dim str As String = FileSys.ReadAllText(Excelfile, System.Text.Encoding.Default)
+            Dim str As String = FileSys.ReadAllText(schemaFile, System.Text.Encoding.Default)
 
 
             ' Line breaks become record separators, and the full-width comma becomes a comma so the
@@ -121,7 +121,7 @@ Public Module UserCode
             Next
 
             '删除文本文件
-            FileSys.DeleteFile(Excelfile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
+            FileSys.DeleteFile(schemaFile, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.DeletePermanently)
         End If
 
 
