@@ -6,13 +6,13 @@ Public Module UserCode
 
     Sub ValidateEdit(ByVal e As Evvivia.ValidateEditEventArgs)
         If e.Col.Name = "电话" Then
-            Dim message = e.Text
+            Dim phone = e.Text
             ' Accepts 11 digits, or 7–8 digits with an optional hyphenated 3–4 digit area code and
             ' 1–4 digit extension.
             Dim regex = New Regex("^((\d{11})|((\d{7,8})|(\d{4}|\d{3})-(\d{7,8})|(\d{4}|\d{3})-(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1})|(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1})))$")
             '电话格式不相同！
 
-            If regex.IsMatch(message) = False Then
+            If regex.IsMatch(phone) = False Then
                 MsgBox("号码有误")
 
                 e.Cancel = True
