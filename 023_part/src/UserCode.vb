@@ -35,9 +35,8 @@ Public Module UserCode
     End Sub
     Sub DataRowAdded(ByVal e As Evvivia.DataRowEventArgs)
         Dim strRowID As String = "SJ" & Format(Today, "yyMMdd")
-        Dim o = e.DataRow("商家编号")
         ' A row whose number already carries today's prefix keeps it.
-        If o.StartsWith(strRowID) = False Then
+        If e.DataRow("商家编号").StartsWith(strRowID) = False Then
             '读取最大值，并对最后两位计数加1，作为ROWID的后续编号
             Dim max As String = e.DataTable.Compute("Max(商家编号)", "商家编号 like '" & strRowID & "*'")
             Dim num1 As Integer
