@@ -71,19 +71,19 @@ Public Module UserCode
                 e.DataRow.Item("纸张ID") = dr.Item("纸张ID")
             Else
                 '如果不存在就在页面添加此纸张
-                Dim drre As Row
+                Dim newRow As Row
                 ' An unknown paper is added under the row's category, and the new row's price,
                 ' spec, unit and ID are copied back before saving.
-                drre = Tables("纸张设置").AddNew()
-                drre("纸张名称") = e.DataRow.Item("纸张名称")
-                drre("产品类别") = e.DataRow.Item("产品类别")
+                newRow = Tables("纸张设置").AddNew()
+                newRow("纸张名称") = e.DataRow.Item("纸张名称")
+                newRow("产品类别") = e.DataRow.Item("产品类别")
                 '设置订单明细表的单价，规格，单位，纸张ID
-                e.DataRow.Item("单价") = drre("单价")
-                e.DataRow.Item("产品规格") = drre("规格")
-                e.DataRow.Item("单位") = drre("单位")
-                e.DataRow.Item("纸张ID") = drre("纸张ID")
+                e.DataRow.Item("单价") = newRow("单价")
+                e.DataRow.Item("产品规格") = newRow("规格")
+                e.DataRow.Item("单位") = newRow("单位")
+                e.DataRow.Item("纸张ID") = newRow("纸张ID")
                 '提交这条数据
-                drre.Save()
+                newRow.Save()
             End If
         End If
         '下面进行数据的一些计算
