@@ -6,13 +6,13 @@ Public Module UserCode
 
     Sub ValidateEdit(ByVal e As Evvivia.ValidateEditEventArgs)
         If e.Col.Name = "电话" Then
-            Dim message = e.Text
+            Dim phone = e.Text
             ' Accepts 11 digits, or 7–8 digits with an optional hyphenated 3–4 digit area code and
             ' 1–4 digit extension.
             Dim regex = New Regex("^((\d{11})|((\d{7,8})|(\d{4}|\d{3})-(\d{7,8})|(\d{4}|\d{3})-(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1})|(\d{7,8})-(\d{4}|\d{3}|\d{2}|\d{1})))$")
             '电话格式不相同！
 
-            If regex.IsMatch(message) = False Then
+            If regex.IsMatch(phone) = False Then
                 MsgBox("号码有误")
 
                 e.Cancel = True
@@ -35,9 +35,8 @@ Public Module UserCode
     End Sub
     Sub DataRowAdded(ByVal e As Evvivia.DataRowEventArgs)
         Dim strRowID As String = "SJ" & Format(Today, "yyMMdd")
-        Dim o = e.DataRow("商家编号")
         ' A row whose number already carries today's prefix keeps it.
-        If o.StartsWith(strRowID) = False Then
+        If e.DataRow("商家编号").StartsWith(strRowID) = False Then
             '读取最大值，并对最后两位计数加1，作为ROWID的后续编号
             Dim max As String = e.DataTable.Compute("Max(商家编号)", "商家编号 like '" & strRowID & "*'")
             Dim num1 As Integer
