@@ -9,7 +9,7 @@ Public Module UserCode
         e.DataRow("订单号") = Tables("订单管理").Current("订单号")
         ' The key is "ct", an 18-digit timestamp down to ten-thousandths of a second, and 3 random
         ' characters (23 characters), so lines added in the same tick still get distinct keys.
-        e.DataRow("明细键") = "ct" & Format(Now, "yyyyMMddHHmmssffff") & "" & Rand.NextString(3)
+        e.DataRow("明细键") = "ct" & Format(Now, "yyyyMMddHHmmssffff") & Rand.NextString(3)
         e.DataRow("订单数量") = 0
     End Sub
 
