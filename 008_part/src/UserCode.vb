@@ -58,21 +58,21 @@ Public Module UserCode
                     Exit Sub
                 End If
                 '在新数值不等于空的情况下 进行查找
-                Dim str As New List(Of String)
+                Dim conditions As New List(Of String)
                 For i = 0 To CheckColumns.Length - 1
-                    str.Add(CheckColumns(i) & "='" & Replace(e.DataRow(CheckColumns(i)), "'", "''") & "'")
+                    conditions.Add(CheckColumns(i) & "='" & Replace(e.DataRow(CheckColumns(i)), "'", "''") & "'")
                 Next
                 ' The date literal is wrapped in # or in quotes depending on the SourceType of
                 ' connection "dd"; for any other type no date condition is added.
                 If Connections.Item("dd").SourceType = 1 Then
-                    str.Add("交货日期=#" & e.NewValue & "#")
+                    conditions.Add("交货日期=#" & e.NewValue & "#")
                 ElseIf Connections.Item("dd").SourceType = 2 Then
-                    str.Add("交货日期='" & e.NewValue & "'")
+                    conditions.Add("交货日期='" & e.NewValue & "'")
                 End If
                 '取出值
-                Dim s As String = String.Join(" and ", str.ToArray())
+                Dim filter As String = String.Join(" and ", conditions.ToArray())
                 ' A row matching every product column plus the new date cancels the change.
-                If (e.DataTable.Find(s, "", 0) IsNot Nothing) Then
+                If (e.DataTable.Find(filter, "", 0) IsNot Nothing) Then
                     e.Cancel = True
                     MessageBox.Show("此订单明细已存在这个产品和日期: " & e.NewValue)
                 End If
