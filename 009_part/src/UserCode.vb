@@ -42,7 +42,7 @@ Public Module UserCode
             ' The counter goes up on every click, even if building the workbook fails.
             e.Row("销售单") += 1
 
-            Dim p As Row = e.Row
+            Dim orderRow As Row = e.Row
 
             Dim book As New Book("D:\ct订单管理文件\销售单.xls")
 
@@ -59,8 +59,8 @@ Public Module UserCode
             Dim path As String = ProjectPath & "Reports\销售单.xls"
 
 
-            book.AddDataTable("订单管理", "dd", "Select * from {订单管理} where 订单号= '" & SqlText(p("订单号")) & "'")
-            book.AddDataTable("订单明细", "dd", "Select * from {订单明细} where 订单号= '" & SqlText(p("订单号")) & "'")
+            book.AddDataTable("订单管理", "dd", "Select * from {订单管理} where 订单号= '" & SqlText(orderRow("订单号")) & "'")
+            book.AddDataTable("订单明细", "dd", "Select * from {订单明细} where 订单号= '" & SqlText(orderRow("订单号")) & "'")
             book.AddRelation("订单管理", "订单号", "订单明细", "订单号")
 
             book.Build()
