@@ -80,7 +80,7 @@ Public Module UserCode
             ' Only level-2 nodes (specifications) become order lines; FullName splits on "\" into
             ' category, name and specification.
             If node.Level < 2 Then Continue For
-            If Not DirectCast(node, CustomTreeNodeProperty).Checked Then Continue For
+            If Not node.Checked Then Continue For
 
             Dim r = Tables("订单明细").AddNew
             Dim parts As String() = node.FullName.Split("\"c)
@@ -135,12 +135,12 @@ Public Module UserCode
 
         ' Checking or unchecking a node applies the same state to all of its descendants.
         For Each n As TreeNode In e.Node.AllNodes
-            DirectCast(n, CustomTreeNodeProperty).Checked = DirectCast(e.Node, CustomTreeNodeProperty).Checked
+            n.Checked = e.Node.Checked
         Next
 
         Dim num As Integer = 0
         For Each n As TreeNode In e.Form.Controls("TreeView1").AllNodes
-            If DirectCast(n, CustomTreeNodeProperty).Checked AndAlso n.Level = 2 Then
+            If n.Checked AndAlso n.Level = 2 Then
                 num += 1
             End If
         Next
@@ -169,16 +169,16 @@ Public Module UserCode
         Dim sel As String = Tables("用户组").Current("用户组")
 
         For Each n As TreeNode In tree.AllNodes
-            If Not DirectCast(n, CustomTreeNodeProperty).Checked Then Continue For
+            If Not n.Checked Then Continue For
             Dim r = Tables("用户组").AddNew
             r("用户组") = sel
             ' A checked table node grants the whole table with 列名 left unset; a column node also
             ' records its table.
             If n.Level = 0 Then
-                r("表名") = DirectCast(n, CustomTreeNodeProperty).Name
+                r("表名") = n.Name
             ElseIf n.Level = 1 Then
-                r("表名") = DirectCast(n.ParentNode, CustomTreeNodeProperty).Name
-                r("列名") = DirectCast(n, CustomTreeNodeProperty).Name
+                r("表名") = n.ParentNode.Name
+                r("列名") = n.Name
             End If
         Next
 
