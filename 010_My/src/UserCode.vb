@@ -138,14 +138,14 @@ Public Module UserCode
             n.Checked = e.Node.Checked
         Next
 
-        Dim num As Integer = 0
+        Dim checkedCount As Integer = 0
         For Each n As TreeNode In e.Form.Controls("TreeView1").AllNodes
             If n.Checked AndAlso n.Level = 2 Then
-                num += 1
+                checkedCount += 1
             End If
         Next
 
-        e.Form.Controls("Label1").text = "当前选中: " & num & " 个"
+        e.Form.Controls("Label1").text = "当前选中: " & checkedCount & " 个"
 
     End Sub
 
