@@ -12,10 +12,10 @@ Public Module UserCode
         Dim SourceDr As DataRow
 
 
-        Dim MailCode As String = Args(0) '主单号值。
+        Dim OrderNo As String = Args(0) '主单号值。
         Dim Type As String = Args(1) '操作类型
 
-        Dim SourceDrs As List(Of DataRow) = DataTables("订单明细").SQLSelect("订单号='" & Replace(MailCode, "'", "''") & "'", "", "")
+        Dim SourceDrs As List(Of DataRow) = DataTables("订单明细").SQLSelect("订单号='" & Replace(OrderNo, "'", "''") & "'", "", "")
         If SourceDrs.Count = 0 Then
             Return 1
         End If
@@ -37,20 +37,20 @@ Public Module UserCode
     Public Function AQOZjg1JewCGU3BmK(ByVal Args() As Object)
 
         Dim rowsInfo As New Dictionary(Of String, String) ' 明细数据
-        Dim d As New Dictionary(Of String, String) '订单列表信息
+        Dim orderNos As New Dictionary(Of String, String) '订单列表信息
 
-        For Each d2r As DataRow In DataTables("出入库").DataRows
+        For Each dr As DataRow In DataTables("出入库").DataRows
 
             ' Rows are gathered before Save because only rows with pending changes count here, so
             ' this loop has to run while those changes are still pending.
-            If d2r.RowState = DataRowState.Unchanged Then Continue For
+            If dr.RowState = DataRowState.Unchanged Then Continue For
 
-            If Not d.ContainsKey(d2r("订单号")) Then
-                d.Add(d2r("订单号"), "")
+            If Not orderNos.ContainsKey(dr("订单号")) Then
+                orderNos.Add(dr("订单号"), "")
             End If
 
-            If rowsInfo.ContainsKey(d2r("明细键")) Then Continue For
-            rowsInfo.Add(d2r("明细键"), "")
+            If rowsInfo.ContainsKey(dr("明细键")) Then Continue For
+            rowsInfo.Add(dr("明细键"), "")
         Next
         ' Save must come before the SQLCompute totals below, since those read the database and
         ' would otherwise miss the new quantities.
@@ -68,17 +68,17 @@ Public Module UserCode
 
             DataTables("订单明细").SQLReplaceFor("已入库", sum1, "明细键='" & Replace(key, "'", "''") & "'", False)
 
-            Dim newdr As DataRow = DataTables("订单明细").Find("明细键='" & Replace(key, "'", "''") & "'", "", 0)
+            Dim detailDr As DataRow = DataTables("订单明细").Find("明细键='" & Replace(key, "'", "''") & "'", "", 0)
 
             ' SQLReplaceFor writes straight to the database, so the loaded row is reloaded to show
             ' the new totals. Only the first row with this key is reloaded.
-            If newdr IsNot Nothing Then newdr.Load(True)
+            If detailDr IsNot Nothing Then detailDr.Load(True)
 
         Next
 
 
-        For Each key2 As String In d.Keys
-            Functions.Execute("订单_明细同步", key2)
+        For Each orderNo As String In orderNos.Keys
+            Functions.Execute("订单_明细同步", orderNo)
         Next
     End Function
 
@@ -93,13 +93,13 @@ Public Module UserCode
         If mResult = DialogResult.No Then Return 1
 
         Dim rowsInfo As New Dictionary(Of String, String) ' 明细数据
-        Dim D As New Dictionary(Of String, String)
+        Dim orderNos As New Dictionary(Of String, String)
         ' Walks from bottom to top so deleting a row does not shift the positions still to visit.
         For i = Tables("出入库").BottomPosition To Tables("出入库").TopPosition Step -1
             Dim dr As DataRow = Tables("出入库").Rows(i).DataRow
 
-            If Not D.ContainsKey(dr("订单号")) Then
-                D.Add(dr("订单号"), "")
+            If Not orderNos.ContainsKey(dr("订单号")) Then
+                orderNos.Add(dr("订单号"), "")
             End If
 
             If Not rowsInfo.ContainsKey(dr("明细键")) Then
@@ -124,12 +124,12 @@ Public Module UserCode
             sum = DataTables("出入库").SQLCompute("sum(操作数量)", "明细键='" & Replace(key, "'", "''") & "' and 操作类型='出库'")
             DataTables("订单明细").SQLReplaceFor("已出库", sum, "明细键='" & Replace(key, "'", "''") & "'", False) '记得如果要设为False，必须同时写上默认的筛选条件
 
-            Dim newdr As DataRow = DataTables("订单明细").Find("明细键='" & Replace(key, "'", "''") & "'", "", 0)
-            If newdr IsNot Nothing Then newdr.Load(True)
+            Dim detailDr As DataRow = DataTables("订单明细").Find("明细键='" & Replace(key, "'", "''") & "'", "", 0)
+            If detailDr IsNot Nothing Then detailDr.Load(True)
         Next
 
-        For Each key2 As String In D.Keys
-            Functions.Execute("订单_明细同步", key2)
+        For Each orderNo As String In orderNos.Keys
+            Functions.Execute("订单_明细同步", orderNo)
 
         Next
 
@@ -150,51 +150,51 @@ Public Module UserCode
     End Function
 
     Public Function ArgmxFHVjrdPt2l1s(ByVal Args() As Object)
-        Dim DD As Double
-        Dim MDrN As String = Args(0)
+        Dim TotalQty As Double
+        Dim OrderNo As String = Args(0)
         ' An empty order number returns 1 and changes nothing.
-        If MDrN = "" Then Return 1
+        If OrderNo = "" Then Return 1
         Dim sum1 As Double = 0
         Dim sum2 As Double = 0
 
-        Dim Mdr As DataRow
-        Dim Mdrs As List(Of DataRow)
-        Mdrs = DataTables("订单明细").SQLSelect("订单号='" & Replace(MDrN, "'", "''") & "'", "", "")
-        For Each Mdr In Mdrs
+        Dim DetailDr As DataRow
+        Dim DetailDrs As List(Of DataRow)
+        DetailDrs = DataTables("订单明细").SQLSelect("订单号='" & Replace(OrderNo, "'", "''") & "'", "", "")
+        For Each DetailDr In DetailDrs
             ' Each line's stocked quantity is capped at its ordered quantity, so extra stock on
             ' one line cannot cover a shortfall on another. Example: ordered 10 and 5, stocked 12
             ' and 3, gives 10+3=13 of 15.
-            If Mdr("已入库") > Mdr("订单数量") Then
-                sum1 += Mdr("订单数量")
+            If DetailDr("已入库") > DetailDr("订单数量") Then
+                sum1 += DetailDr("订单数量")
             Else
-                sum1 += Mdr("已入库")
+                sum1 += DetailDr("已入库")
             End If
-            If Mdr("已出库") > Mdr("订单数量") Then
-                sum2 += Mdr("订单数量")
+            If DetailDr("已出库") > DetailDr("订单数量") Then
+                sum2 += DetailDr("订单数量")
             Else
-                sum2 += Mdr("已出库")
+                sum2 += DetailDr("已出库")
             End If
         Next
-        DD = DataTables("订单明细").SQLCompute("sum(订单数量)", "订单号='" & Replace(MDrN, "'", "''") & "'")
+        TotalQty = DataTables("订单明细").SQLCompute("sum(订单数量)", "订单号='" & Replace(OrderNo, "'", "''") & "'")
 
-        ' Since sum1 and sum2 never exceed DD, num1 and num2 stay within 0..100. The Integer
+        ' Since sum1 and sum2 never exceed TotalQty, num1 and num2 stay within 0..100. The Integer
         ' conversion rounds, so 13/15 gives 87. An order whose lines total 0 counts 0.
-        Dim num1 As Integer = If(DD = 0, 0, sum1 / DD * 100)
-        Dim num2 As Integer = If(DD = 0, 0, sum2 / DD * 100)
+        Dim num1 As Integer = If(TotalQty = 0, 0, sum1 / TotalQty * 100)
+        Dim num2 As Integer = If(TotalQty = 0, 0, sum2 / TotalQty * 100)
         If num1 >= 100 Then
-            DataTables("订单管理").SQLReplaceFor("入库", 1, "订单号='" & Replace(MDrN, "'", "''") & "'", False) '记得如果要设为False，必须同时写上默认的筛选条件
+            DataTables("订单管理").SQLReplaceFor("入库", 1, "订单号='" & Replace(OrderNo, "'", "''") & "'", False) '记得如果要设为False，必须同时写上默认的筛选条件
         Else
-            DataTables("订单管理").SQLReplaceFor("入库", 0, "订单号='" & Replace(MDrN, "'", "''") & "'", False) '记得如果要设为False，必须同时写上默认的筛选条件
+            DataTables("订单管理").SQLReplaceFor("入库", 0, "订单号='" & Replace(OrderNo, "'", "''") & "'", False) '记得如果要设为False，必须同时写上默认的筛选条件
         End If
         If num2 >= 100 Then
-            DataTables("订单管理").SQLReplaceFor("出库", 1, "订单号='" & Replace(MDrN, "'", "''") & "'", False) '记得如果要设为False，必须同时写上默认的筛选条件
+            DataTables("订单管理").SQLReplaceFor("出库", 1, "订单号='" & Replace(OrderNo, "'", "''") & "'", False) '记得如果要设为False，必须同时写上默认的筛选条件
         Else
-            DataTables("订单管理").SQLReplaceFor("出库", 0, "订单号='" & Replace(MDrN, "'", "''") & "'", False) '记得如果要设为False，必须同时写上默认的筛选条件
+            DataTables("订单管理").SQLReplaceFor("出库", 0, "订单号='" & Replace(OrderNo, "'", "''") & "'", False) '记得如果要设为False，必须同时写上默认的筛选条件
         End If
-        DataTables("订单管理").SQLReplaceFor("入库记数", num1, "订单号='" & Replace(MDrN, "'", "''") & "'", False) '记得如果要设为False，必须同时写上默认的筛选条件
-        DataTables("订单管理").SQLReplaceFor("出库记数", num2, "订单号='" & Replace(MDrN, "'", "''") & "'", False) '记得如果要设为False，必须同时写上默认的筛选条件
-        Dim dd2 As DataRow = DataTables("订单管理").Find("订单号='" & Replace(MDrN, "'", "''") & "'", "", 0)
-        If dd2 IsNot Nothing Then dd2.Load(True)
+        DataTables("订单管理").SQLReplaceFor("入库记数", num1, "订单号='" & Replace(OrderNo, "'", "''") & "'", False) '记得如果要设为False，必须同时写上默认的筛选条件
+        DataTables("订单管理").SQLReplaceFor("出库记数", num2, "订单号='" & Replace(OrderNo, "'", "''") & "'", False) '记得如果要设为False，必须同时写上默认的筛选条件
+        Dim orderDr As DataRow = DataTables("订单管理").Find("订单号='" & Replace(OrderNo, "'", "''") & "'", "", 0)
+        If orderDr IsNot Nothing Then orderDr.Load(True)
     End Function
 
 End Module
