@@ -15,7 +15,7 @@ public sealed class UserCode
         if (Operators.CompareString(e.Col.Name, "用户组", true) == 0)
         {
             e.Col.ComboList = OO_00oOO.DataTables["用户组"].SQLGetComboListString("用户组", "", "");
-        };
+        }
     }
     public static void DataRowAdding(DataRowEventArgs e)
     {
@@ -34,7 +34,7 @@ public sealed class UserCode
                 e.Cancel = true;
                 MessageBox.Show("请先 填写或选择 用户组");
             }
-        };
+        }
     }
 
 }
