@@ -72,16 +72,16 @@ Public Module UserCode
         Dim theCombo As Evvivia.RibbonMenu.ComboBox = e.Sender
 
         ' Spaces are removed because the cleaned name is used as the column to read.
-        Dim theTabName As String = e.Sender.Name.Replace(" ", "") '把所有的空格去掉
+        Dim theColName As String = e.Sender.Name.Replace(" ", "") '把所有的空格去掉
         '下拉框控件按键不是订单号，则改变下拉内容，
         '如果按键件名是订单号，则是过滤，不需要填写
-        If theTabName = "订单号" Then
+        If theColName = "订单号" Then
             Exit Sub
         End If
 
         ' Values come from the table named after the selected tab, and the list is cleared first
         ' so repeated refreshes don't add duplicates.
-        Dim theDataList As List(Of String) = thefoxapp.DataTables(thefoxapp.RibbonTabs.SelectedTab.Name).SQLGetValues(theTabName, "", "")
+        Dim theDataList As List(Of String) = thefoxapp.DataTables(thefoxapp.RibbonTabs.SelectedTab.Name).SQLGetValues(theColName, "", "")
         '把SQL中符合一定的要求的数据保存在list中，第一个参数是要获取的列名，第二个参数是筛选条件，第三个参数是排序信息
         theCombo.Items.Clear()
 
