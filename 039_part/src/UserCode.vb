@@ -8,7 +8,7 @@ Public Module UserCode
 
         ' Category, name and specification are read here, which is why the loop below skips these
         ' three columns.
-        dim 旧分类 as string = e.DataRow("产品分类")
+        dim 分类 as string = e.DataRow("产品分类")
             dim 产品 as string = e.DataRow("产品名称")
     dim 规格 as string = e.DataRow("产品规格")
 
