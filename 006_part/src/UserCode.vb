@@ -10,12 +10,12 @@ Public Module UserCode
     ''' is closed.
     ''' </summary>
     Public Sub Ar3scHW6xvlRaEDjE()
-        Dim obj As New Evvivia.LayerTreeSetting
-        obj.PathCol = "编号"
-        obj.Separator = "."c
-        obj.TreeCol = "资料类别"
-        obj.ExpandTo = -1
-        OO_00oOO.Tables("资料").ShowGridTree(obj)
+        Dim treeSetting As New Evvivia.LayerTreeSetting
+        treeSetting.PathCol = "编号"
+        treeSetting.Separator = "."c
+        treeSetting.TreeCol = "资料类别"
+        treeSetting.ExpandTo = -1
+        OO_00oOO.Tables("资料").ShowGridTree(treeSetting)
 
         OO_00oOO.Forms("主窗口").Open()
         OO_00oOO.MainTable = OO_00oOO.Tables("资料")
