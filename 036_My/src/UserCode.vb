@@ -31,7 +31,7 @@ Public Module UserCode
         ' below; "" is a path cleared.
         Dim Path As String = ProjectConfig.GetConfigValue("mypath", "wu")
         '当前数据行
-        Dim Drrow As Evvivia.DataRow = e.DataRow
+        Dim dr As Evvivia.DataRow = e.DataRow
         e.DataCol.DefaultFolder = Path
         ' With no root configured, open the path form and attach nothing.
         If Path = "wu" OrElse Path = "" Then
@@ -43,9 +43,9 @@ Public Module UserCode
             Select Case e.DataCol.Name
                 Case "影像"
                     ' Files go under DefaultFolder\一级\二级\资料内容\影像.
-                    e.SubFolder = Drrow("一级") & "\" & Drrow("二级") & "\" & Drrow("资料内容") & "\" & "影像"
+                    e.SubFolder = dr("一级") & "\" & dr("二级") & "\" & dr("资料内容") & "\" & "影像"
                 Case "资料附件"
-                    e.SubFolder = Drrow("一级") & "\" & Drrow("二级") & "\" & Drrow("资料内容") & "\" & "资料"
+                    e.SubFolder = dr("一级") & "\" & dr("二级") & "\" & dr("资料内容") & "\" & "资料"
 
             End Select
         End If
