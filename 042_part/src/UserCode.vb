@@ -49,53 +49,53 @@ Public Sub AKcd6mpIlGSHX3Qev(ByVal e As Evvivia.ControlEventArgs)
 
 Dim c1 As WinForm.ComboBox = e.Form.Controls("ComboBox1")         '一级
 Dim c2 As WinForm.ComboBox = e.Form.Controls("ComboBox2")
-Dim cnt1 As String
-Dim cnt2 As String
-Dim cnt3 As String
+Dim category As String
+Dim subcategory As String
+Dim content As String
 Dim t1 As WinForm.TextBox = e.Form.Controls("TextBox1")         '增加内容
-cnt1 = c1.Value
-cnt2 = c2.Value
-cnt3 = t1.Value
-If cnt1 IsNot Nothing AndAlso cnt3 IsNot Nothing AndAlso cnt2 IsNot Nothing Then
+category = c1.Value
+subcategory = c2.Value
+content = t1.Value
+If category IsNot Nothing AndAlso content IsNot Nothing AndAlso subcategory IsNot Nothing Then
     Dim dr As DataRow
     ' The subcategory is looked up by name alone, so the first catalogue row with that name
     ' supplies the number and category.
-    dr = OO_00oOO.DataTables("资料目录").Find("目录 = '" & cnt2 & "'", "")
+    dr = OO_00oOO.DataTables("资料目录").Find("目录 = '" & subcategory & "'", "")
 
     If dr IsNot Nothing Then
-      Dim fl1 As String = dr("资料编号")  ' 获取编号
+      Dim subNo As String = dr("资料编号")  ' 获取编号
       ' The first character of the subcategory number is used as the top-level number, so "1.02"
       ' files under "1"; this holds only for single-character top-level numbers.
-      Dim fl2 As String = fl1(0)
-      Dim li As List(Of String)
-      li = OO_00oOO.DataTables("资料").GetValues("编号")
+      Dim topNo As String = subNo(0)
+      Dim numbers As List(Of String)
+      numbers = OO_00oOO.DataTables("资料").GetValues("编号")
 
       '新增目录
-      If Not li.Contains(fl2) Then
+      If Not numbers.Contains(topNo) Then
           ' The top-level node row is created only the first time an entry is added under this
           ' category.
-          Dim rrr = OO_00oOO.Tables("资料").AddNew
-          rrr.Item("编号") = fl2         ' main1
-          rrr.Item("资料类别") = dr("资料类型") '  level1
+          Dim topRow = OO_00oOO.Tables("资料").AddNew
+          topRow.Item("编号") = topNo         ' main1
+          topRow.Item("资料类别") = dr("资料类型") '  level1
       End If
 
           ' The subcategory node row is created on first use, carrying the subcategory name as its
           ' tree label.
-          If Not li.Contains(fl1) Then
-          Dim r = OO_00oOO.Tables("资料").AddNew
-          r.Item("编号") = fl1         ' main2
-          r.Item("资料类别") = dr("目录")     ' level2
+          If Not numbers.Contains(subNo) Then
+          Dim subRow = OO_00oOO.Tables("资料").AddNew
+          subRow.Item("编号") = subNo         ' main2
+          subRow.Item("资料类别") = dr("目录")     ' level2
           End If
 
 
       ' The new number follows the highest existing child, two digits wide: with "1.02.01" and
       ' "1.02.03" under "1.02" (1.02.02 deleted) the new entry becomes "1.02.04".
-      Dim num As Integer = Val(Microsoft.VisualBasic.Right(OO_00oOO.DataTables("资料").Compute("Max(编号)", "归属 = '" & fl1 & "'") & "", 2)) + 1
-      Dim fl As String = fl1 & "." & Format(num, "00").ToString
+      Dim seq As Integer = Val(Microsoft.VisualBasic.Right(OO_00oOO.DataTables("资料").Compute("Max(编号)", "归属 = '" & subNo & "'") & "", 2)) + 1
+      Dim newNo As String = subNo & "." & Format(seq, "00").ToString
       Dim row1 = OO_00oOO.Tables("资料").AddNew
-      row1.Item("编号") = fl
-      row1.Item("资料内容") = cnt3
-      row1.Item("归属") = fl1
+      row1.Item("编号") = newNo
+      row1.Item("资料内容") = content
+      row1.Item("归属") = subNo
       row1.Item("一级") = dr("资料类型")
       row1.Item("二级") = dr("目录")
 
@@ -123,10 +123,10 @@ End Sub
 '控件事件(值发生改变后)
 Public Sub AFdq5Zup9VLq2fMHv(ByVal e As Evvivia.ControlEventArgs)
 '编写你的代码
- Dim cl As String
- cl = e.Form.Controls("ComboBox2").Value
+ Dim subcategory As String
+ subcategory = e.Form.Controls("ComboBox2").Value
  Dim dr As DataRow
-  dr = OO_00oOO.DataTables("资料目录").Find("目录 = '" & cl & "' ",   "")
+  dr = OO_00oOO.DataTables("资料目录").Find("目录 = '" & subcategory & "' ",   "")
    If dr IsNot Nothing Then
       Dim cont As String = dr("包含内容")
       ' vbCrLf followed by vbLf leaves a blank line under the heading.
@@ -181,10 +181,10 @@ Public Sub Acsm1pOTkZiJm5cPj(ByVal e As Evvivia.ControlEventArgs)
   If t.Value = Nothing Then
      MessageBox.Show("未选择存放位置") 
   Else
-  Dim ss As String 
-  ss = t.Value
+  Dim path As String 
+  path = t.Value
   ' "mypath" is the key every attachment handler reads back.
-  ProjectConfig.SaveConfigValue("mypath",ss)
+  ProjectConfig.SaveConfigValue("mypath",path)
   OO_00oOO.Forms("确定").Close()
   MessageBox.Show("默认存储位置设置成功","提示")
   End If
@@ -244,13 +244,13 @@ Public Sub ASwBLzUwvE7DX4uJH(ByVal e As Evvivia.ControlEventArgs)
         Dim row As Row
         row = OO_00oOO.Tables("资料").Current
 
-        Dim c As Integer = foldername.Length
+        Dim pathLength As Integer = foldername.Length
 
-        Dim a As Integer = foldername.LastIndexOfAny({"\"c, "/"c})  '查找最后一个"\"或"/"的位置
+        Dim lastSlash As Integer = foldername.LastIndexOfAny({"\"c, "/"c})  '查找最后一个"\"或"/"的位置
 
         ' For "D:\a\proj" the length is 9 and the last "\" is at 4, so Right takes 9-4-1 = 4
         ' characters, "proj".
-        Dim b As String = Microsoft.VisualBasic.Right(foldername, c - a - 1)  'b即为文件夹名
+        Dim dirName As String = Microsoft.VisualBasic.Right(foldername, pathLength - lastSlash - 1)  'dirName即为文件夹名
         Dim path As String
         path = ProjectConfig.GetConfigValue("mypath", "wu")
         ' "wu" means no storage folder is saved yet, "" that it was cleared; the path form opens and
@@ -258,19 +258,19 @@ Public Sub ASwBLzUwvE7DX4uJH(ByVal e As Evvivia.ControlEventArgs)
         If path = "wu" OrElse path = "" Then
             OO_00oOO.Forms("路径").Open()
         ElseIf row IsNot Nothing Then
-            Dim c1 As String
+            Dim subPath As String
             ' The copy goes under storage folder\一级\二级\资料内容\folder name, so entries sharing those
             ' values share a directory.
-            c1 = row.Item("一级") & "\" & row.Item("二级") & "\" & row.Item("资料内容") & "\"  & b
+            subPath = row.Item("一级") & "\" & row.Item("二级") & "\" & row.Item("资料内容") & "\"  & dirName
 
             Dim des As String
-            des = path + "\" + c1
+            des = path + "\" + subPath
 
             OO_00oOO.FileSys.CreateDirectory(des)
             ' Existing files at the destination are overwritten.
             OO_00oOO.FileSys.CopyDirectory(foldername, des, True)
             Dim p1 As String
-            p1 = "[" & c1 & "]"
+            p1 = "[" & subPath & "]"
             ' Each copy appends its bracketed relative path on a new line, keeping earlier
             ' attachments listed.
             row.Item("资料附件") = row.Item("资料附件") & ChrW(&HA) & p1
@@ -300,10 +300,10 @@ If r0.IsNull("归属") = False Then
            ' For "1.02.03" the last two digits give 3, Left 5 keeps "1.02." and the row becomes
            ' "1.02.04" while the next row takes "1.02.03".
            right = Microsoft.VisualBasic.Right (r0("编号"), 2)
-           Dim cnt As Integer
-           cnt = CInt(right) + 1
+           Dim seq As Integer
+           seq = CInt(right) + 1
            r1("编号") = r0("编号")
-           r0("编号") = Microsoft.VisualBasic.Left (r0("编号"), 5) & Format(cnt, "00").ToString
+           r0("编号") = Microsoft.VisualBasic.Left (r0("编号"), 5) & Format(seq, "00").ToString
    
    End If
 End If
@@ -429,13 +429,13 @@ End Sub
 Public Sub ABjkjQbqduVZZofV3(ByVal e As Evvivia.ControlEventArgs)
  '编写你的代码
  Dim c1 As WinForm.ComboBox = e.Form.Controls("ComboBox1")     
- Dim cnt1 As String
+ Dim category As String
  Dim c2 As WinForm.ComboBox = e.Form.Controls("ComboBox2")
 
-  cnt1 = c1.Value
+  category = c1.Value
  c2.Value = Nothing
  ' The subcategory is cleared before reloading so a value from another category cannot remain.
- c2.ComboList = OO_00oOO.DataTables("资料目录").GetComboListString("目录", "资料类型 = '" & cnt1 & "'", "")
+ c2.ComboList = OO_00oOO.DataTables("资料目录").GetComboListString("目录", "资料类型 = '" & category & "'", "")
   
 End Sub
 
@@ -457,12 +457,12 @@ If r0.IsNull("归属") = False Then
            Syscmd.Row.MoveUp
            Dim right As String  
            right = Microsoft.VisualBasic.Right (r0("编号"), 2)
-           Dim cnt As Integer
+           Dim seq As Integer
            ' For "1.02.03" the row becomes "1.02.02" and the previous row takes "1.02.03", so the
            ' tree order follows the move.
-           cnt = CInt(right) - 1
+           seq = CInt(right) - 1
            r1("编号") = r0("编号")
-           r0("编号") = Microsoft.VisualBasic.Left (r0("编号"), 5) & Format(cnt, "00").ToString
+           r0("编号") = Microsoft.VisualBasic.Left (r0("编号"), 5) & Format(seq, "00").ToString
    
    End If
 End If
