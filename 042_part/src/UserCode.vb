@@ -273,7 +273,7 @@ Public Sub ASwBLzUwvE7DX4uJH(ByVal e As Evvivia.ControlEventArgs)
             p1 = "[" & subPath & "]"
             ' Each copy appends its bracketed relative path on a new line, keeping earlier
             ' attachments listed.
-            row.Item("资料附件") = row.Item("资料附件") & ChrW(&HA) & p1
+            row.Item("资料附件") = row.Item("资料附件") & vbLf & p1
         End If
     End If
 
