@@ -91,7 +91,7 @@ If category IsNot Nothing AndAlso content IsNot Nothing AndAlso subcategory IsNo
       ' The new number follows the highest existing child, two digits wide: with "1.02.01" and
       ' "1.02.03" under "1.02" (1.02.02 deleted) the new entry becomes "1.02.04".
       Dim seq As Integer = Val(Microsoft.VisualBasic.Right(OO_00oOO.DataTables("资料").Compute("Max(编号)", "归属 = '" & subNo & "'") & "", 2)) + 1
-      Dim newNo As String = subNo & "." & Format(seq, "00").ToString
+      Dim newNo As String = subNo & "." & Format(seq, "00")
       Dim row1 = OO_00oOO.Tables("资料").AddNew
       row1.Item("编号") = newNo
       row1.Item("资料内容") = content
@@ -303,7 +303,7 @@ If r0.IsNull("归属") = False Then
            Dim seq As Integer
            seq = CInt(right) + 1
            r1("编号") = r0("编号")
-           r0("编号") = Microsoft.VisualBasic.Left (r0("编号"), 5) & Format(seq, "00").ToString
+           r0("编号") = Microsoft.VisualBasic.Left (r0("编号"), 5) & Format(seq, "00")
    
    End If
 End If
@@ -462,7 +462,7 @@ If r0.IsNull("归属") = False Then
            ' tree order follows the move.
            seq = CInt(right) - 1
            r1("编号") = r0("编号")
-           r0("编号") = Microsoft.VisualBasic.Left (r0("编号"), 5) & Format(seq, "00").ToString
+           r0("编号") = Microsoft.VisualBasic.Left (r0("编号"), 5) & Format(seq, "00")
    
    End If
 End If
