@@ -28,8 +28,8 @@ Public Sub AHHXA9ko3ypVmGAb0(ByVal e As Evvivia.ControlEventArgs)
 End Sub
 Public Sub A9eVQUl4eKAljxw2n(ByVal e As Evvivia.ControlEventArgs)
 '导出明细统计数据
-      Dim r As Date = e.Form.Controls("DateTimePicker1").value
-Dim p As Date = e.Form.Controls("DateTimePicker2").value
+      Dim startDate As Date = e.Form.Controls("DateTimePicker1").value
+Dim endDate As Date = e.Form.Controls("DateTimePicker2").value
 
             Dim sd As New SaveFileDialog()
 
@@ -44,7 +44,7 @@ Dim p As Date = e.Form.Controls("DateTimePicker2").value
                 ' Indexes are zero-based, so the range heading goes into the second row, second
                 ' column of the template. It is written before Build. The dates are joined using
                 ' the current culture's date format.
-                Sheet(1, 1).Value = "统计区间:" & r & "至" & p
+                Sheet(1, 1).Value = "统计区间:" & startDate & "至" & endDate
                 book.Build()
                 book.Save(sd.FileName)
 
@@ -339,17 +339,17 @@ Public Sub AdpFTALgvciY75GiX(ByVal e As Evvivia.ControlEventArgs)
             OO_00oOO.DataTables("daycard").Load()
 
             Dim _bldcs, _bldcd, _boss, _rw, _hbrw As Integer
-            Dim r As Date
+            Dim rptDate As Date
             Dim shop As String
             Dim rptid As Integer
             For i As Integer = 0 To OO_00oOO.DataTables("dayrpt").DataRows.Count - 1
                 shop = OO_00oOO.DataTables("dayrpt").DataRows(i)("cjr")
-                r = OO_00oOO.DataTables("dayrpt").DataRows(i).Item("rptdate")
+                rptDate = OO_00oOO.DataTables("dayrpt").DataRows(i).Item("rptdate")
                 rptid = OO_00oOO.DataTables("dayrpt").DataRows(i).Item("_Identify")
                 '联动成功客户数
-                _bldcs = OO_00oOO.DataTables("rptdetail").Compute("Sum(ldcs)", "ldshop='" & Replace(shop, "'", "''") & "' and lddate='" & r & "'")
+                _bldcs = OO_00oOO.DataTables("rptdetail").Compute("Sum(ldcs)", "ldshop='" & Replace(shop, "'", "''") & "' and lddate='" & rptDate & "'")
                 '联动成单客户数
-                _bldcd = OO_00oOO.DataTables("rptdetail").Compute("Sum(ldcd)", "ldshop='" & Replace(shop, "'", "''") & "' and lddate='" & r & "'")
+                _bldcd = OO_00oOO.DataTables("rptdetail").Compute("Sum(ldcd)", "ldshop='" & Replace(shop, "'", "''") & "' and lddate='" & rptDate & "'")
                 ' boss, rw and hbrw are matched by report id instead: the detail rows whose rptid
                 ' equals this report's _Identify, counted per cdlx. For example, a report with
                 ' _Identify 12 and detail rows typed 任务, 任务 and 合并任务 gets rw = 2, hbrw = 1, boss =
