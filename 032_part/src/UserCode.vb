@@ -430,8 +430,7 @@ Public Sub A7EvgrBrbVMZBbIWj(ByVal e As Evvivia.ControlEventArgs)
             Dim s As String
             For Each tn As Evvivia.WinForm.TreeNode In tv.AllNodes
                 If tn.Checked AndAlso tn.Level <> 0 Then
-                    Dim str As String = tn.ParentNode.Name & "|" & tn.Name & ","
-                    s &= str
+                    s &= tn.ParentNode.Name & "|" & tn.Name & ","
                 End If
             Next
             '\\截住最后一个逗号
