@@ -33,7 +33,7 @@ Public Module UserCode
         '更改列信息
         For Each col As Evvivia.DataCol In DataTables("产品信息表").DataCols
             ' The three fixed product columns keep their captions; every other column is a
-            ' customer quantity column.
+            ' customer price column.
             If col.Name = "产品名称" Then
             ElseIf col.Name = "产品规格" Then
             ElseIf col.Name = "产品分类" Then
@@ -124,7 +124,7 @@ Public Module UserCode
 
         ' An empty condition sets the new column to 0 in every product row.
         Evvivia.DataTables("产品信息表").SQLReplaceFor(e.DataRow.Item("客户名称"), 0, "", False)
-        ' A renamed customer's quantities move from its old column to the new one, and the old column goes.
+        ' A renamed customer's prices move from its old column to the new one, and the old column goes.
         If Not e.DataRow.OriginalIsNull("客户名称") Then
             Dim cmd As New SQLCommand
             cmd.ConnectionName = "dd"
