@@ -186,7 +186,7 @@ Public Class MPWeChatMediaController
 
     Public Overrides Function BatchGetMaterials(e_type As UploadMediaTypeEnum, i_offset As Integer, i_count As Integer, Optional ByVal b_isall As Boolean = False) As MmsgResult
         Dim s_accessToken = AccessToken
-        Dim mediaApi__ = WeChatMediaApi.GetMediaApi(Type)
+        Dim mediaApi = WeChatMediaApi.GetMediaApi(Type)
         ' 20 is both the cap on one request and the step between pages when b_isall is set.
         Dim permitsize = 20
         Dim count = i_count
@@ -201,29 +201,29 @@ Public Class MPWeChatMediaController
 
         ' The result is held as Object, so item, item_count, errcode and errmsg resolve by late
         ' binding on the type the API returns.
-        Dim restult__ As Object = mediaApi__.BatchGetMaterials(AccessToken, e_type, offset, count)
-        If b_isall AndAlso restult__.Success Then
-            Dim temp__ As Object
+        Dim result As Object = mediaApi.BatchGetMaterials(AccessToken, e_type, offset, count)
+        If b_isall AndAlso result.Success Then
+            Dim pageResult As Object
             Do
                 offset += permitsize
-                temp__ = mediaApi__.BatchGetMaterials(AccessToken, e_type, offset, permitsize)
+                pageResult = mediaApi.BatchGetMaterials(AccessToken, e_type, offset, permitsize)
                 ' Paging stops at the first page that fails or returns no items. That page adds
                 ' nothing.
-                If Not temp__.Success = True OrElse temp__.item_count <= 0 Then
+                If Not pageResult.Success = True OrElse pageResult.item_count <= 0 Then
                     Exit Do
                 End If
-                restult__.item.AddRange(temp__.item)
+                result.item.AddRange(pageResult.item)
             Loop
             ' errcode and errmsg come from the last page fetched, the one that ended the loop.
             ' Items gathered before it are kept.
-            restult__.errcode = temp__.errcode
-            restult__.errmsg = temp__.errmsg
+            result.errcode = pageResult.errcode
+            result.errmsg = pageResult.errmsg
             ' item_count becomes the total accumulated across pages, not the count of the first
             ' page.
-            restult__.item_count = restult__.item.Count
+            result.item_count = result.item.Count
         End If
 
-        Return restult__
+        Return result
     End Function
 
     Public Function GetMaterialVideoInfo(ByVal s_media_id As String) As MmsgDownMaterialVideoResult
@@ -238,29 +238,29 @@ Public Class MPWeChatMediaController
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Overrides Function UpdateMaterialNews(s_media_id As String, ByVal s_news As String) As MmsgResult
-        Dim restult__ As MmsgResult
+        Dim result As MmsgResult
         ' s_news is parsed as NewsArticles JSON. Each article is then sent in its own request,
         ' with its position as index.
-        Dim news__ = ConvertHelper.FromJson(Of NewsArticles)(s_news)
-        Dim mediaApi__ = WeChatMediaApi.GetMediaApi(Type)
+        Dim news = ConvertHelper.FromJson(Of NewsArticles)(s_news)
+        Dim mediaApi = WeChatMediaApi.GetMediaApi(Type)
 
-        For i = 0 To news__.articles.Count - 1
+        For i = 0 To news.articles.Count - 1
             Dim Temp = New With {
                                 .media_id = s_media_id,
                                 .index = i,
-                                .articles = news__.articles(i)
+                                .articles = news.articles(i)
                                 }
 
             ' Example: three articles send index 0, 1 and 2, all against the same media_id.
-            restult__ = mediaApi__.UpdateMaterialNews(AccessToken, ConvertHelper.ToJson(Temp, False))
+            result = mediaApi.UpdateMaterialNews(AccessToken, ConvertHelper.ToJson(Temp, False))
             ' Updating stops at the first error and returns it. Articles already sent stay
             ' updated. On success the result of the last article is returned.
-            If restult__.CheckError Then
-                Return restult__
+            If result.CheckError Then
+                Return result
             End If
         Next
 
-        Return restult__
+        Return result
 
     End Function
 

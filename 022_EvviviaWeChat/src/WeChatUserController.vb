@@ -154,30 +154,30 @@ Public Class MPWeChatUserController
     ''' <remarks></remarks>
     Public Overloads Function GetUserList(Optional s_next_openid As String = Nothing, Optional b_isAll As Boolean = False) As GetUserListResult
         ' One token value is read once and reused for every page.
-        Dim accessToken__ = AccessToken
-        Dim api__ = New MPWeChatUserApi()
-        Dim restult__ = api__.GetUserList(accessToken__, s_next_openid)
-        If b_isAll AndAlso restult__.Success Then
+        Dim s_accessToken = AccessToken
+        Dim api = New MPWeChatUserApi()
+        Dim result = api.GetUserList(s_accessToken, s_next_openid)
+        If b_isAll AndAlso result.Success Then
             ' The second request starts at the next_openid returned by the first.
-            Dim tempResult__ = api__.GetUserList(accessToken__, restult__.next_openid) '每次返回1万条记录
+            Dim pageResult = api.GetUserList(s_accessToken, result.next_openid) '每次返回1万条记录
             ' A page of 10000 or more is taken to mean more may follow. The first shorter or
             ' failed page ends the loop.
-            While tempResult__.Success AndAlso tempResult__.count >= 10000
+            While pageResult.Success AndAlso pageResult.count >= 10000
                 ' Capacity is raised before AddRange, so the list grows once per page instead of
                 ' doubling repeatedly.
-                restult__.data.openid.Capacity = restult__.data.openid.Count + tempResult__.data.openid.Count + 2
-                restult__.data.openid.AddRange(tempResult__.data.openid)
-                tempResult__ = api__.GetUserList(accessToken__, tempResult__.next_openid) '继续获取下一个1万 直到剩下的不到一万
+                result.data.openid.Capacity = result.data.openid.Count + pageResult.data.openid.Count + 2
+                result.data.openid.AddRange(pageResult.data.openid)
+                pageResult = api.GetUserList(s_accessToken, pageResult.next_openid) '继续获取下一个1万 直到剩下的不到一万
             End While
             ' The last, shorter page ends the loop and is added here.
-            If tempResult__.Success AndAlso tempResult__.count > 0 Then restult__.data.openid.AddRange(tempResult__.data.openid)
+            If pageResult.Success AndAlso pageResult.count > 0 Then result.data.openid.AddRange(pageResult.data.openid)
             ' next_openid is taken from the last page fetched, so a caller can resume from there.
-            restult__.next_openid = tempResult__.next_openid  '最后返回下一页的起始OPENID
+            result.next_openid = pageResult.next_openid  '最后返回下一页的起始OPENID
             ' count becomes the number of openids collected, not the server's per-page figure.
-            restult__.count = restult__.data.openid.Count
+            result.count = result.data.openid.Count
         End If
 
-        Return restult__
+        Return result
     End Function
 
     ''' <summary>
@@ -189,30 +189,30 @@ Public Class MPWeChatUserController
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Overrides Function GetTagUserList(i_tagid As Integer, Optional s_nextopenid As String = Nothing, Optional b_isAll As Boolean = False) As MmsgResult
-        Dim api__ = WeChatUserApi.GetWeChatUserApi(Type)
+        Dim api = WeChatUserApi.GetWeChatUserApi(Type)
         Dim s_accessToken = AccessToken
         ' The cast exposes data and next_openid. For MP the API must return
         ' MPGetTagUserListResult, or this throws InvalidCastException.
-        Dim result__ = CType(api__.GetTagUserList(s_accessToken, i_tagid, s_nextopenid), MPGetTagUserListResult)
-        If b_isAll And result__.Success Then
+        Dim result = CType(api.GetTagUserList(s_accessToken, i_tagid, s_nextopenid), MPGetTagUserListResult)
+        If b_isAll And result.Success Then
             ' Paging follows the same pattern as GetUserList: it starts from the first page's
             ' next_openid.
-            Dim tempResult__ = CType(api__.GetTagUserList(s_accessToken, i_tagid, result__.next_openid), MPGetTagUserListResult) '每次返回1万条记录
-            While tempResult__.Success And tempResult__.count >= 10000
-                result__.data.openid.Capacity = result__.data.openid.Count + tempResult__.data.openid.Count + 2
-                result__.data.openid.AddRange(tempResult__.data.openid)
-                tempResult__ = CType(api__.GetTagUserList(s_accessToken, i_tagid, tempResult__.next_openid), MPGetTagUserListResult) '继续获取下一个1万 直到剩下的不到一万
+            Dim pageResult = CType(api.GetTagUserList(s_accessToken, i_tagid, result.next_openid), MPGetTagUserListResult) '每次返回1万条记录
+            While pageResult.Success And pageResult.count >= 10000
+                result.data.openid.Capacity = result.data.openid.Count + pageResult.data.openid.Count + 2
+                result.data.openid.AddRange(pageResult.data.openid)
+                pageResult = CType(api.GetTagUserList(s_accessToken, i_tagid, pageResult.next_openid), MPGetTagUserListResult) '继续获取下一个1万 直到剩下的不到一万
             End While
             ' The last, shorter page ends the loop and is added here.
-            If tempResult__.Success AndAlso tempResult__.count > 0 Then result__.data.openid.AddRange(tempResult__.data.openid)
+            If pageResult.Success AndAlso pageResult.count > 0 Then result.data.openid.AddRange(pageResult.data.openid)
             ' The resume point and total count are overwritten only when b_isAll is set and the
             ' first page succeeded.
-            result__.next_openid = tempResult__.next_openid
-            result__.count = result__.data.openid.Count
+            result.next_openid = pageResult.next_openid
+            result.count = result.data.openid.Count
         End If
 
 
-        Return result__
+        Return result
 
     End Function
 
@@ -225,7 +225,7 @@ Public Class MPWeChatUserController
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Overrides Function AddTagUsers(i_tagid As Integer, l_useridlist As List(Of String), Optional ByVal l_deptidlist As List(Of Integer) = Nothing) As MmsgResult
-        Dim api__ = WeChatUserApi.GetWeChatUserApi(Type)
+        Dim api = WeChatUserApi.GetWeChatUserApi(Type)
         Dim s_accessToken = AccessToken
         Dim l_successlist As New List(Of String)
 
@@ -249,14 +249,14 @@ Public Class MPWeChatUserController
                     l_thispagelist.Add(l_useridlist(index))
                 Next
 
-                Dim temp__ As MmsgResult
-                temp__ = api__.AddTagUsers(s_accessToken, i_tagid, l_thispagelist, Nothing) '因为返回为空，需要根据返回结果自定义错误信息
-                If temp__.Success Then
+                Dim pageResult As MmsgResult
+                pageResult = api.AddTagUsers(s_accessToken, i_tagid, l_thispagelist, Nothing) '因为返回为空，需要根据返回结果自定义错误信息
+                If pageResult.Success Then
                     l_successlist.AddRange(l_thispagelist)
                 Else
                     ' A failed batch adds one line with its start index and first ID, and the
                     ' remaining batches are still sent.
-                    l_errorresult.errmsg &= vbCrLf & "绑定标签用户出错，起始顺序=" & i & ",起始用户=" & l_thispagelist(0) & "," & temp__.ErrorMessage
+                    l_errorresult.errmsg &= vbCrLf & "绑定标签用户出错，起始顺序=" & i & ",起始用户=" & l_thispagelist(0) & "," & pageResult.ErrorMessage
                 End If
             Next
             ' Any failure sets UnknowError, and ObjectValue lists the IDs from successful batches,
@@ -267,7 +267,7 @@ Public Class MPWeChatUserController
             End If
             Return l_errorresult
         Else
-            Return api__.AddTagUsers(s_accessToken, i_tagid, l_useridlist, Nothing)
+            Return api.AddTagUsers(s_accessToken, i_tagid, l_useridlist, Nothing)
         End If
 
     End Function
@@ -281,7 +281,7 @@ Public Class MPWeChatUserController
     ''' <remarks></remarks>
     Public Overrides Function DeleteTagUsers(i_tagid As Integer, l_useridlist As List(Of String), Optional ByVal l_deptidlist As List(Of Integer) = Nothing) As MmsgResult
         Dim l_successlist As New List(Of String)
-        Dim api__ = WeChatUserApi.GetWeChatUserApi(Type)
+        Dim api = WeChatUserApi.GetWeChatUserApi(Type)
         Dim s_accessToken = AccessToken
 
         ' This is the same batching as AddTagUsers: 50 per call, failures collected, and every
@@ -300,12 +300,12 @@ Public Class MPWeChatUserController
                     l_thispagelist.Add(l_useridlist(index))
                 Next
 
-                Dim temp__ As MmsgResult
-                temp__ = api__.DeleteTagUsers(s_accessToken, i_tagid, l_thispagelist, Nothing) '因为返回为空，需要根据返回结果自定义错误信息
-                If temp__.Success Then
+                Dim pageResult As MmsgResult
+                pageResult = api.DeleteTagUsers(s_accessToken, i_tagid, l_thispagelist, Nothing) '因为返回为空，需要根据返回结果自定义错误信息
+                If pageResult.Success Then
                     l_successlist.AddRange(l_thispagelist)
                 Else
-                    l_errorresult.errmsg &= vbCrLf & "删除标签用户出错，起始顺序=" & i & ",起始用户=" & l_thispagelist(0) & "," & temp__.ErrorMessage
+                    l_errorresult.errmsg &= vbCrLf & "删除标签用户出错，起始顺序=" & i & ",起始用户=" & l_thispagelist(0) & "," & pageResult.ErrorMessage
                 End If
             Next
             ' After a failure, ObjectValue holds the IDs actually removed.
@@ -316,7 +316,7 @@ Public Class MPWeChatUserController
 
             Return l_errorresult
         Else
-            Return api__.DeleteTagUsers(s_accessToken, i_tagid, l_useridlist, Nothing)
+            Return api.DeleteTagUsers(s_accessToken, i_tagid, l_useridlist, Nothing)
         End If
 
     End Function
@@ -347,25 +347,25 @@ Public Class MPWeChatUserController
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function GetBlacklist(Optional ByVal s_begin_openid As String = Nothing, Optional ByVal b_isAll As Boolean = False) As GetUserListResult
-        Dim accessToken__ = AccessToken
-        Dim api__ = New MPWeChatUserApi()
-        Dim restult__ = api__.GetBlacklist(accessToken__, s_begin_openid)
+        Dim s_accessToken = AccessToken
+        Dim api = New MPWeChatUserApi()
+        Dim result = api.GetBlacklist(s_accessToken, s_begin_openid)
         ' Paging works as in GetUserList: further pages are fetched only while a page holds 10000
         ' or more entries.
-        If b_isAll And restult__.Success Then
-            Dim tempResult__ = api__.GetBlacklist(accessToken__, restult__.next_openid) '每次返回1万条记录
-            While tempResult__.Success And tempResult__.count >= 10000
-                restult__.data.openid.Capacity = restult__.data.openid.Count + tempResult__.data.openid.Count + 2
-                restult__.data.openid.AddRange(tempResult__.data.openid)
-                tempResult__ = api__.GetBlacklist(accessToken__, tempResult__.next_openid) '继续获取下一个1万 直到剩下的不到一万
+        If b_isAll And result.Success Then
+            Dim pageResult = api.GetBlacklist(s_accessToken, result.next_openid) '每次返回1万条记录
+            While pageResult.Success And pageResult.count >= 10000
+                result.data.openid.Capacity = result.data.openid.Count + pageResult.data.openid.Count + 2
+                result.data.openid.AddRange(pageResult.data.openid)
+                pageResult = api.GetBlacklist(s_accessToken, pageResult.next_openid) '继续获取下一个1万 直到剩下的不到一万
             End While
             ' The last, shorter page ends the loop and is added here.
-            If tempResult__.Success AndAlso tempResult__.count > 0 Then restult__.data.openid.AddRange(tempResult__.data.openid)
+            If pageResult.Success AndAlso pageResult.count > 0 Then result.data.openid.AddRange(pageResult.data.openid)
             ' The resume point comes from the last page fetched.
-            restult__.next_openid = tempResult__.next_openid
-            restult__.count = restult__.data.openid.Count
+            result.next_openid = pageResult.next_openid
+            result.count = result.data.openid.Count
         End If
-        Return restult__
+        Return result
     End Function
 
     ''' <summary>
@@ -375,8 +375,8 @@ Public Class MPWeChatUserController
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function BatchBlacklist(ByVal l_openid_list As List(Of String)) As MmsgResult
-        Dim api__ = New MPWeChatUserApi()
-        Dim accesstToken__ = AccessToken
+        Dim api = New MPWeChatUserApi()
+        Dim s_accessToken = AccessToken
         Dim l_sucesslist As New List(Of String)
         ' Blacklisting is sent 20 IDs per call. Example: 45 IDs go out as 20, 20 and 5.
         Dim i_onepagecount As Integer = 20
@@ -395,14 +395,14 @@ Public Class MPWeChatUserController
                     l_thispagelist.Add(l_openid_list(index))
                 Next
 
-                Dim temp__ As MmsgResult
-                temp__ = api__.BatchBlacklist(accesstToken__, l_thispagelist) '因为返回为空，需要根据返回结果自定义错误信息
-                If temp__.Success Then
+                Dim pageResult As MmsgResult
+                pageResult = api.BatchBlacklist(s_accessToken, l_thispagelist) '因为返回为空，需要根据返回结果自定义错误信息
+                If pageResult.Success Then
                     l_sucesslist.AddRange(l_thispagelist)
                 Else
                     ' The message records the start index and first ID of the failed batch, and
                     ' the loop carries on.
-                    l_errorresult.errmsg &= vbCrLf & "拉黑用户出错，起始顺序=" & i & ",起始用户=" & l_thispagelist(0) & "," & temp__.ErrorMessage
+                    l_errorresult.errmsg &= vbCrLf & "拉黑用户出错，起始顺序=" & i & ",起始用户=" & l_thispagelist(0) & "," & pageResult.ErrorMessage
                 End If
             Next
             ' Any failure sets UnknowError and puts the IDs of successful batches in ObjectValue.
@@ -412,7 +412,7 @@ Public Class MPWeChatUserController
             End If
             Return l_errorresult
         Else
-            Return api__.BatchBlacklist(accesstToken__, l_openid_list)
+            Return api.BatchBlacklist(s_accessToken, l_openid_list)
         End If
 
     End Function
@@ -423,8 +423,8 @@ Public Class MPWeChatUserController
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Function BatchUnBlacklist(ByVal l_openid_list As List(Of String)) As MmsgResult
-        Dim api__ = New MPWeChatUserApi()
-        Dim accesstToken__ = AccessToken
+        Dim api = New MPWeChatUserApi()
+        Dim s_accessToken = AccessToken
         Dim l_sucesslist As New List(Of String)
 
         ' Unblacklisting uses the same batch size of 20 as BatchBlacklist.
@@ -443,14 +443,14 @@ Public Class MPWeChatUserController
                     l_thispagelist.Add(l_openid_list(index))
                 Next
 
-                Dim temp__ As MmsgResult
-                temp__ = api__.BatchUnBlacklist(accesstToken__, l_thispagelist) '因为返回为空，需要根据返回结果自定义错误信息
-                If temp__.Success Then
+                Dim pageResult As MmsgResult
+                pageResult = api.BatchUnBlacklist(s_accessToken, l_thispagelist) '因为返回为空，需要根据返回结果自定义错误信息
+                If pageResult.Success Then
                     l_sucesslist.AddRange(l_thispagelist)
                 Else
                     ' The message records the start index and first ID of the failed batch. Later
                     ' batches are still sent.
-                    l_errorresult.errmsg &= vbCrLf & "拉黑用户出错，起始顺序=" & i & ",起始用户=" & l_thispagelist(0) & "," & temp__.ErrorMessage
+                    l_errorresult.errmsg &= vbCrLf & "拉黑用户出错，起始顺序=" & i & ",起始用户=" & l_thispagelist(0) & "," & pageResult.ErrorMessage
                 End If
             Next
             ' After a failure, ObjectValue holds the IDs actually removed from the blacklist.
@@ -460,7 +460,7 @@ Public Class MPWeChatUserController
             End If
             Return l_errorresult
         Else
-            Return api__.BatchUnBlacklist(accesstToken__, l_openid_list)
+            Return api.BatchUnBlacklist(s_accessToken, l_openid_list)
         End If
 
     End Function
