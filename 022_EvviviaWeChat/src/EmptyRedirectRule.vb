@@ -12,9 +12,9 @@ Public Class EmptyRedirectRule
         If o_requestmessage.MsgType = MyBase.MessageType Then
             ' For events, RuleName must equal the event name. The message content is not checked.
             If o_requestmessage.MsgType = WeChatMessageType.event.ToString Then
-                Dim event_o_requestmessage As RequestMessageEventBase = o_requestmessage
-                If event_o_requestmessage IsNot Nothing Then
-                    If event_o_requestmessage.Event = Me.RuleName Then
+                Dim eventMessage As RequestMessageEventBase = o_requestmessage
+                If eventMessage IsNot Nothing Then
+                    If eventMessage.Event = Me.RuleName Then
                         Return True
                     End If
                 End If

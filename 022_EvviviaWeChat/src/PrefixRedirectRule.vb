@@ -25,14 +25,14 @@ Public Class PrefixRedirectRule
             If o_requestmessage.MsgType = WeChatMessageType.event.ToString Then
                 ' Of all events, only menu clicks can match. Other event kinds return False.
                 If TypeOf o_requestmessage Is MPRequestEventClick Then
-                    Dim click_o_requestmessage As MPRequestEventClick = DirectCast(o_requestmessage, MPRequestEventClick)
+                    Dim clickMessage As MPRequestEventClick = DirectCast(o_requestmessage, MPRequestEventClick)
                     ' Here RuleName holds the event name, and the prefixes are tested against
                     ' EventKey, not text.
-                    If click_o_requestmessage.Event = Me.RuleName Then
+                    If clickMessage.Event = Me.RuleName Then
                         For Each s As String In _prefixlist
                             ' An empty prefix matches every key. StartsWith with one argument uses
                             ' culture-sensitive comparison.
-                            If click_o_requestmessage.EventKey.StartsWith(s) Then
+                            If clickMessage.EventKey.StartsWith(s) Then
                                 Return True
                             End If
                         Next

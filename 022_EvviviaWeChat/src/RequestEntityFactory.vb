@@ -7,14 +7,14 @@ Public Class RequestEntityFactory
     ''' </summary>
     ''' <param name="i_type">1：微信公众号，2：企业号，7.7增加 4：微信小程序</param>
     ''' <param name="s_xml">微信消息内容</param>
-    ''' <param name="o_obj">传出附加对象</param>
+    ''' <param name="o_msginfo">传出附加对象</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Shared Function GetRequestEntityByXml(ByVal i_type As Integer, ByVal s_xml As String,
-                                                 ByRef o_obj As Object) As RequestMessageBase
+                                                 ByRef o_msginfo As Object) As RequestMessageBase
         ' The out object is reset before parsing, so callers see "", "" and 0 even when loading
         ' fails or no entity matches. Its properties are set by late binding.
-        o_obj = New With {.MsgType = "", .[Event] = "", .AgentID = 0}
+        o_msginfo = New With {.MsgType = "", .[Event] = "", .AgentID = 0}
         Dim doc As New XmlDocument
         ' Malformed XML throws XmlException here.
         doc.LoadXml(s_xml)
@@ -26,15 +26,15 @@ Public Class RequestEntityFactory
         '微信公众号
         If xmlNode Is Nothing Then
             ' MsgType is required on this path; a missing element throws.
-            o_obj.MsgType = doc.DocumentElement("MsgType").InnerText
+            o_msginfo.MsgType = doc.DocumentElement("MsgType").InnerText
             '事件类型
             If doc.DocumentElement.SelectSingleNode("Event") IsNot Nothing Then
-                o_obj.Event = doc.DocumentElement("Event").InnerText
+                o_msginfo.Event = doc.DocumentElement("Event").InnerText
             End If
             '应用Id
             If doc.DocumentElement.SelectSingleNode("AgentID") IsNot Nothing Then
                 ' CInt throws on non-numeric AgentID text.
-                o_obj.AgentID = CInt(doc.DocumentElement("AgentID").InnerText)
+                o_msginfo.AgentID = CInt(doc.DocumentElement("AgentID").InnerText)
             End If
 
         Else
@@ -42,15 +42,15 @@ Public Class RequestEntityFactory
             ' as a customer-service batch.
             If xmlNode.InnerText = "chat" Then
                 '群聊消息
-                o_obj.MsgType = "chat"
+                o_msginfo.MsgType = "chat"
             Else
                 '客服消息
-                o_obj.MsgType = "QYKF"
+                o_msginfo.MsgType = "QYKF"
             End If
         End If
 
         ' Event stays "" when the XML has none.
-        Dim result As RequestMessageBase = GetRequestEntity(i_type, o_obj.MsgType, o_obj.Event)
+        Dim result As RequestMessageBase = GetRequestEntity(i_type, o_msginfo.MsgType, o_msginfo.Event)
         ' An unknown type gives Nothing and skips parsing. Exceptions from FromXml propagate to
         ' the caller.
         If result IsNot Nothing Then
