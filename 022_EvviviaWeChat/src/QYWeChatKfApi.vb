@@ -90,20 +90,20 @@ Friend Class QYWeChatKfApi
     ''' <param name="s_Type">获取客服类型，input输入中，auto自动，manual人工</param>
     ''' <returns></returns>
     Public Overrides Function GetKfList(s_access_token As String, Optional s_Type As String = Nothing) As MmsgResult
-        Dim _url As String
+        Dim url As String
         ' A null or empty s_Type leaves the type parameter out, so the list is unfiltered.
         ' Otherwise the value is appended as given; for example, "manual" ends the URL with
         ' &type=manual.
         If String.IsNullOrEmpty(s_Type) Then
-            _url = String.Format("https://qyapi.weixin.qq.com/cgi-bin/kf/list?access_token={0}", s_access_token)
+            url = String.Format("https://qyapi.weixin.qq.com/cgi-bin/kf/list?access_token={0}", s_access_token)
         Else
-            _url = String.Format("https://qyapi.weixin.qq.com/cgi-bin/kf/list?access_token={0}&type={1}", s_access_token, s_Type)
+            url = String.Format("https://qyapi.weixin.qq.com/cgi-bin/kf/list?access_token={0}&type={1}", s_access_token, s_Type)
         End If
         ' The reply is read as UTF-8.
-        Dim _result_str As String = RequestUtility.HttpGet(_url, System.Text.Encoding.UTF8)
+        Dim result As String = RequestUtility.HttpGet(url, System.Text.Encoding.UTF8)
         ' The reply is parsed into the enterprise-specific result even though the declared return
         ' type is MmsgResult. Cast to MmsgQYGetKfListResult to reach the agent list.
-        Return ConvertHelper.FromJson(Of MmsgQYGetKfListResult)(_result_str)
+        Return ConvertHelper.FromJson(Of MmsgQYGetKfListResult)(result)
     End Function
 
 
@@ -218,10 +218,10 @@ Friend Class QYWeChatKfApi
     Public Overrides Function SendMessageWithKf(s_access_token As String, s_message As String, Optional s_kf_account As String = Nothing) As MmsgResult
         ' s_kf_account is not used here. Only s_message is posted, so anything about the sending
         ' agent has to be inside that JSON.
-        Dim _url As String = String.Format("https://qyapi.weixin.qq.com/cgi-bin/kf/send?access_token={0}", s_access_token)
+        Dim url As String = String.Format("https://qyapi.weixin.qq.com/cgi-bin/kf/send?access_token={0}", s_access_token)
         ' Posted with the same 10000 ms timeout as the plain enterprise send.
-        Dim _result_str As String = RequestUtility.HttpPost(_url, s_message, 10000, "nothing")
-        Return ConvertHelper.FromJson(Of MmsgResult)(_result_str)
+        Dim result As String = RequestUtility.HttpPost(url, s_message, 10000, "nothing")
+        Return ConvertHelper.FromJson(Of MmsgResult)(result)
     End Function
 
 

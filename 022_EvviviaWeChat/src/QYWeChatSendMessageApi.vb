@@ -18,8 +18,8 @@ Friend Class QYWeChatSendMessageApi
         Dim str_url As String = String.Format("https://qyapi.weixin.qq.com/cgi-bin/message/send?access_token={0}", s_access_token)
         ' The JSON is posted unchanged with a 10000 ms timeout. e_type and b_isvideo are not used
         ' on this platform.
-        Dim _result_str As String = RequestUtility.HttpPost(str_url, s_message, 10000, "nothing")
-        Return ConvertHelper.FromJson(Of MmsgResult)(_result_str)
+        Dim result As String = RequestUtility.HttpPost(str_url, s_message, 10000, "nothing")
+        Return ConvertHelper.FromJson(Of MmsgResult)(result)
     End Function
 
 End Class

@@ -222,12 +222,12 @@ Public Class QYWeChatUserController
         ' its limit, users and departments are sent in separate calls, and each list is
         ' chunked only when it is over its own limit. On failure errcode is UnknowError and
         ' ObjectValue is a dictionary keyed 用户 and 部门 that lists what was added.
-        Dim o As WeChatUserApi = WeChatUserApi.GetWeChatUserApi(Me.Type)
-        Dim s As String = Me.AccessToken
+        Dim api As WeChatUserApi = WeChatUserApi.GetWeChatUserApi(Me.Type)
+        Dim s_accessToken As String = Me.AccessToken
         ' When both lists are within their limits, one call carries users and departments
         ' together, and a list that is Nothing is passed through as Nothing.
         If (l_useridlist IsNot Nothing AndAlso l_useridlist.Count > 1000) OrElse (l_deptidlist IsNot Nothing AndAlso l_deptidlist.Count > 100) Then
-            Dim r As MmsgResult = MmsgResult.DefaultResult()
+            Dim result As MmsgResult = MmsgResult.DefaultResult()
             Dim d_done As New Dictionary(Of String, List(Of String))
             If l_useridlist IsNot Nothing Then
                 If l_useridlist.Count > 1000 Then
@@ -247,23 +247,23 @@ Public Class QYWeChatUserController
                             l_part.Add(l_useridlist(i))
                         Next
                         ' Departments are passed as Nothing, so this call adds users only.
-                        Dim r_part As MmsgResult = o.AddTagUsers(s, i_tagid, l_part, Nothing)
+                        Dim r_part As MmsgResult = api.AddTagUsers(s_accessToken, i_tagid, l_part, Nothing)
                         If r_part.Success Then
                             l_done.AddRange(l_part)
                         Else
-                            r.errmsg &= vbCrLf & "绑定标签用户出错，起始顺序=" & i_start & ",起始用户=" & l_part(0) & "," & r_part.ErrorMessage
+                            result.errmsg &= vbCrLf & "绑定标签用户出错，起始顺序=" & i_start & ",起始用户=" & l_part(0) & "," & r_part.ErrorMessage
                         End If
                     Next
                     ' Only a partly successful user batch gets an entry. If every chunk
                     ' failed, no 用户 key is added.
-                    If r.errmsg > "" AndAlso l_done.Count > 0 Then
+                    If result.errmsg > "" AndAlso l_done.Count > 0 Then
                         d_done.Add("用户", l_done)
                     End If
                 Else
-                    Dim r_user As MmsgResult = o.AddTagUsers(s, i_tagid, l_useridlist, Nothing)
+                    Dim r_user As MmsgResult = api.AddTagUsers(s_accessToken, i_tagid, l_useridlist, Nothing)
                     ' A failure here records an empty list, which means no users were added.
                     If r_user.CheckError() Then
-                        r.errmsg &= vbCrLf & r_user.ErrorMessage
+                        result.errmsg &= vbCrLf & r_user.ErrorMessage
                         d_done.Add("用户", New List(Of String))
                     End If
                 End If
@@ -287,36 +287,36 @@ Public Class QYWeChatUserController
                         For i As Integer = i_start To i_end
                             l_part.Add(l_deptidlist(i))
                         Next
-                        r_part = o.AddTagUsers(s, i_tagid, Nothing, l_part)
+                        r_part = api.AddTagUsers(s_accessToken, i_tagid, Nothing, l_part)
                         If r_part.Success Then
                             ' The IDs become strings so that both kinds fit the same
                             ' Dictionary(Of String, List(Of String)).
                             l_done.AddRange(l_part.ConvertAll(Of String)(Function(i_dept) CStr(i_dept)))
                         Else
                             b_failed = True
-                            r.errmsg &= vbCrLf & "绑定标签部门出错，起始顺序=" & i_start & ",起始部门=" & l_part(0) & "," & r_part.ErrorMessage
+                            result.errmsg &= vbCrLf & "绑定标签部门出错，起始顺序=" & i_start & ",起始部门=" & l_part(0) & "," & r_part.ErrorMessage
                         End If
                     Next
                     If b_failed AndAlso l_done.Count > 0 Then
                         d_done.Add("部门", l_done)
                     End If
                 Else
-                    Dim r_dept As MmsgResult = o.AddTagUsers(s, i_tagid, Nothing, l_deptidlist)
+                    Dim r_dept As MmsgResult = api.AddTagUsers(s_accessToken, i_tagid, Nothing, l_deptidlist)
                     If r_dept.CheckError() Then
-                        r.errmsg &= vbCrLf & r_dept.ErrorMessage
+                        result.errmsg &= vbCrLf & r_dept.ErrorMessage
                         d_done.Add("部门", New List(Of String))
                     End If
                 End If
             End If
             ' d_done can be empty when every chunk of each failing list failed, and then the
             ' details are only in errmsg.
-            If r.errmsg > "" Then
-                r.errcode = ReturnCode.UnknowError
-                r.ObjectValue = d_done
+            If result.errmsg > "" Then
+                result.errcode = ReturnCode.UnknowError
+                result.ObjectValue = d_done
             End If
-            Return r
+            Return result
         Else
-            Return o.AddTagUsers(s, i_tagid, l_useridlist, l_deptidlist)
+            Return api.AddTagUsers(s_accessToken, i_tagid, l_useridlist, l_deptidlist)
         End If
     End Function
 
