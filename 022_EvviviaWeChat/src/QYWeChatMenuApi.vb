@@ -57,8 +57,7 @@ Friend Class QYWeChatMenuApi
     ''' </summary>
     Public Overrides Function GetMenus() As String
         Dim uri As String = String.Format("https://qyapi.weixin.qq.com/cgi-bin/menu/get?access_token={0}&agentid={1}", Access_Token, AgentId)
-        Dim result = RequestUtility.HttpGet(uri, Encoding.UTF8)
-        Return result
+        Return RequestUtility.HttpGet(uri, Encoding.UTF8)
     End Function
 
     Protected Overrides ReadOnly Property Type As ApiType

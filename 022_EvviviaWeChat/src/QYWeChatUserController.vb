@@ -195,7 +195,7 @@ Public Class QYWeChatUserController
     Public Overrides Function GetOauth2UserID(ByVal s_code As String) As String
         ' The result must be a QYGetOauth2UserInfo. Any other result type makes CType throw
         ' InvalidCastException.
-        Return CType(CObj(New QYWeChatUserApi().GetOauth2UserInfo(Me.AccessToken, s_code, "zh_CN")), QYGetOauth2UserInfo).ID
+        Return CType(New QYWeChatUserApi().GetOauth2UserInfo(Me.AccessToken, s_code, "zh_CN"), QYGetOauth2UserInfo).ID
     End Function
 
     ''' <summary>
