@@ -40,7 +40,7 @@ Friend Class MPWeChatKfApi
         Dim formdata As New Dictionary(Of String, String)
         formdata.Add("media", s_filepath)
         Dim s_url = Url("customservice/kfaccount/uploadheadimg", s_access_token) & "&kf_account=" & Uri.EscapeDataString(s_kf_account)
-        Return ConvertHelper.FromJson(Of MmsgResult)(RequestUtility.HttpPostFile(s_url, formdata, Nothing, 10000))
+        Return ConvertHelper.FromJson(Of MmsgResult)(RequestUtility.HttpPostFile(s_url, formdata, Nothing, ReadOnlyValues.WebTimeOut))
     End Function
 
     Public Overrides Function InviteWorker(s_access_token As String, s_kf_account As String, s_wechatnumber As String) As MmsgResult

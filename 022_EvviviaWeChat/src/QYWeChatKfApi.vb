@@ -220,7 +220,7 @@ Friend Class QYWeChatKfApi
         ' agent has to be inside that JSON.
         Dim url As String = String.Format("https://qyapi.weixin.qq.com/cgi-bin/kf/send?access_token={0}", s_access_token)
         ' Posted with the same 10000 ms timeout as the plain enterprise send.
-        Dim result As String = RequestUtility.HttpPost(url, s_message, 10000, "nothing")
+        Dim result As String = RequestUtility.HttpPost(url, s_message, ReadOnlyValues.WebTimeOut, "nothing")
         Return ConvertHelper.FromJson(Of MmsgResult)(result)
     End Function
 

@@ -18,7 +18,7 @@ Friend Class QYWeChatSendMessageApi
         Dim str_url As String = String.Format("https://qyapi.weixin.qq.com/cgi-bin/message/send?access_token={0}", s_access_token)
         ' The JSON is posted unchanged with a 10000 ms timeout. e_type and b_isvideo are not used
         ' on this platform.
-        Dim result As String = RequestUtility.HttpPost(str_url, s_message, 10000, "nothing")
+        Dim result As String = RequestUtility.HttpPost(str_url, s_message, ReadOnlyValues.WebTimeOut, "nothing")
         Return ConvertHelper.FromJson(Of MmsgResult)(result)
     End Function
 

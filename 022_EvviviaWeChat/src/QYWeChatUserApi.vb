@@ -67,7 +67,7 @@ Friend Class QYWeChatUserApi
 
         ' Every POST in this class uses a 10000 ms timeout, the same value as
         ' ReadOnlyValues.WebTimeOut, and passes the same fourth argument.
-        Return ConvertHelper.FromJson(Of MmsgUserTagResult)(RequestUtility.HttpPost(url, param, 10000, "nothing"))
+        Return ConvertHelper.FromJson(Of MmsgUserTagResult)(RequestUtility.HttpPost(url, param, ReadOnlyValues.WebTimeOut, "nothing"))
     End Function
 
     ''' <summary>
@@ -82,7 +82,7 @@ Friend Class QYWeChatUserApi
         ' tagid is serialized from i_tagid.ToString, so 12 goes out as "12", a JSON string,
         ' while CreateTag sends it as a number.
         Dim param As String = ConvertHelper.ToJson(New With {.tagid = i_tagid.ToString, .tagname = s_tagname}, False)
-        Return ConvertHelper.FromJson(Of MmsgResult)(RequestUtility.HttpPost(url, param, 10000, "nothing"))
+        Return ConvertHelper.FromJson(Of MmsgResult)(RequestUtility.HttpPost(url, param, ReadOnlyValues.WebTimeOut, "nothing"))
 
     End Function
 
@@ -132,7 +132,7 @@ Friend Class QYWeChatUserApi
         ' Both lists go into the body as they are, including a partylist that is Nothing.
         ' DeleteTagUsers instead leaves empty lists out.
         Dim param As String = ConvertHelper.ToJson(New With {.tagid = i_tagid, .userlist = l_useridlist, .partylist = l_deptidlist}, False)
-        Return ConvertHelper.FromJson(Of QyTagUsersResult)(RequestUtility.HttpPost(url, param, 10000, "nothing"))
+        Return ConvertHelper.FromJson(Of QyTagUsersResult)(RequestUtility.HttpPost(url, param, ReadOnlyValues.WebTimeOut, "nothing"))
 
     End Function
 
@@ -169,7 +169,7 @@ Friend Class QYWeChatUserApi
         End If
         ' Deserialized as QyTagUsersResult, which callers reach by casting the returned
         ' MmsgResult.
-        Return ConvertHelper.FromJson(Of QyTagUsersResult)(RequestUtility.HttpPost(url, param, 10000, "nothing"))
+        Return ConvertHelper.FromJson(Of QyTagUsersResult)(RequestUtility.HttpPost(url, param, ReadOnlyValues.WebTimeOut, "nothing"))
 
     End Function
 
@@ -209,7 +209,7 @@ Friend Class QYWeChatUserApi
 
         End If
         ' The reply is read as CreateDepartmentResult whether the call succeeded or failed.
-        Return ConvertHelper.FromJson(Of CreateDepartmentResult)(RequestUtility.HttpPost(url, s_param, 10000, "nothing"))
+        Return ConvertHelper.FromJson(Of CreateDepartmentResult)(RequestUtility.HttpPost(url, s_param, ReadOnlyValues.WebTimeOut, "nothing"))
 
     End Function
 
@@ -263,7 +263,7 @@ Friend Class QYWeChatUserApi
 
             End If
 
-            Return ConvertHelper.FromJson(Of MmsgResult)(RequestUtility.HttpPost(url, s_param, 10000, "nothing"))
+            Return ConvertHelper.FromJson(Of MmsgResult)(RequestUtility.HttpPost(url, s_param, ReadOnlyValues.WebTimeOut, "nothing"))
         End If
     End Function
 
@@ -304,7 +304,7 @@ Friend Class QYWeChatUserApi
     Public Function CreateUser(ByVal s_access_token As String, ByVal s_userinfojson As String) As MmsgResult
         ' The JSON body is posted unchanged. Nothing here checks its fields, so the caller
         ' builds it in full, including userid.
-        Return ConvertHelper.FromJson(Of MmsgResult)(RequestUtility.HttpPost(String.Format("https://qyapi.weixin.qq.com/cgi-bin/user/create?access_token={0}", s_access_token), s_userinfojson, 10000, "nothing"))
+        Return ConvertHelper.FromJson(Of MmsgResult)(RequestUtility.HttpPost(String.Format("https://qyapi.weixin.qq.com/cgi-bin/user/create?access_token={0}", s_access_token), s_userinfojson, ReadOnlyValues.WebTimeOut, "nothing"))
     End Function
     ''' <summary>
     ''' 更新成员
@@ -321,7 +321,7 @@ Friend Class QYWeChatUserApi
     Public Function UpdateUser(ByVal s_access_token As String, ByVal s_userinfojson As String) As MmsgResult
         ' The caller's JSON is posted unchanged. It must carry userid so the server knows
         ' which member to update.
-        Return ConvertHelper.FromJson(Of MmsgResult)(RequestUtility.HttpPost(String.Format("https://qyapi.weixin.qq.com/cgi-bin/user/update?access_token={0}", s_access_token), s_userinfojson, 10000, "nothing"))
+        Return ConvertHelper.FromJson(Of MmsgResult)(RequestUtility.HttpPost(String.Format("https://qyapi.weixin.qq.com/cgi-bin/user/update?access_token={0}", s_access_token), s_userinfojson, ReadOnlyValues.WebTimeOut, "nothing"))
     End Function
     ''' <summary>
     ''' 删除成员
@@ -345,7 +345,7 @@ Friend Class QYWeChatUserApi
         ' request.
         Dim paramjson As String = ConvertHelper.ToJson(New With {.useridlist = l_userid}, False)
 
-        Return ConvertHelper.FromJson(Of MmsgResult)(RequestUtility.HttpPost(url, paramjson, 10000, "nothing"))
+        Return ConvertHelper.FromJson(Of MmsgResult)(RequestUtility.HttpPost(url, paramjson, ReadOnlyValues.WebTimeOut, "nothing"))
     End Function
 
     ''' <summary>
@@ -389,7 +389,7 @@ Friend Class QYWeChatUserApi
         Dim url As String = String.Format("https://qyapi.weixin.qq.com/cgi-bin/invite/send?access_token={0}", s_access_token)
         ' The body is only {"userid": ...}.
         Dim s_param As String = ConvertHelper.ToJson(New With {.userid = s_userid}, False)
-        Return ConvertHelper.FromJson(Of InvateUserResult)(RequestUtility.HttpPost(url, s_param, 10000, "nothing"))
+        Return ConvertHelper.FromJson(Of InvateUserResult)(RequestUtility.HttpPost(url, s_param, ReadOnlyValues.WebTimeOut, "nothing"))
     End Function
 
     ''' <summary>
@@ -413,7 +413,7 @@ Friend Class QYWeChatUserApi
 
         ' The import runs as a job on the server, and its outcome is read later with
         ' GetBatchJobInfo.
-        Return ConvertHelper.FromJson(Of BatchJobResult)(RequestUtility.HttpPost(url, s_param, 10000, "nothing"))
+        Return ConvertHelper.FromJson(Of BatchJobResult)(RequestUtility.HttpPost(url, s_param, ReadOnlyValues.WebTimeOut, "nothing"))
     End Function
 
     ''' <summary>
@@ -434,7 +434,7 @@ Friend Class QYWeChatUserApi
             s_param = ConvertHelper.ToJson(New With {.media_id = s_media_id, .callback = New With {.url = s_url, .token = s_token, .encodingaeskey = s_encodingaeskey}}, False)
         End If
 
-        Return ConvertHelper.FromJson(Of BatchJobResult)(RequestUtility.HttpPost(url, s_param, 10000, "nothing"))
+        Return ConvertHelper.FromJson(Of BatchJobResult)(RequestUtility.HttpPost(url, s_param, ReadOnlyValues.WebTimeOut, "nothing"))
     End Function
 
     ''' <summary>
@@ -455,7 +455,7 @@ Friend Class QYWeChatUserApi
             s_param = ConvertHelper.ToJson(New With {.media_id = s_media_id, .callback = New With {.url = s_url, .token = s_token, .encodingaeskey = s_encodingaeskey}}, False)
         End If
 
-        Return ConvertHelper.FromJson(Of BatchJobResult)(RequestUtility.HttpPost(url, s_param, 10000, "nothing"))
+        Return ConvertHelper.FromJson(Of BatchJobResult)(RequestUtility.HttpPost(url, s_param, ReadOnlyValues.WebTimeOut, "nothing"))
     End Function
 
     ''' <summary>
@@ -484,7 +484,7 @@ Friend Class QYWeChatUserApi
         Dim url As String = String.Format("https://qyapi.weixin.qq.com/cgi-bin/user/convert_to_openid?access_token={0}", s_access_token)
         ' The body holds userid and agentid.
         Dim s_param As String = ConvertHelper.ToJson(New With {.userid = s_userid, .agentid = i_agentid}, False)
-        Return ConvertHelper.FromJson(Of GetConvertToOpenIDResult)(RequestUtility.HttpPost(url, s_param, 10000, "nothing"))
+        Return ConvertHelper.FromJson(Of GetConvertToOpenIDResult)(RequestUtility.HttpPost(url, s_param, ReadOnlyValues.WebTimeOut, "nothing"))
     End Function
 
     ''' <summary>
@@ -497,7 +497,7 @@ Friend Class QYWeChatUserApi
         Dim url As String = String.Format("https://qyapi.weixin.qq.com/cgi-bin/user/convert_to_userid?access_token={0}", s_access_token)
         Dim s_param As String = ConvertHelper.ToJson(New With {.openid = s_openid}, False)
         ' The reply is read with the same result type as GetUserInfo.
-        Return ConvertHelper.FromJson(Of QYGetUserResult)(RequestUtility.HttpPost(url, s_param, 10000, "nothing"))
+        Return ConvertHelper.FromJson(Of QYGetUserResult)(RequestUtility.HttpPost(url, s_param, ReadOnlyValues.WebTimeOut, "nothing"))
     End Function
 
 

@@ -32,19 +32,19 @@ Public NotInheritable Class RequestUtility
     End Function
 
     Public Shared Function HttpGet(ByVal url As String, Optional ByVal encoding As Encoding = Nothing) As String
-        Return ReadText(Request(url, 10000), encoding)
+        Return ReadText(Request(url, ReadOnlyValues.WebTimeOut), encoding)
     End Function
 
     ''' <summary>
     ''' 以UTF8提交文本；第四个参数（调用处都传"nothing"）不使用
     ''' </summary>
-    Public Shared Function HttpPost(ByVal url As String, ByVal data As String, Optional ByVal timeout As Integer = 10000, Optional ByVal s_unused As String = Nothing) As String
+    Public Shared Function HttpPost(ByVal url As String, ByVal data As String, Optional ByVal timeout As Integer = ReadOnlyValues.WebTimeOut, Optional ByVal s_unused As String = Nothing) As String
         Using s As New MemoryStream(Encoding.UTF8.GetBytes(If(data, "")))
             Return HttpPost(url, s, timeout)
         End Using
     End Function
 
-    Public Shared Function HttpPost(ByVal url As String, ByVal data As Stream, Optional ByVal timeout As Integer = 10000) As String
+    Public Shared Function HttpPost(ByVal url As String, ByVal data As Stream, Optional ByVal timeout As Integer = ReadOnlyValues.WebTimeOut) As String
         Dim req = Request(url, timeout)
         req.Method = "POST"
         Using rs = req.GetRequestStream()

@@ -86,9 +86,9 @@ Public NotInheritable Class SendMessageHelper
                         ' time.
                         Dim oSend
                         Select Case i_msgMode
-                            Case 2, 5
+                            Case SendMode.ByGroup, SendMode.All
                                 oSend = New MPSendTextByTag
-                            Case 3
+                            Case SendMode.ByUserList
                                 oSend = New MPSendTextByUserList
                             Case Else
                                 oSend = New MPSendText
@@ -100,9 +100,9 @@ Public NotInheritable Class SendMessageHelper
                     Case WeChatMessageType.image.ToString
                         Dim oSend
                         Select Case i_msgMode
-                            Case 2, 5
+                            Case SendMode.ByGroup, SendMode.All
                                 oSend = New MPSendImageByTag
-                            Case 3
+                            Case SendMode.ByUserList
                                 oSend = New MPSendImageByUserList
                             Case Else
                                 oSend = New MPSendImage
@@ -114,9 +114,9 @@ Public NotInheritable Class SendMessageHelper
                     Case WeChatMessageType.video.ToString
                         Dim oSend
                         Select Case i_msgMode
-                            Case 2, 5
+                            Case SendMode.ByGroup, SendMode.All
                                 oSend = New MPSendVideoByTag
-                            Case 3
+                            Case SendMode.ByUserList
                                 oSend = New MPSendVideoByUserList
                             Case Else
                                 oSend = New MPSendVideo
@@ -133,9 +133,9 @@ Public NotInheritable Class SendMessageHelper
                     Case WeChatMessageType.voice.ToString
                         Dim oSend
                         Select Case i_msgMode
-                            Case 2, 5
+                            Case SendMode.ByGroup, SendMode.All
                                 oSend = New MPSendVoiceByTag
-                            Case 3
+                            Case SendMode.ByUserList
                                 oSend = New MPSendVoiceByUserList
                             Case Else
                                 oSend = New MPSendVoice
@@ -160,9 +160,9 @@ Public NotInheritable Class SendMessageHelper
                     Case WeChatMessageType.mpnews.ToString
                         Dim oSend
                         Select Case i_msgMode
-                            Case 2, 5
+                            Case SendMode.ByGroup, SendMode.All
                                 oSend = New MPSendMpNewsByTag
-                            Case 3
+                            Case SendMode.ByUserList
                                 oSend = New MPSendMpNewsByUserList
                             Case Else
                                 oSend = New MPSendMpNews
