@@ -51,8 +51,8 @@ Friend Class MPWeChatKfApi
         Return [Get](Of MmsgGetKfListResult)("cgi-bin/customservice/getkflist", s_access_token)
     End Function
 
-    Public Overrides Function GetOnlineKfList(s_access_token As String) As MmsgGeOnlinetKfListResult
-        Return [Get](Of MmsgGeOnlinetKfListResult)("cgi-bin/customservice/getonlinekflist", s_access_token)
+    Public Overrides Function GetOnlineKfList(s_access_token As String) As MmsgGetOnlineKfListResult
+        Return [Get](Of MmsgGetOnlineKfListResult)("cgi-bin/customservice/getonlinekflist", s_access_token)
     End Function
 
     Public Overrides Function CreateKfSession(s_access_token As String, s_kf_account As String, s_openid As String) As MmsgResult

@@ -42,7 +42,7 @@ Public Class MPWeChatKfController
         Return WeChatKfApi.GetWeChatKfApi(Type).GetKfList(AccessToken, s_Type)
     End Function
 
-    Public Overrides Function GetOnlineKfList() As MmsgGeOnlinetKfListResult
+    Public Overrides Function GetOnlineKfList() As MmsgGetOnlineKfListResult
         Return WeChatKfApi.GetWeChatKfApi(Type).GetOnlineKfList(AccessToken)
     End Function
 

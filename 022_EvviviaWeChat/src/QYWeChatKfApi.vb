@@ -112,7 +112,7 @@ Friend Class QYWeChatKfApi
     ''' </summary>
     ''' <param name="s_access_token"></param>
     ''' <returns></returns>
-    Public Overrides Function GetOnlineKfList(s_access_token As String) As MmsgGeOnlinetKfListResult
+    Public Overrides Function GetOnlineKfList(s_access_token As String) As MmsgGetOnlineKfListResult
         ' The online-agent list is among the members that always throw.
         Throw New NotImplementedException("企业客服没有此用法！")
     End Function

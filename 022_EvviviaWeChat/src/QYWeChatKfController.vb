@@ -59,7 +59,7 @@ Public Class QYWeChatKfController
         Throw New NotImplementedException("企业客服没有此用法！")
     End Function
 
-    Public Overrides Function GetOnlineKfList() As MmsgGeOnlinetKfListResult
+    Public Overrides Function GetOnlineKfList() As MmsgGetOnlineKfListResult
         Throw New NotImplementedException("企业客服没有此用法！")
     End Function
 

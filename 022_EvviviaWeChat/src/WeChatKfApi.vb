@@ -65,7 +65,7 @@ Friend MustInherit Class WeChatKfApi
     ''' </summary>
     ''' <param name="s_access_token"></param>
     ''' <returns></returns>
-    Public MustOverride Function GetOnlineKfList(s_access_token As String) As MmsgGeOnlinetKfListResult
+    Public MustOverride Function GetOnlineKfList(s_access_token As String) As MmsgGetOnlineKfListResult
 
     ''' <summary>
     ''' 创建客服会话

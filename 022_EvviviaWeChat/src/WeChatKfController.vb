@@ -10,7 +10,7 @@ Public MustInherit Class WeChatKfController
     Public MustOverride Function DeleteKfAccount(s_kf_account As String) As MmsgResult
     Public MustOverride Function SetKfHeadImage(s_kf_account As String, s_filepath As String) As MmsgResult
     Public MustOverride Function GetKfList(Optional s_Type As String = Nothing) As MmsgResult
-    Public MustOverride Function GetOnlineKfList() As MmsgGeOnlinetKfListResult
+    Public MustOverride Function GetOnlineKfList() As MmsgGetOnlineKfListResult
     Public MustOverride Function CreateKfSession(s_kf_account As String, s_openid As String) As MmsgResult
     Public MustOverride Function CloseKfSession(s_kf_account As String, s_openid As String) As MmsgResult
     Public MustOverride Function GetKfSession(s_openid As String) As MmsgGetKfSessionResult

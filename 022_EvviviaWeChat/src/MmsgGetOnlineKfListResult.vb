@@ -1,7 +1,7 @@
 Imports System
 Imports System.Collections.Generic
 
-Public Class MmsgGeOnlinetKfListResult
+Public Class MmsgGetOnlineKfListResult
     Inherits MmsgResult
 
 
