@@ -39,9 +39,8 @@ Public Class JsonDataBase
 
 
     Public Overridable Function CheckError() As Boolean
-        ' This compares against 0 rather than ReturnCode.请求成功. It agrees with Success only
-        ' while 请求成功 has the value 0.
-        Return errcode <> 0
+        ' The opposite of Success.
+        Return errcode <> ReturnCode.请求成功
     End Function
 
     Public ReadOnly Property Success() As Boolean
