@@ -10,13 +10,13 @@ Public Class ReadOnlyValues
     ''' <summary>
     ''' 证书密码，用于请求的时候附带上证书
     ''' </summary>
-    Public Const Key1 As String = "CERT_PASSWORD_PLACEHOLDER"
+    Public Const CertPassword As String = "CERT_PASSWORD_PLACEHOLDER"
 
 
     ''' <summary>
     ''' URL转换密钥
     ''' </summary>
-    Public Const Key2 As String = "URL_KEY_PLACEHOLDER"
+    Public Const UrlKey As String = "URL_KEY_PLACEHOLDER"
 
     ''定义服务器端口
     ''' <summary>
