@@ -8,7 +8,7 @@ Imports System.Collections.Generic
 Friend NotInheritable Class AccessTokenCollection
     Implements IDictionary(Of AccessTokenKey, AccessToken)
 
-    Private _servers As New Dictionary(Of AccessTokenKey, AccessToken)
+    Private _tokens As New Dictionary(Of AccessTokenKey, AccessToken)
 
 
     Private Sub System_Collections_Generic_ICollection_Add(ByVal item As KeyValuePair(Of AccessTokenKey, AccessToken)) Implements ICollection(Of KeyValuePair(Of AccessTokenKey, AccessToken)).Add
@@ -21,7 +21,7 @@ Friend NotInheritable Class AccessTokenCollection
 
     Private Function System_Collections_Generic_ICollection_Contains(ByVal item As KeyValuePair(Of AccessTokenKey, AccessToken)) As Boolean Implements ICollection(Of KeyValuePair(Of AccessTokenKey, AccessToken)).Contains
         ' This matches on the key alone; the token value in item is not compared.
-        Return Me._servers.ContainsKey(item.Key)
+        Return Me._tokens.ContainsKey(item.Key)
     End Function
 
     Private Sub System_Collections_Generic_ICollection_CopyTo(ByVal array As KeyValuePair(Of AccessTokenKey, AccessToken)(), ByVal arrayIndex As Integer) Implements ICollection(Of KeyValuePair(Of AccessTokenKey, AccessToken)).CopyTo
@@ -39,11 +39,11 @@ Friend NotInheritable Class AccessTokenCollection
     End Function
 
     Private Function System_Collections_IEnumerable_GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-        Return Me._servers.GetEnumerator()
+        Return Me._tokens.GetEnumerator()
     End Function
 
     Public Function ContainsKey(ByVal key As AccessTokenKey) As Boolean Implements IDictionary(Of AccessTokenKey, AccessToken).ContainsKey
-        Return Me._servers.ContainsKey(key)
+        Return Me._tokens.ContainsKey(key)
     End Function
 
     ''' <summary>
@@ -60,12 +60,12 @@ Friend NotInheritable Class AccessTokenCollection
 
     Public ReadOnly Property Count() As Integer Implements ICollection(Of KeyValuePair(Of AccessTokenKey, AccessToken)).Count
         Get
-            Return Me._servers.Count
+            Return Me._tokens.Count
         End Get
     End Property
 
     Public Sub Add(ByVal key As AccessTokenKey, ByVal value As AccessToken) Implements IDictionary(Of AccessTokenKey, AccessToken).Add
-        Me._servers.Add(key, value)
+        Me._tokens.Add(key, value)
     End Sub
 
     ''' <summary>
@@ -76,16 +76,16 @@ Friend NotInheritable Class AccessTokenCollection
         Dim o_key As New AccessTokenKey
         o_key.ID = s_id
         o_key.Secret = s_secret
-        Me._servers.Add(o_key, value)
+        Me._tokens.Add(o_key, value)
     End Sub
 
 
     Public Default Property Item(ByVal key As AccessTokenKey) As AccessToken Implements IDictionary(Of AccessTokenKey, AccessToken).Item
         Get
-            Return Me._servers(key)
+            Return Me._tokens(key)
         End Get
         Set(ByVal value As AccessToken)
-            Me._servers(key) = value
+            Me._tokens(key) = value
         End Set
     End Property
 
@@ -95,10 +95,10 @@ Friend NotInheritable Class AccessTokenCollection
     ''' </summary>
     Public Default Property Item(ByVal s_id As String, ByVal s_secret As String) As AccessToken
         Get
-            Return Me._servers(CheckKey(s_id, s_secret))
+            Return Me._tokens(CheckKey(s_id, s_secret))
         End Get
         Set(ByVal value As AccessToken)
-            Me._servers(CheckKey(s_id, s_secret)) = value
+            Me._tokens(CheckKey(s_id, s_secret)) = value
         End Set
     End Property
 
@@ -122,27 +122,27 @@ Friend NotInheritable Class AccessTokenCollection
     Public ReadOnly Property Keys() As ICollection(Of AccessTokenKey) Implements IDictionary(Of AccessTokenKey, AccessToken).Keys
         Get
             ' This is the live key collection, so it reflects later adds and removes.
-            Return Me._servers.Keys
+            Return Me._tokens.Keys
         End Get
     End Property
 
     Public Function Remove(ByVal key As AccessTokenKey) As Boolean Implements IDictionary(Of AccessTokenKey, AccessToken).Remove
-        Return Me._servers.Remove(key)
+        Return Me._tokens.Remove(key)
     End Function
 
     Public Function TryGetValue(ByVal key As AccessTokenKey, ByRef value As AccessToken) As Boolean Implements IDictionary(Of AccessTokenKey, AccessToken).TryGetValue
-        Return Me._servers.TryGetValue(key, value)
+        Return Me._tokens.TryGetValue(key, value)
     End Function
 
     Public ReadOnly Property Values() As ICollection(Of AccessToken) Implements IDictionary(Of AccessTokenKey, AccessToken).Values
         Get
-            Return Me._servers.Values
+            Return Me._tokens.Values
         End Get
     End Property
 
     Public Function GetEnumerator() As IEnumerator(Of KeyValuePair(Of AccessTokenKey, AccessToken)) Implements IEnumerable(Of KeyValuePair(Of AccessTokenKey, AccessToken)).GetEnumerator
         ' Adding or removing entries while enumerating makes the Dictionary enumerator throw
         ' InvalidOperationException.
-        Return Me._servers.GetEnumerator()
+        Return Me._tokens.GetEnumerator()
     End Function
 End Class

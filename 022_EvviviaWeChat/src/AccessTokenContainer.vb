@@ -64,7 +64,7 @@ Friend NotInheritable Class AccessTokenContainer
                     Dim rtoken As New RequestToken With {.ID = s_id, .Secrect = s_secret, .PubNoType = e_type, .TokenType = TokenTypeEnum.最新接口调用凭据, .InitJsapiTicket = b_initJsapiTicket}
                     ' The relay sends the token back as JSON in Content. Any non-success result
                     ' code gives Nothing rather than an error token.
-                    Dim result As FoxResult = UDPClient.kv.ConnectToUDPServer("бTokenGetб" & rtoken.ToJson(False))
+                    Dim result As FoxResult = UDPClient.Instance.ConnectToUDPServer("бTokenGetб" & rtoken.ToJson(False))
                     If result.ResultCode = FoxResultCode.Success Then
                         token = DynamicJson.ConvertHelper.FromJson(Of AccessToken)(result.Content)
                     Else
@@ -207,7 +207,7 @@ Friend NotInheritable Class AccessTokenContainer
         Select Case iGetMode
             Case AccessTokenGetModeEnum.UDP服务获取
                 Dim rtoken As New RequestToken With {.ID = s_id, .Secrect = s_secret, .PubNoType = e_type, .Code = s_code, .TokenType = TokenTypeEnum.OAuth2接口凭据}
-                Dim result As FoxResult = UDPClient.kv.ConnectToUDPServer("бTokenGetб" & rtoken.ToJson(False))
+                Dim result As FoxResult = UDPClient.Instance.ConnectToUDPServer("бTokenGetб" & rtoken.ToJson(False))
                 If result.ResultCode = FoxResultCode.Success Then
                     token = DynamicJson.ConvertHelper.FromJson(Of AccessToken)(result.Content)
                 Else
@@ -308,7 +308,7 @@ Friend NotInheritable Class AccessTokenContainer
             Case AccessTokenGetModeEnum.UDP服务获取
                 ' The relay result is returned straight away, without updating the cache.
                 Dim rtoken As New RequestToken With {.ID = s_id, .Secrect = s_secret, .PubNoType = e_type, .OpenID = s_openid, .TokenType = TokenTypeEnum.Openid的Oauth2接口凭据}
-                Dim result As FoxResult = UDPClient.kv.ConnectToUDPServer("бTokenGetб" & rtoken.ToJson(False))
+                Dim result As FoxResult = UDPClient.Instance.ConnectToUDPServer("бTokenGetб" & rtoken.ToJson(False))
                 If result.ResultCode = FoxResultCode.Success Then
                     token = DynamicJson.ConvertHelper.FromJson(Of AccessToken)(result.Content)
                     Return token

@@ -6,7 +6,7 @@ Imports System.Text
 ''' 向UDP中转服务（ConfigHelper.UDPServerIP:UDPServerport）发送请求，回复为FoxResult的JSON
 ''' </summary>
 Public Class UDPClient
-    Public Shared ReadOnly kv As New UDPClient
+    Public Shared ReadOnly Instance As New UDPClient
 
     Public Function ConnectToUDPServer(ByVal s_message As String) As FoxResult
         Using client As New Sockets.UdpClient
