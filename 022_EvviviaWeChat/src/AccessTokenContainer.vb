@@ -66,7 +66,7 @@ Friend NotInheritable Class AccessTokenContainer
                     ' code gives Nothing rather than an error token.
                     Dim result As FoxResult = UDPClient.Instance.ConnectToUDPServer("бTokenGetб" & rtoken.ToJson(False))
                     If result.ResultCode = FoxResultCode.Success Then
-                        token = DynamicJson.ConvertHelper.FromJson(Of AccessToken)(result.Content)
+                        token = ConvertHelper.FromJson(Of AccessToken)(result.Content)
                     Else
                         Return Nothing
                     End If
@@ -209,7 +209,7 @@ Friend NotInheritable Class AccessTokenContainer
                 Dim rtoken As New RequestToken With {.ID = s_id, .Secrect = s_secret, .PubNoType = e_type, .Code = s_code, .TokenType = TokenTypeEnum.OAuth2接口凭据}
                 Dim result As FoxResult = UDPClient.Instance.ConnectToUDPServer("бTokenGetб" & rtoken.ToJson(False))
                 If result.ResultCode = FoxResultCode.Success Then
-                    token = DynamicJson.ConvertHelper.FromJson(Of AccessToken)(result.Content)
+                    token = ConvertHelper.FromJson(Of AccessToken)(result.Content)
                 Else
                     Return Nothing
                 End If
@@ -310,7 +310,7 @@ Friend NotInheritable Class AccessTokenContainer
                 Dim rtoken As New RequestToken With {.ID = s_id, .Secrect = s_secret, .PubNoType = e_type, .OpenID = s_openid, .TokenType = TokenTypeEnum.Openid的Oauth2接口凭据}
                 Dim result As FoxResult = UDPClient.Instance.ConnectToUDPServer("бTokenGetб" & rtoken.ToJson(False))
                 If result.ResultCode = FoxResultCode.Success Then
-                    token = DynamicJson.ConvertHelper.FromJson(Of AccessToken)(result.Content)
+                    token = ConvertHelper.FromJson(Of AccessToken)(result.Content)
                     Return token
                 Else
                     Return Nothing
