@@ -49,7 +49,7 @@ Friend NotInheritable Class AccessTokenContainer
     Public Shared ReadOnly Property AccessToken(ByVal e_type As ApiType, ByVal s_id As String, ByVal s_secret As String, Optional ByVal b_initJsapiTicket As Boolean = False) As AccessToken
         Get
 
-            Dim s_PubNoType As Integer = e_type
+            Dim i_pubnotype As Integer = e_type
             Dim token As AccessToken
 
             Dim iGetMode As Integer = SharedValues.AccessTokenGetMode
@@ -83,7 +83,7 @@ Friend NotInheritable Class AccessTokenContainer
                     sqlcmd.ConnectionName = SharedValues.AccessTokenGetConnectionName
                     ' Id and secret pass through SqlText because they are placed inside quoted
                     ' literals.
-                    sqlcmd.CommandText = String.Format("select * from {0} where TokenType=0 and ID='{1}' and Secret='{2}' and PubNoType={3}", SharedValues.AccessTokenGetTableName, SqlText(s_id), SqlText(s_secret), s_PubNoType)
+                    sqlcmd.CommandText = String.Format("select * from {0} where TokenType=0 and ID='{1}' and Secret='{2}' and PubNoType={3}", SharedValues.AccessTokenGetTableName, SqlText(s_id), SqlText(s_secret), i_pubnotype)
                     Dim dt As DataTable = sqlcmd.ExecuteReader(True)
                     Dim dr As DataRow
                     ' Today at 00:00 is earlier than Date.Now. So when no row exists, both the
@@ -98,7 +98,7 @@ Friend NotInheritable Class AccessTokenContainer
                         ' With no stored row, a new one is created with the key columns only. The
                         ' credential columns are filled below, before Save.
                         dr = dt.AddNew(1)
-                        dr("PubNoType") = s_PubNoType
+                        dr("PubNoType") = i_pubnotype
                         dr("ID") = s_id
                         dr("Secret") = s_secret
                         dr("TokenType") = TokenTypeEnum.最新接口调用凭据
@@ -197,7 +197,7 @@ Friend NotInheritable Class AccessTokenContainer
     ''' <param name="s_secret">凭据密钥</param>
     ''' <param name="s_code">code</param>
     Public Shared Function GetOauth2AccessToken(ByVal e_type As ApiType, ByVal s_id As String, ByVal s_secret As String, ByVal s_code As String) As AccessToken
-        Dim s_PubNoType As Integer = e_type
+        Dim i_pubnotype As Integer = e_type
         Dim token As AccessToken
 
         Dim iGetMode As Integer = SharedValues.AccessTokenGetMode
@@ -226,7 +226,7 @@ Friend NotInheritable Class AccessTokenContainer
                 ' For enterprise accounts the stored TokenType is the interface-credential type,
                 ' not the OAuth2 type. The code is part of the filter, so each code gets its own
                 ' row.
-                sqlcmd.CommandText = String.Format("select * from {0} where TokenType={4} and ID='{1}' and Secret='{2}' and PubNoType={3} and Code='{5}'", SharedValues.AccessTokenGetTableName, SqlText(s_id), SqlText(s_secret), s_PubNoType, CInt(IIf(e_type = ApiType.QY, TokenTypeEnum.最新接口调用凭据, TokenTypeEnum.OAuth2接口凭据)), SqlText(s_code))
+                sqlcmd.CommandText = String.Format("select * from {0} where TokenType={4} and ID='{1}' and Secret='{2}' and PubNoType={3} and Code='{5}'", SharedValues.AccessTokenGetTableName, SqlText(s_id), SqlText(s_secret), i_pubnotype, CInt(IIf(e_type = ApiType.QY, TokenTypeEnum.最新接口调用凭据, TokenTypeEnum.OAuth2接口凭据)), SqlText(s_code))
                 Dim dt As DataTable = sqlcmd.ExecuteReader(True)
                 Dim dr As DataRow
                 Dim dtExpireTime As Date = Date.Today
@@ -235,7 +235,7 @@ Friend NotInheritable Class AccessTokenContainer
                     dtExpireTime = CDate(dr("ExpireTime"))
                 Else
                     dr = dt.AddNew(1)
-                    dr("PubNoType") = s_PubNoType
+                    dr("PubNoType") = i_pubnotype
                     dr("ID") = s_id
                     dr("Secret") = s_secret
                     ' The code is stored so that a later call with the same code finds this row.
@@ -288,7 +288,7 @@ Friend NotInheritable Class AccessTokenContainer
     ''' <param name="s_secret">凭据密钥</param>
     ''' <param name="s_openid">openid</param>
     Public Shared Function GetOauth2AccessTokenByOpenid(ByVal e_type As ApiType, ByVal s_id As String, ByVal s_secret As String, ByVal s_openid As String) As AccessToken
-        Dim s_PubNoType As Integer = e_type
+        Dim i_pubnotype As Integer = e_type
         Dim token As AccessToken
         Dim tokenkey As AccessTokenKey
         ' Scans the whole cache; if several entries match id and openid, the last one seen wins.
@@ -326,7 +326,7 @@ Friend NotInheritable Class AccessTokenContainer
                 Dim sqlcmd As New SQLCommand
                 sqlcmd.ConnectionName = SharedValues.AccessTokenGetConnectionName
                 sqlcmd.CommandText = String.Format("select * from {0} " _
-                                & "where TokenType={4} and ID='{1}' and Secret='{2}' and PubNoType={3} and openid='{5}'", SharedValues.AccessTokenGetTableName, SqlText(s_id), SqlText(s_secret), s_PubNoType,
+                                & "where TokenType={4} and ID='{1}' and Secret='{2}' and PubNoType={3} and openid='{5}'", SharedValues.AccessTokenGetTableName, SqlText(s_id), SqlText(s_secret), i_pubnotype,
                                                    CInt(IIf(e_type = ApiType.QY, TokenTypeEnum.最新接口调用凭据, TokenTypeEnum.OAuth2接口凭据)), SqlText(s_openid))
                 Dim dt As DataTable = sqlcmd.ExecuteReader(True)
                 Dim dr As DataRow

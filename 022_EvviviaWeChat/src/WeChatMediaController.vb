@@ -245,14 +245,14 @@ Public Class MPWeChatMediaController
         Dim mediaApi = WeChatMediaApi.GetMediaApi(Type)
 
         For i = 0 To news.articles.Count - 1
-            Dim Temp = New With {
+            Dim articleUpdate = New With {
                                 .media_id = s_media_id,
                                 .index = i,
                                 .articles = news.articles(i)
                                 }
 
             ' Example: three articles send index 0, 1 and 2, all against the same media_id.
-            result = mediaApi.UpdateMaterialNews(AccessToken, ConvertHelper.ToJson(Temp, False))
+            result = mediaApi.UpdateMaterialNews(AccessToken, ConvertHelper.ToJson(articleUpdate, False))
             ' Updating stops at the first error and returns it. Articles already sent stay
             ' updated. On success the result of the last article is returned.
             If result.CheckError Then
