@@ -21,7 +21,7 @@ End Interface
 
 Public Interface IRedirectRule
 
-    Function CheckRule(ByVal o_requestmessage As RequestMessageBase) As Boolean
+    Function CheckRule(ByVal requestMessage As RequestMessageBase) As Boolean
 
 End Interface
 

@@ -17,15 +17,15 @@ Public Class ContentRedirectRule
         _contentlist.Add(s_rulevalue)
     End Sub
 
-    Public Overrides Function CheckRule(o_requestmessage As RequestMessageBase) As Boolean
-        If o_requestmessage.MsgType = MyBase.MessageType Then
+    Public Overrides Function CheckRule(requestMessage As RequestMessageBase) As Boolean
+        If requestMessage.MsgType = MyBase.MessageType Then
             ' Event messages never match here. Only non-event messages are compared with the
             ' listed texts.
-            If o_requestmessage.MsgType <> WeChatMessageType.event.ToString Then
+            If requestMessage.MsgType <> WeChatMessageType.event.ToString Then
                 For Each s As String In _contentlist
                     ' A match needs exact, case-sensitive equality with the message's ToString. An
                     ' empty list never matches.
-                    If o_requestmessage.ToString = s Then
+                    If requestMessage.ToString = s Then
                         Return True
                     End If
                 Next

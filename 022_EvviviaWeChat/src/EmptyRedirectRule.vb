@@ -8,11 +8,11 @@ Public Class EmptyRedirectRule
         MyBase.RuleKey = "Empty-" + s_messagetype
     End Sub
 
-    Public Overrides Function CheckRule(o_requestmessage As RequestMessageBase) As Boolean
-        If o_requestmessage.MsgType = MyBase.MessageType Then
+    Public Overrides Function CheckRule(requestMessage As RequestMessageBase) As Boolean
+        If requestMessage.MsgType = MyBase.MessageType Then
             ' For events, RuleName must equal the event name. The message content is not checked.
-            If o_requestmessage.MsgType = WeChatMessageType.event.ToString Then
-                Dim eventMessage As RequestMessageEventBase = o_requestmessage
+            If requestMessage.MsgType = WeChatMessageType.event.ToString Then
+                Dim eventMessage As RequestMessageEventBase = requestMessage
                 If eventMessage IsNot Nothing Then
                     If eventMessage.Event = Me.RuleName Then
                         Return True

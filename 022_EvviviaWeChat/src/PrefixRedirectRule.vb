@@ -20,12 +20,12 @@ Public Class PrefixRedirectRule
     ''' <summary>
     ''' 检查消息是否符合规则
     ''' </summary>
-    Public Overrides Function CheckRule(o_requestmessage As RequestMessageBase) As Boolean
-        If o_requestmessage.MsgType = MyBase.MessageType Then
-            If o_requestmessage.MsgType = WeChatMessageType.event.ToString Then
+    Public Overrides Function CheckRule(requestMessage As RequestMessageBase) As Boolean
+        If requestMessage.MsgType = MyBase.MessageType Then
+            If requestMessage.MsgType = WeChatMessageType.event.ToString Then
                 ' Of all events, only menu clicks can match. Other event kinds return False.
-                If TypeOf o_requestmessage Is MPRequestEventClick Then
-                    Dim clickMessage As MPRequestEventClick = DirectCast(o_requestmessage, MPRequestEventClick)
+                If TypeOf requestMessage Is MPRequestEventClick Then
+                    Dim clickMessage As MPRequestEventClick = DirectCast(requestMessage, MPRequestEventClick)
                     ' Here RuleName holds the event name, and the prefixes are tested against
                     ' EventKey, not text.
                     If clickMessage.Event = Me.RuleName Then
@@ -44,7 +44,7 @@ Public Class PrefixRedirectRule
                 For Each s As String In _prefixlist
                     ' Non-event messages test their ToString text against each prefix. The first
                     ' hit ends the search.
-                    If o_requestmessage.ToString.StartsWith(s) Then
+                    If requestMessage.ToString.StartsWith(s) Then
                         Return True
                     End If
                 Next

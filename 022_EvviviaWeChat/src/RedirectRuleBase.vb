@@ -22,6 +22,6 @@ Public MustInherit Class RedirectRuleBase
     Public Overridable Sub AddRule(ByVal s_rulevalue As String)
     End Sub
 
-    Public MustOverride Function CheckRule(ByVal o_requestmessage As RequestMessageBase) As Boolean Implements IRedirectRule.CheckRule
+    Public MustOverride Function CheckRule(ByVal requestMessage As RequestMessageBase) As Boolean Implements IRedirectRule.CheckRule
 
 End Class
