@@ -8,13 +8,13 @@ Public Class EmptyRedirectRule
         MyBase.RuleKey = "Empty-" + s_messagetype
     End Sub
 
-    Public Overrides Function CheckRule(o_requestmessage As RequestMessageBase) As Boolean
-        If o_requestmessage.MsgType = MyBase.MessageType Then
+    Public Overrides Function CheckRule(requestMessage As RequestMessageBase) As Boolean
+        If requestMessage.MsgType = MyBase.MessageType Then
             ' For events, RuleName must equal the event name. The message content is not checked.
-            If o_requestmessage.MsgType = WeChatMessageType.event.ToString Then
-                Dim event_o_requestmessage As RequestMessageEventBase = o_requestmessage
-                If event_o_requestmessage IsNot Nothing Then
-                    If event_o_requestmessage.Event = Me.RuleName Then
+            If requestMessage.MsgType = WeChatMessageType.event.ToString Then
+                Dim eventMessage As RequestMessageEventBase = requestMessage
+                If eventMessage IsNot Nothing Then
+                    If eventMessage.Event = Me.RuleName Then
                         Return True
                     End If
                 End If
